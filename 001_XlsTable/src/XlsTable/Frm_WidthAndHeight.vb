@@ -1,0 +1,125 @@
+Option Compare Text
+Option Strict Off
+Option Explicit On
+Namespace XlsTable
+Partial Friend Class Frm_WidthAndHeight
+	Inherits System.Windows.Forms.Form
+	Private Sub Frm_WidthAndHeight_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
+        ' On any failure, neither option is checked.
+        On Error GoTo ErrHandle
+		
+		Dim lngResult As Integer
+		Dim lngHKey As Integer, strbuffer As String
+		Dim bufLen As Integer, lngDataType As Integer
+		
+		lngResult = 1
+		
+		' &H80000001 is HKEY_CURRENT_USER, and access mask 1 is query-only.
+		lngResult = RegOpenKeyEx(&H80000001, InstallRegPathSetupKey, 0, 1, lngHKey)
+		If lngResult = 0 Then
+			'OK,key exist!get key value
+			bufLen = 255
+			strbuffer = New String(Chr(0), bufLen)
+			RegQueryValueEx(lngHKey, "SizeType", 0, lngDataType, strbuffer, bufLen)
+			If bufLen > 0 Then
+				'the key value is fetched ,then put it into the controls
+				If StrComp(Microsoft.VisualBasic.Left(strbuffer, bufLen), "0") = 0 Then
+					Opt_Excel.Checked = True
+				Else
+					Opt_CAD.Checked = True
+				End If
+			End If
+			RegCloseKey(lngHKey)
+		End If
+		Exit Sub
+ErrHandle: 
+	End Sub
+	
+	Private Sub Txt_CADHeight_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Txt_CADHeight.TextChanged
+		On Error GoTo ErrHandle
+        ' Height is copied without conversion. Val reads the leading number, so empty text gives
+        ' 0. Setting this text raises Txt_ExcelHeight's TextChanged.
+        Txt_ExcelHeight.Text = CStr(Val(Txt_CADHeight.Text))
+		Exit Sub
+ErrHandle: 
+	End Sub
+	
+	Private Sub Txt_CADHeight_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Txt_CADHeight.Enter
+		On Error GoTo ErrHandle
+        ' Select everything on entry so typing replaces the value.
+        Txt_CADHeight.SelectionStart = 0
+        Txt_CADHeight.SelectionLength = Len(Txt_CADHeight.Text)
+		Exit Sub
+ErrHandle: 
+	End Sub
+	
+    Private Sub Txt_CADWidth_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Txt_CADWidth.Enter
+        On Error GoTo ErrHandle
+        Txt_CADWidth.SelectionStart = 0
+        Txt_CADWidth.SelectionLength = Len(Txt_CADWidth.Text)
+        Exit Sub
+ErrHandle:
+    End Sub
+	
+    Private Sub Txt_CADWidth_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Txt_CADWidth.Leave
+        On Error GoTo ErrHandle
+        Dim dblCadWidth, dblExcelWidth As Double
+        Dim iLoopTime As Integer
+        dblCadWidth = Val(Txt_CADWidth.Text)
+        ' CAD to Excel width, for example 30 gives 30/0.75 = 40 steps, minus 5 = 35, Int(35/2) *
+        ' 0.25 = 4.25, and odd steps add 0.12, giving 4.37.
+        iLoopTime = Int(dblCadWidth / 0.75)
+        iLoopTime = iLoopTime - 5
+        dblExcelWidth = Int(iLoopTime / 2) * 0.25
+        If iLoopTime Mod 2 Then
+            dblExcelWidth = dblExcelWidth + 0.12
+        End If
+        Txt_ExcelWidth.Text = CStr(dblExcelWidth)
+        Exit Sub
+ErrHandle:
+    End Sub
+	
+    Private Sub Txt_ExcelHeight_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Txt_ExcelHeight.Enter
+        On Error GoTo ErrHandle
+        Txt_ExcelHeight.SelectionStart = 0
+        Txt_ExcelHeight.SelectionLength = Len(Txt_ExcelHeight.Text)
+        Exit Sub
+ErrHandle:
+    End Sub
+
+    Private Sub Txt_ExcelWidth_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Txt_ExcelWidth.Enter
+        On Error GoTo ErrHandle
+        Txt_ExcelWidth.SelectionStart = 0
+        Txt_ExcelWidth.SelectionLength = Len(Txt_ExcelWidth.Text)
+        Exit Sub
+ErrHandle:
+    End Sub
+	
+    Private Sub Txt_ExcelWidth_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Txt_ExcelWidth.Leave
+        On Error GoTo ErrHandle
+        Dim dblCadLength, dblExcelLength As Double
+        Dim iLoopTime As Integer
+        dblExcelLength = Val(Txt_ExcelWidth.Text)
+        dblExcelLength = dblExcelLength * 100
+        ' This reverses the CAD-to-Excel rule. 4.37 becomes 437, which gives 17 quarters = 34
+        ' steps, and the remainder 12 adds 6 for 40 steps, so 40 * 0.75 = 30. For 4.25, the
+        ' remainder is 0, so it adds 5 for 39 steps, giving 29.25.
+        iLoopTime = Int(dblExcelLength / 25) * 2
+        If dblExcelLength Mod 25 Then
+            iLoopTime = iLoopTime + 6
+        Else
+            iLoopTime = iLoopTime + 5
+        End If
+        dblCadLength = iLoopTime * 0.75
+        Txt_CADWidth.Text = CStr(dblCadLength)
+        Exit Sub
+ErrHandle:
+    End Sub
+
+    Private Sub Frm_WidthAndHeight_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
+        ' Cancelling the close keeps this instance and its values so it can be shown again.
+        e.Cancel = True
+        Me.Hide()
+    End Sub
+End Class
+End Namespace
