@@ -631,7 +631,6 @@ namespace Sunpath
             }
         }
 
-        private bool spliter_updating;
         /// <summary>
         /// Synchronizes all the splitters
         /// </summary>

@@ -5,9 +5,9 @@ namespace Sunpath
     internal partial class SunpathControl : UserControl
     {
         /// <summary>
-        /// Three states, so a toggle covering several items can show a mixed value as well as
-        /// locked or unlocked.
+        /// Empty while no block is selected; otherwise locked, unlocked, or mixed when a toggle
+        /// covers several items that differ.
         /// </summary>
-        private enum lock_state { locked, unlocked, mixed };
+        private enum lock_state { empty, locked, unlocked, mixed };
     }
 }
