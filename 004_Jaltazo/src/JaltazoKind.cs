@@ -20,7 +20,8 @@ namespace Jaltazo
                 Corel,
                 Common,
                 Browser,
-                GstarCAD
+                GstarCAD,
+                TrinityLocal
             }
         }
     }

@@ -559,7 +559,7 @@ namespace Jaltazo.Common.Win32
                 uri = "https://www.vendor.example/products/revit-plugin/#license";
                 uriType = 2;
             }
-            else if (jaltazoKind == JaltazoKind.AutoCAD)
+            else if (jaltazoKind == JaltazoKind.Acad)
             {
                 id = 1027;
                 uri = "https://www.vendor.example/products/autocad-plugin/#license";
