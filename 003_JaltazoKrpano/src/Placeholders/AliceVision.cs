@@ -1,7 +1,7 @@
 namespace Jaltazo.Common.AliceVision
 {
     /// <summary>
-    /// Placeholder: 003 imports this namespace, but no file of the project fills it.
+    /// Placeholder: the Krpano files import this namespace, but no file of the project fills it.
     /// </summary>
     public static class NamespaceDoc
     {
