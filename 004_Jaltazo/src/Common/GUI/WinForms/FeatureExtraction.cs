@@ -1,0 +1,31 @@
+using System.Windows.Forms;
+
+namespace Jaltazo.Common.WinForms
+{
+    /// <summary>
+    /// The feature extraction settings window that the plug-in keeps one of, asks whether it is open and
+    /// closes with the others.
+    /// </summary>
+    public class FeatureExtraction : Form
+    {
+        public FeatureExtraction()
+        {
+            this.Text = "Feature Extraction";
+            this.FormBorderStyle = FormBorderStyle.FixedToolWindow;
+            this.ShowInTaskbar = false;
+        }
+
+        public bool IsOpen()
+        {
+            return !this.IsDisposed && this.Visible;
+        }
+
+        public void CloseForm()
+        {
+            if (!this.IsDisposed)
+            {
+                this.Close();
+            }
+        }
+    }
+}
