@@ -1,6 +1,6 @@
 using C1.Win.C1FlexGrid;
 using C1.Win.C1FlexGrid.Util;
-using Telvinex.UtilsManaged;
+using Iera.UtilsManaged;
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
@@ -261,7 +261,19 @@ namespace Jaltazo.Common.GUI.WinForms
             });
         }
 
-        public ClassesUserControl ClassesUserControl { get; set; }
+        /// <summary>
+        /// Held as object so that the control loads where the WPF assemblies are missing; only the
+        /// members that touch it need them.
+        /// </summary>
+        private object classesUserControl;
+        public ClassesUserControl ClassesUserControl { get { return (ClassesUserControl)classesUserControl; } set { classesUserControl = value; } }
+
+        private void UpdateClassesUserControl(bool viewSection)
+        {
+            if (viewSection)
+                ClassesUserControl.IsViewSectionActive = toolStripButtonDeactivate.Enabled;
+            ClassesUserControl.UpdateActiveClipStatus();
+        }
 
         /// <summary>
         /// Nothing happens unless both OnActivate and OnForceShow have subscribers. With allPoints,
@@ -283,8 +295,8 @@ namespace Jaltazo.Common.GUI.WinForms
                 OnActivate((_activeId, ""));
             }
 
-            // ClassesUserControl must be set before ForceShow is called.
-            ClassesUserControl.UpdateActiveClipStatus();
+            if (classesUserControl != null)
+                UpdateClassesUserControl(false);
         }
         private void DataGrid_MouseDoubleClick(object sender, MouseEventArgs e)
         {
@@ -425,12 +437,9 @@ namespace Jaltazo.Common.GUI.WinForms
             if (!act) textBoxOffset.Text = "";
             else if (OnClippingZ != null) OnClippingZ(0, false);
 
-            // ClassesUserControl is optional here, but ForceShow uses it without a check.
-            if (ClassesUserControl != null)
-            {
-                ClassesUserControl.IsViewSectionActive = toolStripButtonDeactivate.Enabled;
-                ClassesUserControl.UpdateActiveClipStatus();
-            }
+            // ClassesUserControl is optional.
+            if (classesUserControl != null)
+                UpdateClassesUserControl(true);
         }
 
         /// <summary>
