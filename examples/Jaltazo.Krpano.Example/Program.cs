@@ -76,6 +76,7 @@ namespace Jaltazo.Krpano.Example
             Side(y0, y1, z0, z1, (u, v) => (x1, u, v), Color.Red, 700);             // wall at x1
             Side(x0, x1, z0, z1, (u, v) => (u, y0, v), Color.Gold, 800);            // wall at y0
             Side(x0, x1, z0, z1, (u, v) => (u, y1, v), Color.RoyalBlue, 900);       // wall at y1
+            Directory.CreateDirectory(Path.GetDirectoryName(Path.GetFullPath(file)));
             File.WriteAllLines(file, new[] { lines.Count.ToString(Inv) }.Concat(lines));
         }
 
