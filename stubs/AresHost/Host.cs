@@ -44,9 +44,10 @@ namespace AresHost
         }
 
         /// <summary>
-        /// Loads the native half from the install folder, then starts the plug-in.
+        /// Loads the plug-in's native half from the install folder, once, so that NativeAPI finds
+        /// it among the loaded modules.
         /// </summary>
-        public static void Start()
+        public static void LoadNativeHalf()
         {
             SetInstallFolders();
             if (module == IntPtr.Zero)
@@ -57,6 +58,14 @@ namespace AresHost
                     throw new DllNotFoundException(NativeHalf);
                 }
             }
+        }
+
+        /// <summary>
+        /// Loads the native half, then starts the plug-in (its service for the viewer).
+        /// </summary>
+        public static void Start()
+        {
+            LoadNativeHalf();
             SingletonBase<Plugin>.Instance.Initialize();
         }
 
