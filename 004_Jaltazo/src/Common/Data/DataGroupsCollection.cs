@@ -688,7 +688,9 @@ namespace Jaltazo.Common.Data
             }
         }
 
-        public void UpdateColorAfterEdit(RowColEventArgs e, C1FlexGrid flex, ColorItemCollection colors, System.Windows.Window owner)
+        // owner is the System.Windows.Window of the picker, taken as object: the binary formatter
+        // reads every method signature of this class, which fails where WPF is missing.
+        public void UpdateColorAfterEdit(RowColEventArgs e, C1FlexGrid flex, ColorItemCollection colors, object owner)
         {
             if (FileEntryExist(Convert.ToInt32(flex[e.Row, GridConst.colID]), out FileEntry fe))
             {
@@ -701,7 +703,7 @@ namespace Jaltazo.Common.Data
                 {
                     System.Drawing.Color TColor = System.Drawing.Color.FromArgb(fe.ColorCustom);
 
-                    ColorPickerWindow cpw = new(){ Owner = owner, WindowStartupLocation = System.Windows.WindowStartupLocation.CenterOwner, Value = System.Windows.Media.Color.FromArgb(TColor.A, TColor.R, TColor.G, TColor.B) };
+                    ColorPickerWindow cpw = new(){ Owner = (System.Windows.Window)owner, WindowStartupLocation = System.Windows.WindowStartupLocation.CenterOwner, Value = System.Windows.Media.Color.FromArgb(TColor.A, TColor.R, TColor.G, TColor.B) };
                     cpw.ShowDialog();
 
                     if (cpw.Success)
