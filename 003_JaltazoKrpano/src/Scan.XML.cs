@@ -150,7 +150,10 @@ namespace Jaltazo.Krpano
                             // A candidate within 22.5 degrees of a link already placed is dropped.
                             // This gives at most about 16 links, one per sector, each to the
                             // nearest scan.
-                            if (Math.Abs(180 + Mathematics.RadianToDegree(dist.AngleTo(start, file)) - f) < 22.5) { un = true; break; }
+                            // The difference is taken round the circle, so bearings either side of
+                            // due south (f near 180 and near 540) are neighbours too.
+                            var diff = Math.Abs(180 + Mathematics.RadianToDegree(dist.AngleTo(start, file)) - f) % 360;
+                            if (Math.Min(diff, 360 - diff) < 22.5) { un = true; break; }
                         }
                         if (!un)
                         {

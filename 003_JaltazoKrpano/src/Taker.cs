@@ -47,9 +47,8 @@ namespace Jaltazo.Krpano
 						{
 							for (int j = pxy - 2; j <= pxy + 2; j++)
 							{
-								// Only negative indices are skipped here. Unlike the ring search,
-								// indices of 1024 or more reach ReadDistance.
-								if (i < 0 || j < 0) continue;
+								// Pixels off the 1024-pixel grid are skipped, as in the ring search.
+								if (i < 0 || j < 0 || i >= 1024 || j >= 1024) continue;
 								if (j == pxy && i == pxx) continue;
 
 								TakePoint(out x, out y, out z, out dist, EyeDir, i, j, fact, posX, posY, posZ, false);

@@ -67,6 +67,20 @@ namespace Jaltazo.Krpano.Tests
             Assert.True(miss < pixel, $"missed the corner by {miss} m, a pixel is {pixel} m");
             Assert.Equal(range, dist, 2);
         }
+
+        [Fact]
+        public void SnapPointsAtTheFaceEdgeStayOnTheFace()
+        {
+            // Straight ahead but 44.95 degrees to the right lands in the last pixel column of
+            // the front face; the snap search must not read past it.
+            double x = 44.95, y = 0, z = 0, dist = 0;
+            var snap = new SortedDictionary<double, (double X, double Y, double Z)>();
+
+            Taker.GetPointInternal(ref x, ref y, ref z, ref dist, snap, room.ScanDir);
+
+            Assert.NotEmpty(snap);
+            Assert.All(snap.Values, p => Assert.Equal(23, p.Y, 2));
+        }
     }
 
     public class TourAndVersionTests : IDisposable
@@ -102,6 +116,8 @@ namespace Jaltazo.Krpano.Tests
                 Scan(3, 4, 0.5, 1.5), // east again, farther: dropped
                 Scan(4, 0, 3, 1.6),   // north
                 Scan(5, 0, -2, 4.5),  // a floor up: dropped
+                Scan(7, 0.1, -2, 1.5),  // south, just east
+                Scan(8, -0.3, -3, 1.5), // south, just west, farther: dropped
             }, new DataGroupsCollection());
             groups.AddGroup(new List<FileEntry> { Scan(6, -1, 0, 1.5) }, new DataGroupsCollection()); // other group
             var xml = new XML("<krpano/>");
@@ -114,10 +130,10 @@ namespace Jaltazo.Krpano.Tests
             doc.Load(file);
             Assert.Equal("0", doc.SelectSingleNode("krpano/set[@var='scene_id_1']/@val").Value);
             var links = doc.SelectNodes("krpano/scene[@name='scene_0']/hotspot[@style='tooltip']").Cast<XmlElement>().ToList();
-            Assert.Equal(new[] { "Scan 2", "Scan 4" }, links.Select(l => l.GetAttribute("tooltip")));
-            Assert.Equal(new[] { "scenenav_1_0", "scenenav_1_1" }, links.Select(l => l.GetAttribute("name")));
+            Assert.Equal(new[] { "Scan 2", "Scan 7", "Scan 4" }, links.Select(l => l.GetAttribute("tooltip")));
+            Assert.Equal(new[] { "scenenav_1_0", "scenenav_1_1", "scenenav_1_2" }, links.Select(l => l.GetAttribute("name")));
             Assert.Equal(90, double.Parse(links[0].GetAttribute("ath"), System.Globalization.CultureInfo.InvariantCulture) % 360, 6);
-            Assert.Equal(0, double.Parse(links[1].GetAttribute("ath"), System.Globalization.CultureInfo.InvariantCulture) % 360, 6);
+            Assert.Equal(0, double.Parse(links[2].GetAttribute("ath"), System.Globalization.CultureInfo.InvariantCulture) % 360, 6);
             Assert.StartsWith("txtadd(scenenamevar, scene_id_, 2);", links[0].GetAttribute("onclick"));
             Assert.Equal(6, doc.SelectNodes("krpano/scene/hotspot[@style='cubeface']").Count);
         }
