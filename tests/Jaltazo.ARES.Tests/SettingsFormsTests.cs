@@ -14,14 +14,13 @@ namespace Jaltazo.ARES.Tests
     public class SettingsFormsTests
     {
         [Fact]
-        public void PluginShowsItsSettingsAndClosesThemAll()
+        public void PluginClosesAllItsSettingsAlsoWhenSomeWereNeverOpened()
         {
             var plugin = SingletonBase<Plugin>.Instance;
+            Assert.False(plugin.IsColorSettingsOpen());
             var colorSettings = plugin.ColorSettings;
             colorSettings.Show();
             plugin.DensitySettings.Show();
-            plugin.CoordinateSystem.Show();
-            plugin.FeatureExtraction.Show();
             Assert.True(plugin.IsColorSettingsOpen());
             Assert.True(plugin.isDensitySettingsOpen());
 

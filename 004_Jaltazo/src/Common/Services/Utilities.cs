@@ -39,7 +39,7 @@ namespace Jaltazo.Common.Services
             Const.ARESServiceURL, Const.SketchUpServiceURL, Const.GstarCADServiceURL
         };
 
-        public static bool UseNamedPipes
+        static bool UseNamedPipes
         {
             get { return Type.GetType("Mono.Runtime") == null; }
         }
@@ -67,7 +67,7 @@ namespace Jaltazo.Common.Services
             service = factory.CreateChannel();
         }
 
-        public static string GetAddress(Type contract)
+        static string GetAddress(Type contract)
         {
             int index = Array.IndexOf(contracts, contract);
             if (index < 0)

@@ -4,7 +4,7 @@ namespace Jaltazo.Common.WinForms
 {
     /// <summary>
     /// The feature extraction settings window that the plug-in keeps one of, asks whether it is open and
-    /// closes with the others.
+    /// closes with the others (FormExtensions).
     /// </summary>
     public class FeatureExtraction : Form
     {
@@ -13,19 +13,6 @@ namespace Jaltazo.Common.WinForms
             this.Text = "Feature Extraction";
             this.FormBorderStyle = FormBorderStyle.FixedToolWindow;
             this.ShowInTaskbar = false;
-        }
-
-        public bool IsOpen()
-        {
-            return !this.IsDisposed && this.Visible;
-        }
-
-        public void CloseForm()
-        {
-            if (!this.IsDisposed)
-            {
-                this.Close();
-            }
         }
     }
 }
