@@ -634,6 +634,9 @@ namespace C1.Win.C1FlexGrid
             editCancelled = false;
             Rectangle rc = GetCellRect(row, col);
             if (rc.IsEmpty) rc = new Rectangle(0, 0, ColWidth(col), rows[row].HeightDisplay);
+            int indent = TreeIndent(row, col);
+            rc.X += indent;
+            rc.Width = Math.Max(20, rc.Width - indent);
             editor.Bounds = rc;
             editor.Font = EffectiveStyle(row, col).Font;
             editor.KeyDown += Editor_KeyDown;
