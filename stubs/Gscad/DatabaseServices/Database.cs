@@ -1,0 +1,426 @@
+// Stand-in for the GstarCAD .NET API, namespace Gssoft.Gscad.DatabaseServices: the drawing
+// database (objects by handle, the symbol tables, the named objects dictionary), object ids,
+// transactions with commit/abort, the database events, and reading block definitions from a
+// drawing file (the stand-in's text format, see Gscad.StandIn.DrawingFile).
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.IO;
+using System.Linq;
+using Gssoft.Gscad.Runtime;
+using Gscad.StandIn;
+
+namespace Gssoft.Gscad.DatabaseServices
+{
+    public enum OpenMode { ForRead = 0, ForWrite = 1, ForNotify = 2 }
+
+    public enum FileOpenMode { OpenForReadAndReadShare = 1, OpenForReadAndWriteNoShare = 2, OpenForReadAndAllShare = 3, OpenTryForReadShare = 4 }
+
+    public enum DuplicateRecordCloning { NotApplicable = 0, Ignore = 1, Replace = 2, XrefMangleName = 3, MangleName = 4 }
+
+    public enum DwgVersion { Current = 29, Newest = 29 }
+
+    public struct Handle
+    {
+        public Handle(long value) { Value = value; }
+        public long Value { get; }
+        public override string ToString() => Value.ToString("X");
+        public static bool operator ==(Handle a, Handle b) => a.Value == b.Value;
+        public static bool operator !=(Handle a, Handle b) => a.Value != b.Value;
+        public override bool Equals(object obj) => obj is Handle h && h.Value == Value;
+        public override int GetHashCode() => Value.GetHashCode();
+    }
+
+    public struct ObjectId : IComparable<ObjectId>
+    {
+        internal readonly Database db;
+        internal readonly long h;
+        internal ObjectId(Database db, long h) { this.db = db; this.h = h; }
+        public static ObjectId Null => new ObjectId();
+        public bool IsNull => db == null;
+        public bool IsValid => db != null && db.Lookup(h) != null;
+        public bool IsErased => db?.Lookup(h)?.IsErased ?? false;
+        public bool IsEffectivelyErased => IsErased;
+        public Handle Handle => new Handle(h);
+        public Database Database => db;
+        public RXClass ObjectClass => db?.Lookup(h)?.GetRXClass();
+        public long OldIdPtr => h;
+        internal DBObject Obj => db?.Lookup(h);
+
+        /// <summary>Opens the object in the top transaction of its database.</summary>
+        public DBObject GetObject(OpenMode mode) => GetObject(mode, false);
+        public DBObject GetObject(OpenMode mode, bool openErased)
+        {
+            if (db == null) throw new Runtime.Exception(ErrorStatus.NullObjectId);
+            Transaction t = db.TransactionManager.TopTransaction;
+            if (t == null) throw new Runtime.Exception(ErrorStatus.NoActiveTransactions);
+            return t.GetObject(this, mode, openErased);
+        }
+        public static bool operator ==(ObjectId a, ObjectId b) => a.db == b.db && a.h == b.h;
+        public static bool operator !=(ObjectId a, ObjectId b) => !(a == b);
+        public override bool Equals(object obj) => obj is ObjectId o && o == this;
+        public override int GetHashCode() => h.GetHashCode();
+        public int CompareTo(ObjectId other) => h.CompareTo(other.h);
+        public override string ToString() => "(" + h.ToString("X") + ")";
+    }
+
+    public delegate void ObjectEventHandler(object sender, ObjectEventArgs e);
+    public class ObjectEventArgs : EventArgs
+    {
+        internal ObjectEventArgs(DBObject obj) { DBObject = obj; }
+        public DBObject DBObject { get; }
+    }
+
+    public delegate void DatabaseIOEventHandler(object sender, DatabaseIOEventArgs e);
+    public class DatabaseIOEventArgs : EventArgs
+    {
+        internal DatabaseIOEventArgs(string fileName) { FileName = fileName; }
+        public string FileName { get; }
+    }
+
+    public class IdPair
+    {
+        internal IdPair(ObjectId key, ObjectId value) { Key = key; Value = value; }
+        public ObjectId Key { get; }
+        public ObjectId Value { get; }
+        public bool IsCloned => !Value.IsNull;
+    }
+
+    /// <summary>Maps source ids to the ids of their copies after a clone between databases.</summary>
+    public class IdMapping : DisposableWrapper, IEnumerable<IdPair>
+    {
+        internal readonly Dictionary<ObjectId, ObjectId> map = new Dictionary<ObjectId, ObjectId>();
+        public IdPair this[ObjectId key] => map.TryGetValue(key, out ObjectId v) ? new IdPair(key, v) : throw new Runtime.Exception(ErrorStatus.KeyNotFound);
+        public bool Contains(ObjectId key) => map.ContainsKey(key);
+        public IEnumerator<IdPair> GetEnumerator() => map.Select(kv => new IdPair(kv.Key, kv.Value)).GetEnumerator();
+        IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
+    }
+
+    public static class HostApplicationServices
+    {
+        public static Database WorkingDatabase { get; set; }
+    }
+
+    public static class SymbolUtilityServices
+    {
+        public static ObjectId GetBlockModelSpaceId(Database db) => db.ModelSpaceId;
+        public static ObjectId GetBlockPaperSpaceId(Database db) => db.PaperSpaceId;
+    }
+
+    public class Database : DisposableWrapper
+    {
+        private readonly Dictionary<long, DBObject> objects = new Dictionary<long, DBObject>();
+        private long nextHandle = 1;
+        private ObjectId clayer;
+
+        public Database() : this(true, false) { }
+
+        /// <summary>With buildDefaultDrawing the database gets its tables, model and paper space and layer "0"; without, it is empty until ReadDwgFile.</summary>
+        public Database(bool buildDefaultDrawing, bool noDocument)
+        {
+            TransactionManager = new TransactionManager(this);
+            if (buildDefaultDrawing) BuildDefault();
+        }
+
+        internal void BuildDefault()
+        {
+            objects.Clear();
+            nextHandle = 1;
+            var bt = new BlockTable();
+            BlockTableId = Register(bt, ObjectId.Null);
+            var lt = new LayerTable();
+            LayerTableId = Register(lt, ObjectId.Null);
+            var rat = new RegAppTable();
+            RegAppTableId = Register(rat, ObjectId.Null);
+            var nod = new DBDictionary();
+            NamedObjectsDictionaryId = Register(nod, ObjectId.Null);
+            var ms = new BlockTableRecord { Name = BlockTableRecord.ModelSpace };
+            ModelSpaceId = bt.AddRecord(ms);
+            var ps = new BlockTableRecord { Name = BlockTableRecord.PaperSpace };
+            PaperSpaceId = bt.AddRecord(ps);
+            var l0 = new LayerTableRecord { Name = "0" };
+            clayer = lt.AddRecord(l0);
+            rat.AddRecord(new RegAppTableRecord { Name = "ACAD" });
+            Insunits = UnitsValue.Millimeters;
+        }
+
+        public TransactionManager TransactionManager { get; }
+        public ObjectId BlockTableId { get; private set; }
+        public ObjectId LayerTableId { get; private set; }
+        public ObjectId RegAppTableId { get; private set; }
+        public ObjectId NamedObjectsDictionaryId { get; private set; }
+        internal ObjectId ModelSpaceId { get; private set; }
+        internal ObjectId PaperSpaceId { get; private set; }
+        public ObjectId CurrentSpaceId => ModelSpaceId;
+        public ObjectId Clayer
+        {
+            get => clayer;
+            set
+            {
+                if (!(value.Obj is LayerTableRecord)) throw new Runtime.Exception(ErrorStatus.InvalidInput);
+                clayer = value;
+            }
+        }
+        public UnitsValue Insunits { get; set; }
+        public string Filename { get; internal set; } = "";
+        public string OriginalFileName => Filename;
+
+        public event ObjectEventHandler ObjectAppended;
+        public event ObjectEventHandler ObjectModified;
+        public event ObjectEventHandler ObjectErased;
+        public event DatabaseIOEventHandler BeginSave;
+
+        internal DBObject Lookup(long h) => objects.TryGetValue(h, out DBObject o) ? o : null;
+        internal IEnumerable<DBObject> AllObjects => objects.Values;
+
+        public ObjectId GetObjectId(bool createIfNotFound, Handle objHandle, int identifier)
+        {
+            if (objects.ContainsKey(objHandle.Value)) return new ObjectId(this, objHandle.Value);
+            throw new Runtime.Exception(ErrorStatus.InvalidKey, "No object with handle " + objHandle);
+        }
+
+        public bool TryGetObjectId(Handle objHandle, out ObjectId id)
+        {
+            id = objects.ContainsKey(objHandle.Value) ? new ObjectId(this, objHandle.Value) : ObjectId.Null;
+            return !id.IsNull;
+        }
+
+        /// <summary>Makes an object resident: gives it a handle, an owner and (while a transaction runs) ties it to that transaction.</summary>
+        internal ObjectId Register(DBObject obj, ObjectId owner, long wantedHandle = 0)
+        {
+            if (obj.db != null) throw new Runtime.Exception(ErrorStatus.AlreadyInDb);
+            long h;
+            if (wantedHandle > 0 && !objects.ContainsKey(wantedHandle))
+            {
+                h = wantedHandle;
+                if (h >= nextHandle) nextHandle = h + 1;
+            }
+            else h = nextHandle++;
+            obj.db = this;
+            obj.handle = h;
+            obj.ownerId = owner;
+            obj.tx_write = true;
+            objects.Add(h, obj);
+            TransactionManager.TopTransaction?.Created(obj);
+            if (obj is Entity e) e.SetDatabaseDefaults(this);
+            return obj.ObjectId;
+        }
+
+        internal void Unregister(DBObject obj)
+        {
+            objects.Remove(obj.handle);
+            obj.db = null;
+            obj.handle = 0;
+            obj.ownerId = ObjectId.Null;
+        }
+
+        internal void RaiseAppended(DBObject obj) => ObjectAppended?.Invoke(this, new ObjectEventArgs(obj));
+        internal void RaiseModified(DBObject obj) => ObjectModified?.Invoke(this, new ObjectEventArgs(obj));
+        internal void RaiseErased(DBObject obj) => ObjectErased?.Invoke(this, new ObjectEventArgs(obj));
+        internal void RaiseBeginSave(string fileName) => BeginSave?.Invoke(this, new DatabaseIOEventArgs(fileName));
+
+        internal void RestoreHandleCounter(long next) { if (next > nextHandle) nextHandle = next; }
+
+        /// <summary>Reads a drawing in the stand-in's text format (any extension) into this database.</summary>
+        public void ReadDwgFile(string fileName, FileShare fileSharing, bool allowCPConversion, string password)
+        {
+            if (!File.Exists(fileName)) throw new Runtime.Exception(ErrorStatus.FileNotFound, fileName);
+            BuildDefault();
+            DrawingFile.Read(this, File.ReadAllText(fileName), ModelSpaceId);
+            Filename = Path.GetFullPath(fileName);
+        }
+
+        public void ReadDwgFile(string fileName, FileOpenMode mode, bool allowCPConversion, string password) =>
+            ReadDwgFile(fileName, FileShare.Read, allowCPConversion, password);
+
+        public void CloseInput(bool closeFile) { }
+
+        /// <summary>Writes the database in the stand-in's text format.</summary>
+        public void SaveAs(string fileName, DwgVersion version)
+        {
+            RaiseBeginSave(fileName);
+            File.WriteAllText(fileName, DrawingFile.Write(this));
+            Filename = Path.GetFullPath(fileName);
+        }
+
+        /// <summary>
+        /// Inserts the source database as a block definition named blockName (its model space
+        /// becomes the block's entities); the source's own block definitions, layers and
+        /// registered applications come along when they are not here yet.
+        /// </summary>
+        public ObjectId Insert(string blockName, Database dataBase, bool preserveSourceDatabase)
+        {
+            string text = DrawingFile.Write(dataBase, blockName);
+            DrawingFile.Read(this, text, ObjectId.Null, DuplicateRecordCloning.Ignore);
+            var bt = (BlockTable)BlockTableId.Obj;
+            return bt[blockName];
+        }
+
+        /// <summary>
+        /// Copies the given records (block definitions, layers, registered applications) or
+        /// entities from their database into this one under ownerId. Records already here are
+        /// kept (Ignore) or replaced (Replace).
+        /// </summary>
+        public void WblockCloneObjects(ObjectIdCollection identifiers, ObjectId id, IdMapping mapping, DuplicateRecordCloning cloning, bool deferTranslation)
+        {
+            foreach (ObjectId src in identifiers)
+            {
+                DBObject o = src.Obj;
+                if (o == null) continue;
+                ObjectId copy = DrawingFile.CloneInto(o, this, id, cloning);
+                if (mapping != null) mapping.map[src] = copy;
+            }
+        }
+
+        protected override bool OnDispose() => true;
+    }
+
+    public class TransactionManager
+    {
+        private readonly Database db;
+        internal readonly List<Transaction> stack = new List<Transaction>();
+        internal TransactionManager(Database db) { this.db = db; }
+        public Transaction StartTransaction()
+        {
+            var t = new Transaction(this, db);
+            stack.Add(t);
+            return t;
+        }
+        public Transaction StartOpenCloseTransaction() => StartTransaction();
+        public Transaction TopTransaction => stack.Count == 0 ? null : stack[stack.Count - 1];
+        public int NumberOfActiveTransactions => stack.Count;
+        public DBObject GetObject(ObjectId id, OpenMode mode) => GetObject(id, mode, false);
+        public DBObject GetObject(ObjectId id, OpenMode mode, bool openErased)
+        {
+            if (TopTransaction == null) throw new Runtime.Exception(ErrorStatus.NoActiveTransactions);
+            return TopTransaction.GetObject(id, mode, openErased);
+        }
+        public void AddNewlyCreatedDBObject(DBObject obj, bool add)
+        {
+            if (TopTransaction == null) throw new Runtime.Exception(ErrorStatus.NoActiveTransactions);
+            TopTransaction.AddNewlyCreatedDBObject(obj, add);
+        }
+    }
+
+    /// <summary>
+    /// Objects opened in a transaction keep their state as it was when first opened; Commit keeps
+    /// the changes (handing them to the enclosing transaction if any), Abort or Dispose without
+    /// Commit puts the old state back and drops the objects added meanwhile. When the outermost
+    /// transaction commits, ObjectModified is raised for every changed object.
+    /// </summary>
+    public class Transaction : DisposableWrapper
+    {
+        private readonly TransactionManager manager;
+        private readonly Database db;
+        private readonly Dictionary<DBObject, DBObject> snapshots = new Dictionary<DBObject, DBObject>();
+        private readonly List<DBObject> touched = new List<DBObject>();
+        private readonly List<DBObject> created = new List<DBObject>();
+        private bool ended;
+
+        internal Transaction(TransactionManager manager, Database db) { this.manager = manager; this.db = db; }
+        public TransactionManager TransactionManager => manager;
+
+        public DBObject GetObject(ObjectId id, OpenMode mode) => GetObject(id, mode, false, false);
+        public DBObject GetObject(ObjectId id, OpenMode mode, bool openErased) => GetObject(id, mode, openErased, false);
+        public DBObject GetObject(ObjectId id, OpenMode mode, bool openErased, bool forceOpenOnLockedLayer)
+        {
+            CheckActive();
+            if (id.IsNull) throw new Runtime.Exception(ErrorStatus.NullObjectId);
+            DBObject o = id.Obj;
+            if (o == null) throw new Runtime.Exception(ErrorStatus.InvalidInput, "Object " + id + " is not in the database");
+            if (o.IsErased && !openErased) throw new Runtime.Exception(ErrorStatus.WasErased);
+            if (id.db != db)
+            {
+                // An object of another database opens in that database's top transaction.
+                Transaction other = id.db.TransactionManager.TopTransaction;
+                if (other == null) throw new Runtime.Exception(ErrorStatus.WrongDatabase);
+                return other.GetObject(id, mode, openErased);
+            }
+            Touch(o);
+            if (mode == OpenMode.ForWrite) o.tx_write = true;
+            return o;
+        }
+
+        internal void Touch(DBObject o)
+        {
+            o.tx_open = true;
+            if (!snapshots.ContainsKey(o) && !created.Contains(o))
+            {
+                snapshots.Add(o, o.Snapshot());
+                touched.Add(o);
+            }
+        }
+
+        internal void Created(DBObject o)
+        {
+            o.tx_open = true;
+            created.Add(o);
+        }
+
+        public void AddNewlyCreatedDBObject(DBObject obj, bool add)
+        {
+            CheckActive();
+            if (obj.db == null) throw new Runtime.Exception(ErrorStatus.NotInDatabase);
+            if (!created.Contains(obj)) Created(obj);
+        }
+
+        public void Commit()
+        {
+            CheckActive();
+            if (manager.TopTransaction != this) throw new Runtime.Exception(ErrorStatus.NotTopTransaction);
+            ended = true;
+            manager.stack.Remove(this);
+            Transaction parent = manager.TopTransaction;
+            if (parent != null)
+            {
+                foreach (DBObject o in touched)
+                    if (!parent.snapshots.ContainsKey(o) && !parent.created.Contains(o))
+                    {
+                        parent.snapshots.Add(o, snapshots[o]);
+                        parent.touched.Add(o);
+                    }
+                foreach (DBObject o in created)
+                    if (!parent.created.Contains(o)) parent.created.Add(o);
+                return;
+            }
+            var modified = new List<DBObject>();
+            foreach (DBObject o in touched)
+            {
+                if (o.tx_modified && o.db != null) modified.Add(o);
+                o.Close();
+            }
+            foreach (DBObject o in created) o.Close();
+            foreach (DBObject o in modified)
+            {
+                if (o.IsErased) db.RaiseErased(o);
+                else db.RaiseModified(o);
+            }
+        }
+
+        public void Abort()
+        {
+            if (ended) return;
+            ended = true;
+            manager.stack.Remove(this);
+            foreach (var kv in snapshots) kv.Key.Restore(kv.Value);
+            foreach (DBObject o in created)
+                if (o.db != null) o.db.Unregister(o);
+            if (manager.TopTransaction == null)
+            {
+                foreach (DBObject o in touched) o.Close();
+                foreach (DBObject o in created) o.Close();
+            }
+        }
+
+        private void CheckActive()
+        {
+            if (ended) throw new Runtime.Exception(ErrorStatus.InvalidInput, "The transaction has ended");
+        }
+
+        protected override bool OnDispose()
+        {
+            Abort();
+            return true;
+        }
+    }
+}

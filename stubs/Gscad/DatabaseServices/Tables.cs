@@ -1,0 +1,239 @@
+// Stand-in for the GstarCAD .NET API, namespace Gssoft.Gscad.DatabaseServices: symbol tables
+// (blocks, layers, registered applications), block table records with their entities and
+// dynamic property definitions, dictionaries and Xrecords.
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.Linq;
+using Gssoft.Gscad.Colors;
+using Gssoft.Gscad.Geometry;
+using Gssoft.Gscad.Runtime;
+
+namespace Gssoft.Gscad.DatabaseServices
+{
+    public abstract class SymbolTable : DBObject, IEnumerable
+    {
+        private List<long> records = new List<long>();
+        protected override void CopyLists() { records = new List<long>(records); }
+
+        private IEnumerable<SymbolTableRecord> Records =>
+            records.Select(h => db?.Lookup(h) as SymbolTableRecord).Where(r => r != null && !r.IsErased);
+
+        public bool Has(string key) => Find(key) != null;
+        public bool Has(ObjectId id) => id.db == db && records.Contains(id.h) && !id.IsErased;
+        internal SymbolTableRecord Find(string key) =>
+            Records.FirstOrDefault(r => string.Equals(r.Name, key, StringComparison.OrdinalIgnoreCase));
+
+        public ObjectId this[string key] =>
+            Find(key)?.ObjectId ?? throw new Runtime.Exception(ErrorStatus.KeyNotFound, "No record named " + key);
+
+        public ObjectId Add(SymbolTableRecord value)
+        {
+            AssertWriteEnabled();
+            return AddRecord(value);
+        }
+
+        internal ObjectId AddRecord(SymbolTableRecord value)
+        {
+            if (string.IsNullOrEmpty(value.Name)) throw new Runtime.Exception(ErrorStatus.InvalidInput, "A record needs a name");
+            if (Has(value.Name)) throw new Runtime.Exception(ErrorStatus.DuplicateKey, "Record " + value.Name + " exists");
+            db.TransactionManager.TopTransaction?.Touch(this);
+            ObjectId id = db.Register(value, ObjectId);
+            records.Add(id.h);
+            db.RaiseAppended(value);
+            return id;
+        }
+
+        public IEnumerator GetEnumerator() => Records.Select(r => r.ObjectId).ToList().GetEnumerator();
+    }
+
+    public abstract class SymbolTableRecord : DBObject
+    {
+        private string name;
+        public string Name
+        {
+            get => name;
+            set { AssertWriteEnabled(); name = value; }
+        }
+        public bool IsDependent => false;
+    }
+
+    public class BlockTable : SymbolTable
+    {
+        private int anonymousCount;
+        internal string NextAnonymousName() => "*U" + (++anonymousCount);
+    }
+
+    public class LayerTable : SymbolTable { }
+    public class RegAppTable : SymbolTable { }
+
+    public class LayerTableRecord : SymbolTableRecord
+    {
+        private Color color = Color.FromColorIndex(ColorMethod.ByAci, 7);
+        private bool isOff, isFrozen, isLocked;
+        public Color Color { get => color; set { AssertWriteEnabled(); color = value; } }
+        public bool IsOff { get => isOff; set { AssertWriteEnabled(); isOff = value; } }
+        public bool IsFrozen { get => isFrozen; set { AssertWriteEnabled(); isFrozen = value; } }
+        public bool IsLocked { get => isLocked; set { AssertWriteEnabled(); isLocked = value; } }
+    }
+
+    public class RegAppTableRecord : SymbolTableRecord { }
+
+    /// <summary>The definition of a dynamic block's property: name, type and default value.</summary>
+    public class DynamicPropertyDefinition
+    {
+        public string Name;
+        public short TypeCode;
+        public object DefaultValue;
+        public bool ReadOnly;
+        public string Description = "";
+        public object[] AllowedValues = new object[0];
+        internal DynamicPropertyDefinition Copy() => (DynamicPropertyDefinition)MemberwiseClone();
+    }
+
+    public class BlockTableRecord : SymbolTableRecord, IEnumerable
+    {
+        public const string ModelSpace = "*Model_Space";
+        public const string PaperSpace = "*Paper_Space";
+
+        private List<long> entities = new List<long>();
+        private Point3d origin;
+        private string comments = "";
+        internal List<DynamicPropertyDefinition> dynamicProperties = new List<DynamicPropertyDefinition>();
+        internal bool isAnonymous;
+        internal ObjectId dynamicBlock;  // for an anonymous copy: the dynamic block it stands for
+
+        protected override void CopyLists()
+        {
+            entities = new List<long>(entities);
+            dynamicProperties = dynamicProperties.Select(p => p.Copy()).ToList();
+        }
+
+        public Point3d Origin { get => origin; set { AssertWriteEnabled(); origin = value; } }
+        public string Comments { get => comments; set { AssertWriteEnabled(); comments = value; } }
+        public bool IsLayout => Name == ModelSpace || Name == PaperSpace;
+        public bool IsAnonymous => isAnonymous;
+        public bool IsDynamicBlock => dynamicProperties.Count > 0 && !isAnonymous;
+        public bool HasAttributeDefinitions => Entities.Any(e => e is AttributeDefinition);
+        public bool IsFromExternalReference => false;
+
+        internal IEnumerable<Entity> Entities =>
+            entities.Select(h => db?.Lookup(h) as Entity).Where(e => e != null && !e.IsErased);
+        internal IReadOnlyList<DynamicPropertyDefinition> DynamicProperties => dynamicProperties;
+
+        /// <summary>Adds the entity to this block (model space for drawing entities); the record must be open for write.</summary>
+        public ObjectId AppendEntity(Entity entity)
+        {
+            if (db == null) throw new Runtime.Exception(ErrorStatus.NotInDatabase);
+            AssertWriteEnabled();
+            return AppendEntity(entity, 0);
+        }
+
+        internal ObjectId AppendEntity(Entity entity, long wantedHandle)
+        {
+            db.TransactionManager.TopTransaction?.Touch(this);
+            ObjectId id = db.Register(entity, ObjectId, wantedHandle);
+            entities.Add(id.h);
+            db.RaiseAppended(entity);
+            return id;
+        }
+
+        internal void AddDynamicProperty(DynamicPropertyDefinition def) => dynamicProperties.Add(def);
+
+        public IEnumerator GetEnumerator() => Entities.Select(e => e.ObjectId).ToList().GetEnumerator();
+
+        /// <summary>The references to this block (for a dynamic block, not those through its anonymous copies).</summary>
+        public ObjectIdCollection GetBlockReferenceIds(bool directOnly, bool forceValidity)
+        {
+            var ids = new ObjectIdCollection();
+            if (db == null) return ids;
+            foreach (DBObject o in db.AllObjects.ToList())
+                if (o is BlockReference br && !br.IsErased && br.blockTableRecord == ObjectId && br.OwnerId.IsValid)
+                    ids.Add(br.ObjectId);
+            return ids;
+        }
+
+        /// <summary>The anonymous records made when references of this dynamic block got their own property values.</summary>
+        public ObjectIdCollection GetAnonymousBlockIds()
+        {
+            var ids = new ObjectIdCollection();
+            if (db == null) return ids;
+            var bt = (BlockTable)db.BlockTableId.Obj;
+            foreach (ObjectId id in bt)
+                if (id.Obj is BlockTableRecord r && r.isAnonymous && r.dynamicBlock == ObjectId) ids.Add(id);
+            return ids;
+        }
+    }
+
+    public class DBDictionaryEntry
+    {
+        internal DBDictionaryEntry(string key, ObjectId value) { Key = key; Value = value; }
+        public string Key { get; }
+        public ObjectId Value { get; }
+    }
+
+    public class DBDictionary : DBObject, IEnumerable<DBDictionaryEntry>
+    {
+        private SortedDictionary<string, long> entries = new SortedDictionary<string, long>(StringComparer.OrdinalIgnoreCase);
+        protected override void CopyLists() { entries = new SortedDictionary<string, long>(entries, StringComparer.OrdinalIgnoreCase); }
+
+        private IEnumerable<KeyValuePair<string, long>> Live =>
+            entries.Where(kv => db?.Lookup(kv.Value) is DBObject o && !o.IsErased);
+
+        public int Count => Live.Count();
+        public bool Contains(string key) => Live.Any(kv => string.Equals(kv.Key, key, StringComparison.OrdinalIgnoreCase));
+        public bool Contains(ObjectId id) => Live.Any(kv => kv.Value == id.h);
+        public ObjectId GetAt(string key)
+        {
+            foreach (var kv in Live)
+                if (string.Equals(kv.Key, key, StringComparison.OrdinalIgnoreCase)) return new ObjectId(db, kv.Value);
+            throw new Runtime.Exception(ErrorStatus.KeyNotFound, "No entry " + key);
+        }
+
+        /// <summary>Adds or replaces the entry; a new object becomes resident, owned by this dictionary.</summary>
+        public ObjectId SetAt(string searchKey, DBObject newValue)
+        {
+            if (db == null) throw new Runtime.Exception(ErrorStatus.NotInDatabase);
+            AssertWriteEnabled();
+            if (entries.TryGetValue(searchKey, out long old) && db.Lookup(old) is DBObject oldObj && oldObj != newValue)
+            {
+                oldObj.tx_write = true;
+                oldObj.Erase(true);
+            }
+            ObjectId id = newValue.db == null ? db.Register(newValue, ObjectId) : newValue.ObjectId;
+            entries[searchKey] = id.h;
+            db.RaiseAppended(newValue);
+            return id;
+        }
+
+        public ObjectId Remove(string key)
+        {
+            AssertWriteEnabled();
+            if (!entries.TryGetValue(key, out long h)) throw new Runtime.Exception(ErrorStatus.KeyNotFound, "No entry " + key);
+            entries.Remove(key);
+            return new ObjectId(db, h);
+        }
+
+        public void Remove(ObjectId id)
+        {
+            AssertWriteEnabled();
+            string key = entries.FirstOrDefault(kv => kv.Value == id.h).Key;
+            if (key != null) entries.Remove(key);
+        }
+
+        public IEnumerator<DBDictionaryEntry> GetEnumerator() =>
+            Live.Select(kv => new DBDictionaryEntry(kv.Key, new ObjectId(db, kv.Value))).ToList().GetEnumerator();
+        IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
+    }
+
+    public class Xrecord : DBObject
+    {
+        private List<TypedValue> data = new List<TypedValue>();
+        protected override void CopyLists() { data = new List<TypedValue>(data); }
+        public ResultBuffer Data
+        {
+            get => data.Count == 0 ? null : new ResultBuffer(data.ToArray());
+            set { AssertWriteEnabled(); data = value == null ? new List<TypedValue>() : value.AsArray().ToList(); }
+        }
+    }
+}
