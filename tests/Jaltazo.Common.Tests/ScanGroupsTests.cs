@@ -81,6 +81,24 @@ namespace Jaltazo.Common.Tests
         }
 
         [Fact]
+        public void MergingGroupsNestsThemOneLevelDeeperUnderANewGroup()
+        {
+            var groups = new DataGroupsCollection { CurrentGroupID = 4 };
+            groups.Groups.AddRange(new[] { Group(0, -1, 0, "root"), Group(1, 0, 0, "G1"), Group(2, 0, 0, "G2"), Group(3, 1, 1, "G3") });
+            var sel = new DataGroupsCollection();
+            sel.Groups.AddRange(new[] { groups.GetGroup(1), groups.GetGroup(2) });
+
+            DataGroup merged = groups.AddGroup(new List<FileEntry>(), sel);
+
+            Assert.Equal((4, 0, 0, 5), (merged.ID, merged.ParentID, merged.ParentCount, groups.CurrentGroupID));
+            Assert.Equal(new[] { 0, 1, 4, 2, 3 }, groups.Groups.Select(g => g.ID));
+            Assert.Equal((4, 1), (groups.GetGroup(1).ParentID, groups.GetGroup(1).ParentCount));
+            Assert.Equal((4, 1), (groups.GetGroup(2).ParentID, groups.GetGroup(2).ParentCount));
+            Assert.Equal((1, 2), (groups.GetGroup(3).ParentID, groups.GetGroup(3).ParentCount));
+            Assert.True(groups.IsChild(4, 3));
+        }
+
+        [Fact]
         public void SortPutsEachGroupAfterItsParentKeepingSiblingOrder()
         {
             var groups = new DataGroupsCollection();
