@@ -27,7 +27,7 @@ namespace Sunpath
         /// The map counts the shadow at the middle of each step of this many minutes of the hours
         /// chosen on the palette.
         /// </summary>
-        internal const int MAP_STEP_MINUTES = 60;
+        internal const int MAP_STEP_MINUTES = 10;
 
         /// <summary>
         /// The selected buildings (closed polylines marked with a height) and their heights [m].
@@ -198,7 +198,18 @@ namespace Sunpath
                 SPColors.ColorSet set = (SPColors.ColorSet)SPColors.MapColorSet;
                 SPColors.RecalculateMapColors(set);
                 System.Drawing.Color[] colors = SPColors.GetMapColors(set);
-                Region[] bands = ShadowMapBands(tr, btr, buildings, colors.Length);
+                Region[] bands;
+                try
+                {
+                    bands = ShadowMapBands(tr, btr, buildings, colors.Length);
+                }
+                catch (OperationCanceledException)
+                {
+                    // Esc at the memory prompt: nothing of the map stays in the drawing
+                    ed.WriteMessage("\n*Anuluj*");
+                    Logger.LogTimes("LSOM", true);
+                    return;
+                }
                 for (int b = 0; b < bands.Length; b++)
                 {
                     Region band = bands[b];
@@ -492,6 +503,8 @@ namespace Sunpath
         /// b * 60 and up to (b + 1) * 60 minutes (the last band: more than its lower bound). The
         /// shadow is taken at the middle of each step of MAP_STEP_MINUTES; atLeast[k] is the ground
         /// in shadow during at least k steps, built up step by step with Add's region operations.
+        /// Before each step the memory is checked (Memory.TestMemory); Esc there cancels the map
+        /// (OperationCanceledException).
         /// </summary>
         internal Region[] ShadowMapBands(Transaction tr, BlockTableRecord btr, List<Building> buildings, int bandCount)
         {
@@ -503,7 +516,14 @@ namespace Sunpath
                 atLeast[k] = new Region();
             for (int i = 0; i < steps; i++)
             {
-                Memory.TestMemory(50, 5);
+                try
+                {
+                    Memory.TestMemory(50, 5);
+                }
+                catch (NotImplementedException)
+                {
+                    // the runtime has no memory reservation (MemoryFailPoint): the map goes on unchecked
+                }
                 double hour = shadowStartTime + (i + 0.5) * MAP_STEP_MINUTES / 60.0;
                 Region shadow = ShadowRegion(tr, btr, buildings, hour);
                 if (shadow == null)
