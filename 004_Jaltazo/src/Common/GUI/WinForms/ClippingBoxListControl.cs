@@ -12,6 +12,7 @@ using System.Text;
 using System.Windows.Forms;
 using Jaltazo.Common.Events;
 using Jaltazo.Common.Generics;
+using Jaltazo.Common.GUI.DataClasses;
 using Jaltazo.Common.GUI.WPF;
 using Jaltazo.Common.Log;
 using Jaltazo.Common.Utils;
@@ -268,11 +269,24 @@ namespace Jaltazo.Common.GUI.WinForms
         private object classesUserControl;
         public ClassesUserControl ClassesUserControl { get { return (ClassesUserControl)classesUserControl; } set { classesUserControl = value; } }
 
+        /// <summary>
+        /// The data-classes panel, where it hosts this control instead; held as object too.
+        /// </summary>
+        private object dataClassesUserControl;
+        public DataClassesUserControl DataClassesUserControl { get { return (DataClassesUserControl)dataClassesUserControl; } set { dataClassesUserControl = value; } }
+
         private void UpdateClassesUserControl(bool viewSection)
         {
             if (viewSection)
                 ClassesUserControl.IsViewSectionActive = toolStripButtonDeactivate.Enabled;
             ClassesUserControl.UpdateActiveClipStatus();
+        }
+
+        private void UpdateDataClassesUserControl(bool viewSection)
+        {
+            if (viewSection)
+                DataClassesUserControl.IsViewSectionActive = toolStripButtonDeactivate.Enabled;
+            DataClassesUserControl.SetActiveClipStatus();
         }
 
         /// <summary>
@@ -297,6 +311,8 @@ namespace Jaltazo.Common.GUI.WinForms
 
             if (classesUserControl != null)
                 UpdateClassesUserControl(false);
+            if (dataClassesUserControl != null)
+                UpdateDataClassesUserControl(false);
         }
         private void DataGrid_MouseDoubleClick(object sender, MouseEventArgs e)
         {
@@ -440,6 +456,8 @@ namespace Jaltazo.Common.GUI.WinForms
             // ClassesUserControl is optional.
             if (classesUserControl != null)
                 UpdateClassesUserControl(true);
+            if (dataClassesUserControl != null)
+                UpdateDataClassesUserControl(true);
         }
 
         /// <summary>

@@ -143,8 +143,6 @@ namespace Jaltazo.Common.GUI.WinForms
 				previewLines.Add("");
 				groupBoxDecimalSeparator.Enabled = false;
 			}
-
-			Console.ReadLine();
 		}
 
 		private void radioButtonBlank_CheckedChanged(object sender, System.EventArgs e)
