@@ -176,6 +176,9 @@ namespace Gssoft.Gscad.DatabaseServices
             AssertWriteEnabled();
             if (dynamicValues.TryGetValue(name, out object old) && Equals(old, value)) return;
             dynamicValues[name] = value;
+            foreach (DynamicPropertyDefinition d in DynamicDefinitions)
+                if (d.Follows == name && value is double v)
+                    dynamicValues[d.Name] = DynamicBlockReferenceProperty.ConvertTo(d.TypeCode, v + d.Offset);
             MoveToAnonymousBlock();
         }
 
@@ -225,12 +228,12 @@ namespace Gssoft.Gscad.DatabaseServices
                     foreach (Point3d p in e.DefiningPoints()) yield return m.Apply(p);
         }
 
-        /// <summary>Grips: the insertion point, then one at each attribute.</summary>
+        /// <summary>Grips: the insertion point, then one at each visible attribute.</summary>
         internal override void AddOwnGripPoints(GripDataCollection grips)
         {
             grips.Add(new GripData { GripPoint = position });
             foreach (ObjectId id in AttributeCollection)
-                if (id.Obj is AttributeReference a) grips.Add(new GripData { GripPoint = a.Position });
+                if (id.Obj is AttributeReference a && !a.Invisible) grips.Add(new GripData { GripPoint = a.Position });
         }
 
         protected override void Transform(Matrix3d m)

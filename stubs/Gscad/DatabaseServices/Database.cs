@@ -258,16 +258,19 @@ namespace Gssoft.Gscad.DatabaseServices
 
         /// <summary>
         /// Copies the given records (block definitions, layers, registered applications) or
-        /// entities from their database into this one under ownerId. Records already here are
+        /// entities of this database into the database of the owner id (a block table, layer
+        /// table... or, for entities, a block table record there). Records already here are
         /// kept (Ignore) or replaced (Replace).
         /// </summary>
         public void WblockCloneObjects(ObjectIdCollection identifiers, ObjectId id, IdMapping mapping, DuplicateRecordCloning cloning, bool deferTranslation)
         {
+            // Called on the source database; the owner id tells the destination.
+            Database dest = id.IsNull ? this : id.Database;
             foreach (ObjectId src in identifiers)
             {
                 DBObject o = src.Obj;
                 if (o == null) continue;
-                ObjectId copy = DrawingFile.CloneInto(o, this, id, cloning);
+                ObjectId copy = DrawingFile.CloneInto(o, dest, id, cloning);
                 if (mapping != null) mapping.map[src] = copy;
             }
         }

@@ -88,6 +88,9 @@ namespace Gssoft.Gscad.DatabaseServices
         public bool ReadOnly;
         public string Description = "";
         public object[] AllowedValues = new object[0];
+        /// <summary>A property linked to another (a parameter chained to an action): it takes the other's value plus Offset.</summary>
+        public string Follows;
+        public double Offset;
         internal DynamicPropertyDefinition Copy() => (DynamicPropertyDefinition)MemberwiseClone();
     }
 

@@ -12,8 +12,10 @@
 //   REGAPP name=SUNPATH_BUILDING             a registered application (for XData)
 //   BLOCK name=LSSunpath origin=0,0,0        a block definition, up to ENDBLOCK; holds entities
 //     DYNPROP name="Length 1" type=double value=10 [readonly=1] [allowed="a|b"]
-//                                            a dynamic block property (type double, int, short,
-//                                            string) with its default value
+//             [follows="Other" offset=3.14]  a dynamic block property (type double, int, short,
+//                                            string) with its default value; "follows" links it
+//                                            to another property: it takes that one's value plus
+//                                            the offset whenever that one is set
 //   ENDBLOCK
 //   XRECORD key="LS/Env" ...                 an Xrecord in the named objects dictionary (nested
 //     DATA 1 "text" 40 1.5 70 3              dictionaries by "/"); its data as DXF code/value pairs
@@ -101,7 +103,8 @@ namespace Gscad.StandIn
             sb.AppendLine("BLOCK name=" + Q(name) + (r.Origin != Point3d.Origin ? " origin=" + P(r.Origin) : ""));
             foreach (DynamicPropertyDefinition d in r.DynamicProperties)
                 sb.AppendLine("  DYNPROP name=" + Q(d.Name) + " type=" + TypeName(d.TypeCode) + " value=" + Q(Convert.ToString(d.DefaultValue, CI))
-                    + (d.ReadOnly ? " readonly=1" : "") + (d.AllowedValues.Length > 0 ? " allowed=" + Q(string.Join("|", d.AllowedValues.Select(v => Convert.ToString(v, CI)))) : ""));
+                    + (d.ReadOnly ? " readonly=1" : "") + (d.Follows != null ? " follows=" + Q(d.Follows) + " offset=" + D(d.Offset) : "")
+                    + (d.AllowedValues.Length > 0 ? " allowed=" + Q(string.Join("|", d.AllowedValues.Select(v => Convert.ToString(v, CI)))) : ""));
             foreach (Entity e in r.Entities) WriteEntity(e, sb, "  ");
             sb.AppendLine("ENDBLOCK");
         }
@@ -251,7 +254,7 @@ namespace Gscad.StandIn
         // ---------- reading ----------
 
         /// <summary>Splits a line into tokens; quoted parts keep spaces (escapes \" and \\).</summary>
-        internal static List<string> Tokens(string line)
+        public static List<string> Tokens(string line)
         {
             var tokens = new List<string>();
             var cur = new StringBuilder();
@@ -430,6 +433,8 @@ namespace Gscad.StandIn
                                 DefaultValue = DynamicBlockReferenceProperty.ConvertTo(type, it["value"] ?? "0"),
                                 ReadOnly = it["readonly"] == "1",
                                 Description = it["description"] ?? "",
+                                Follows = it["follows"],
+                                Offset = it["offset"] == null ? 0 : Num(it["offset"]),
                             };
                             if (it["allowed"] != null) def.AllowedValues = it["allowed"].Split('|').Select(v => DynamicBlockReferenceProperty.ConvertTo(type, v)).ToArray();
                             block.AddDynamicProperty(def);
