@@ -637,7 +637,9 @@ namespace Jaltazo.Common.GUI.WinForms
 			if (!meSettingvalues)
 			{
 				meSettingvalues = true;
-			
+				// The flag is cleared on every way out, the early returns of a damaged format too.
+				try
+				{
 				// Verify that the predefined format string has no errors
 			
 				if (format.IndexOf("Separator: '")==-1)
@@ -766,8 +768,11 @@ namespace Jaltazo.Common.GUI.WinForms
 					else if (colPloted[j]=="Intensity") flexColumns[1,7]="Column "+(j+1);
 				}
 				comboBoxPredefinedFormat.Text = format;
-			
-				meSettingvalues = false;
+				}
+				finally
+				{
+					meSettingvalues = false;
+				}
 			}
 		}
 
