@@ -81,8 +81,15 @@ namespace Gssoft.Gscad.EditorInput
                 Keywords.Add(i < globals.Length ? globals[i] : locals[i], locals[i], locals[i]);
         }
 
-        internal virtual string FullMessage =>
-            Message + (AppendKeywordsToMessage && Keywords.Count > 0 ? " " + Keywords.GetDisplayString(false) : "") + (Message.TrimEnd().EndsWith(":") ? " " : ": ");
+        internal virtual string FullMessage => Colon(Message, AppendKeywordsToMessage && Keywords.Count > 0 ? " " + Keywords.GetDisplayString(false) : "");
+
+        /// <summary>The message with the extra text put before its closing colon (a colon is added when it has none).</summary>
+        internal static string Colon(string message, string extra)
+        {
+            string m = message.TrimEnd();
+            if (m.EndsWith(":")) m = m.Substring(0, m.Length - 1).TrimEnd();
+            return m + extra + ": ";
+        }
     }
 
     public class PromptPointOptions : PromptOptions
@@ -112,7 +119,7 @@ namespace Gssoft.Gscad.EditorInput
         public PromptDoubleOptions(string message) : base(message) { }
         public double DefaultValue { get; set; }
         internal override string FullMessage => UseDefaultValue ? WithDefault(base.FullMessage, DefaultValue.ToString(CultureInfo.InvariantCulture)) : base.FullMessage;
-        internal static string WithDefault(string msg, string def) => msg.TrimEnd().TrimEnd(':') + " <" + def + ">: ";
+        internal static string WithDefault(string msg, string def) => Colon(msg, " <" + def + ">");
     }
 
     public class PromptDistanceOptions : PromptDoubleOptions
@@ -496,7 +503,7 @@ namespace Gssoft.Gscad.EditorInput
             }
             while (true)
             {
-                string msg = options.MessageForAdding + (options.Keywords.Count > 0 ? " " + options.Keywords.GetDisplayString(true) : "") + ": ";
+                string msg = PromptOptions.Colon(options.MessageForAdding, options.Keywords.Count > 0 ? " " + options.Keywords.GetDisplayString(true) : "");
                 string text = Host.Commands.ReadInput(msg);
                 if (text == null || text.Trim().Length == 0 || text.Trim().Equals("*cancel*", StringComparison.OrdinalIgnoreCase))
                     return new PromptSelectionResult(PromptStatus.Cancel, null);
