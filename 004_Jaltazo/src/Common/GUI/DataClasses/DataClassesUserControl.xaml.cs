@@ -8,7 +8,7 @@ using System.Windows.Forms;
 using System.Windows.Media;
 using System.Windows.Media.Imaging;
 
-using Jaltazo.Common.CustomControls;
+using Jaltazo.Common.GUI.WinForms;
 using Jaltazo.Common.Enumerations;
 using Jaltazo.Common.Generics;
 using Jaltazo.Common.GUI.CustomControls;
@@ -292,11 +292,11 @@ namespace Jaltazo.Common.GUI.DataClasses
             var result = prompt.ShowDialog();
             if (result == System.Windows.Forms.DialogResult.OK)
             {
-                ClippingList.ForceShow(false, fromIconStatus: true); //SHOW ALL POINTS
+                ClippingList.ForceShow(false, true); //SHOW ALL POINTS
             }
             else if (result == System.Windows.Forms.DialogResult.Yes)
             {
-                ClippingList.ForceShow(true, fromIconStatus: true); //SHOW SELECTED POINTS IN SCAN DATA
+                ClippingList.ForceShow(true, true); //SHOW SELECTED POINTS IN SCAN DATA
             }
             else
             {

@@ -1,7 +1,7 @@
 using System.Windows;
 using System.Windows.Forms;
 using Jaltazo.Common.Data;
-using Jaltazo.Common.GUI.CustomControls;
+using Jaltazo.Common.GUI.WinForms;
 using Jaltazo.Common.Generics;
 
 namespace Jaltazo.Common.GUI.DataClasses

@@ -416,7 +416,7 @@ namespace Jaltazo.Common.GUI.WinForms
         {
             if (currentLogicID == 255)
             {
-                if (System.Windows.MessageBox.Show(SingletonBase<Localization>.Instance.GetString(459u), SingletonBase<Localization>.Instance.GetString(447u), System.Windows.MessageBoxButton.YesNo, System.Windows.MessageBoxImage.Question) == System.Windows.MessageBoxResult.Yes)
+                if (MessageBox.Show(SingletonBase<Localization>.Instance.GetString(459u), SingletonBase<Localization>.Instance.GetString(447u), MessageBoxButtons.YesNo, MessageBoxIcon.Question) == DialogResult.Yes)
                 {
                     DoVacuum();
                 }
