@@ -105,6 +105,9 @@ Module CommonModule
     Public Const HKEY_CURRENT_USER As Integer = &H80000001
     Public Const HKEY_LOCAL_MACHINE As Integer = &H80000002
     Public Const ERROR_SUCCESS As Short = 0
+    Public Const ERROR_FILE_NOT_FOUND As Short = 2
+    Public Const REG_OPTION_NON_VOLATILE As Integer = 0
+    Public Const KEY_ALL_ACCESS As Integer = &HF003F
     Public Const MAX_PATH As Short = 260
 #End Region
 
@@ -616,16 +619,72 @@ Err_Handle:
     ''' A Declare with String arguments marshals them as ANSI, which matches the "A" entry points
     ''' used here.
     ''' </summary>
-    Public Declare Function SendMessage Lib "user32" Alias "SendMessageA" (ByVal hWnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
-    Public Declare Function FindWindow Lib "user32" Alias "FindWindowA" (ByVal lpClassName As String, ByVal lpWindowName As String) As Integer
+    ''' <summary>
+    ''' There is no user32 here, and the helper window lives in this process: FindWindow looks
+    ''' through the program's open windows by caption, and SendMessage hands the message to the
+    ''' window's WndProc and returns its result.
+    ''' </summary>
+    Public Function SendMessage(ByVal hWnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
+        Dim Args() As Object = {System.Windows.Forms.Message.Create(New IntPtr(hWnd), wMsg, New IntPtr(wParam), New IntPtr(lParam))}
+        GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Control.FromHandle(New IntPtr(hWnd)), Args)
+        Return CType(Args(0), System.Windows.Forms.Message).Result.ToInt32
+    End Function
+    Public Function FindWindow(ByVal lpClassName As String, ByVal lpWindowName As String) As Integer
+        For Each Frm As Form In System.Windows.Forms.Application.OpenForms
+            If Frm.Text = lpWindowName Then Return Frm.Handle.ToInt32
+        Next
+        Return 0
+    End Function
 
-    Public Declare Function RegCreateKeyEx Lib "advapi32.dll" Alias "RegCreateKeyExA" (ByVal hKey As Integer, ByVal lpSubKey As String, ByVal reserved As Integer, ByVal lpClass As String, ByVal dwOptions As Integer, ByVal samDesired As Integer, ByRef lpSecurityAttributes As SECURITY_ATTRIBUTES, ByRef phkResult As Integer, ByRef lpdwDisposition As Integer) As Integer
-    Public Declare Function RegQueryValueEx Lib "advapi32.dll" Alias "RegQueryValueExA" (ByVal hKey As Integer, ByVal lpValueName As String, ByVal lpReserved As Integer, ByVal lpType As Integer, ByVal lpData As String, ByVal lpcbData As Integer) As Integer
-    Public Declare Function RegCloseKey Lib "advapi32.dll" (ByVal hKey As Integer) As Integer
-    Public Declare Function RegSetValueEx Lib "advapi32.dll" Alias "RegSetValueExA" (ByVal hKey As Integer, ByVal lpValueName As String, ByVal reserved As Integer, ByVal dwType As Integer, ByVal lpData As String, ByVal cbData As Integer) As Integer
-    Public Declare Function RegOpenKeyEx Lib "advapi32.dll" Alias "RegOpenKeyExA" (ByVal hKey As Integer, ByVal lpSubKey As String, ByVal ulOptions As Integer, ByVal samDesired As Integer, ByVal phkResult As Integer) As Integer
+    ''' <summary>
+    ''' The registry calls over Microsoft.Win32.Registry (there is no advapi32 here). A key handle
+    ''' is a number standing for an open RegistryKey; the out-parameters are ByRef. A missing value
+    ''' gives type 0 (REG_NONE), so a type read before does not stay.
+    ''' </summary>
+    Private RegKeys As New Dictionary(Of Integer, Microsoft.Win32.RegistryKey)
+    Private RegLastHandle As Integer
+    Private Function RegKey(ByVal hKey As Integer) As Microsoft.Win32.RegistryKey
+        If hKey = HKEY_CURRENT_USER Then Return Microsoft.Win32.Registry.CurrentUser
+        If hKey = HKEY_LOCAL_MACHINE Then Return Microsoft.Win32.Registry.LocalMachine
+        Return RegKeys(hKey)
+    End Function
+    Private Function RegHandle(ByVal Key As Microsoft.Win32.RegistryKey, ByRef phkResult As Integer) As Integer
+        If Key Is Nothing Then Return ERROR_FILE_NOT_FOUND
+        RegLastHandle = RegLastHandle + 1
+        RegKeys(RegLastHandle) = Key
+        phkResult = RegLastHandle
+        Return ERROR_SUCCESS
+    End Function
+    Public Function RegCreateKeyEx(ByVal hKey As Integer, ByVal lpSubKey As String, ByVal reserved As Integer, ByVal lpClass As String, ByVal dwOptions As Integer, ByVal samDesired As Integer, ByRef lpSecurityAttributes As SECURITY_ATTRIBUTES, ByRef phkResult As Integer, ByRef lpdwDisposition As Integer) As Integer
+        Return RegHandle(RegKey(hKey).CreateSubKey(lpSubKey & ""), phkResult)
+    End Function
+    Public Function RegQueryValueEx(ByVal hKey As Integer, ByVal lpValueName As String, ByVal lpReserved As Integer, ByRef lpType As Integer, ByRef lpData As String, ByRef lpcbData As Integer) As Integer
+        Dim Value As Object = RegKey(hKey).GetValue(lpValueName)
+        lpType = 0
+        If Value Is Nothing Then Return ERROR_FILE_NOT_FOUND
+        lpType = IIf(TypeOf Value Is String, REG_SZ, 4)
+        lpData = CStr(Value)
+        lpcbData = Len(lpData) + 1
+        Return ERROR_SUCCESS
+    End Function
+    Public Function RegCloseKey(ByVal hKey As Integer) As Integer
+        RegKeys(hKey).Close()
+        RegKeys.Remove(hKey)
+        Return ERROR_SUCCESS
+    End Function
+    Public Function RegSetValueEx(ByVal hKey As Integer, ByVal lpValueName As String, ByVal reserved As Integer, ByVal dwType As Integer, ByVal lpData As String, ByVal cbData As Integer) As Integer
+        RegKey(hKey).SetValue(lpValueName, lpData)
+        Return ERROR_SUCCESS
+    End Function
+    Public Function RegOpenKeyEx(ByVal hKey As Integer, ByVal lpSubKey As String, ByVal ulOptions As Integer, ByVal samDesired As Integer, ByRef phkResult As Integer) As Integer
+        Return RegHandle(RegKey(hKey).OpenSubKey(lpSubKey & "", (samDesired And KEY_SET_VALUE) <> 0), phkResult)
+    End Function
 
-    Public Declare Function GetTempPathA Lib "kernel32" (ByVal nBufferLength As Integer, ByVal lpBuffer As String) As Integer
+    ''' <summary>The temp folder, as GetTempPathA gives it, with its trailing separator.</summary>
+    Public Function GetTempPathA(ByVal nBufferLength As Integer, ByRef lpBuffer As String) As Integer
+        lpBuffer = System.IO.Path.GetTempPath()
+        Return Len(lpBuffer)
+    End Function
     Private Declare Sub CopyMemoryToStr Lib "kernel32" Alias "RtlMoveMemory" (ByVal strDst As String, ByVal pScr As Integer, ByVal length As Integer)
     Private Declare Sub CopyMemoryStr Lib "kernel32" Alias "RtlMoveMemory" (ByVal strDst As Integer, ByVal pScr As String, ByVal length As Integer)
     Private Declare Function OpenFileMapping Lib "kernel32" Alias "OpenFileMappingA" (ByVal dwDesiredAccess As Integer, ByVal bInheritHandle As Integer, ByVal lpName As String) As Integer
@@ -640,6 +699,55 @@ Err_Handle:
 #End Region
 
 #Region " Structs "
+
+    ''' <summary>
+    ''' Excel's own constants for the cell properties that TransCell carries.
+    ''' </summary>
+    Public Enum VTLineStyleEnums
+        xlContinuous = 1
+        xlDash = -4115
+        xlDashDot = 4
+        xlDashDotDot = 5
+        xlDot = -4118
+        xlDouble = -4119
+        xlSlantDashDot = 13
+        xlLineStyleNone = -4142
+        xlNone = -4142
+    End Enum
+
+    Public Enum VTBorderWeightEnums
+        xlHairline = 1
+        xlThin = 2
+        xlMedium = -4138
+        xlThick = 4
+    End Enum
+
+    Public Enum VTUnderlineStyleEnums
+        xlUnderlineStyleNone = -4142
+        xlUnderlineStyleSingle = 2
+        xlUnderlineStyleDouble = -4119
+        xlUnderlineStyleSingleAccounting = 4
+        xlUnderlineStyleDoubleAccounting = 5
+    End Enum
+
+    Public Enum VTHorizontalAlignmentEnums
+        xlGeneral = 1
+        xlLeft = -4131
+        xlCenter = -4108
+        xlRight = -4152
+        xlFill = 5
+        xlJustify = -4130
+        xlCenterAcrossSelection = 7
+        xlDistributed = -4117
+    End Enum
+
+    Public Enum VTVerticalAlignmentEnums
+        xlVAlignTop = -4160
+        xlVAlignCenter = -4108
+        xlVAlignBottom = -4107
+        xlVAlignJustify = -4130
+        xlVAlignDistributed = -4117
+    End Enum
 
     ''' <summary>
     ''' Same marshalling rules as HeaderInfo. Inserting, removing or resizing a field shifts every

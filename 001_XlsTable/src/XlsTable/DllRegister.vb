@@ -189,6 +189,175 @@ Err_Renamed:
 
     Public Sub OnStartupComplete(ByRef custom As System.Array) Implements IDTExtensibility2.OnStartupComplete
     End Sub
+
+    '=================================================================================================================
+    ' Connects the add-in: keeps the application, asks the CAD side for the setup key, reads the
+    ' settings and adds the command bar and the menu.
+    '=================================================================================================================
+    Public Sub OnConnection(ByVal application As Object, ByVal connectMode As ext_ConnectMode, ByVal addInInst As Object, ByRef custom As System.Array) Implements IDTExtensibility2.OnConnection
+        On Error GoTo Err_Handle
+
+        applicationObject = application
+        addInInstance = addInInst
+        oXL.XlsApp = application
+
+        Call SetInstallRegPath()
+        Call GetSetupFlags()
+
+        colCBars = oXL.XlsApp.CommandBars
+
+        XlsTableCommandBar = colCBars.Add(XlsTable_MsgBox_Title, MsoBarPosition.msoBarTop, , True)
+        FuncButton = AddButton(XlsTableCommandBar.Controls, "Insert function", False)
+        FinishButton = AddButton(XlsTableCommandBar.Controls, "Finish", True)
+        SelFinishButton = AddButton(XlsTableCommandBar.Controls, "Finish selection", False)
+        DeleteFuncButton = AddButton(XlsTableCommandBar.Controls, "Delete function", True)
+        SetupButton = AddButton(XlsTableCommandBar.Controls, "Setup", True)
+        ToolsButton = AddButton(XlsTableCommandBar.Controls, "Tools", False)
+        FontButton = AddButton(XlsTableCommandBar.Controls, "Font", False)
+        XlsTableCommandBar.Visible = True
+
+        XlsTableMenu = colCBars("Worksheet Menu Bar").Controls.Add(MsoControlType.msoControlPopup, , , , True)
+        XlsTableMenu.Caption = "Auto&XlsTable"
+        FuncMenuItem = AddButton(XlsTableMenu.Controls, "&Insert function", False)
+        FinishMenuItem = AddButton(XlsTableMenu.Controls, "&Finish", True)
+        SelFinishMenuItem = AddButton(XlsTableMenu.Controls, "Finish &selection", False)
+        DeleteFuncMenuItem = AddButton(XlsTableMenu.Controls, "&Delete function", True)
+        SetupMenuItem = AddButton(XlsTableMenu.Controls, "Se&tup", True)
+        ToolsMenuItem = AddButton(XlsTableMenu.Controls, "T&ools", False)
+        FontMenuItem = AddButton(XlsTableMenu.Controls, "F&ont", False)
+
+        Exit Sub
+
+Err_Handle:
+        MsgBox(Err.Description, MsgBoxStyle.Critical, XlsTable_MsgBox_Title)
+    End Sub
+
+    '=================================================================================================================
+    ' Disconnects the add-in: removes the command bar and the menu.
+    '=================================================================================================================
+    Public Sub OnDisconnection(ByVal RemoveMode As ext_DisconnectMode, ByRef custom As System.Array) Implements IDTExtensibility2.OnDisconnection
+        On Error Resume Next
+
+        If Not XlsTableCommandBar Is Nothing Then XlsTableCommandBar.Delete()
+        If Not XlsTableMenu Is Nothing Then XlsTableMenu.Delete()
+        XlsTableCommandBar = Nothing
+        XlsTableMenu = Nothing
+        colCBars = Nothing
+        applicationObject = Nothing
+        addInInstance = Nothing
+    End Sub
+
+    Private Function AddButton(ByVal Controls As CommandBarControls, ByVal Caption As String, ByVal BeginGroup As Boolean) As CommandBarButton
+        AddButton = Controls.Add(MsoControlType.msoControlButton, , , , True)
+        AddButton.Caption = Caption
+        AddButton.Style = MsoButtonStyle.msoButtonCaption
+        AddButton.BeginGroup = BeginGroup
+    End Function
+
+    '=================================================================================================================
+    ' Reads which parts of the table are handed to the CAD side (all of them while nothing is saved).
+    '=================================================================================================================
+    Private Sub GetSetupFlags()
+        On Error GoTo Err_Handle
+        Dim hKey As Integer
+        Dim lpData As String
+        Dim lpcbData, lpType As Integer
+
+        bHasText = True
+        bHasBorder = True
+        bHasShading = True
+        bHasPattern = True
+        bHasAutoShape = True
+        bHasPicture = True
+        bHasChart = True
+
+        If RegOpenKeyEx(HKEY_CURRENT_USER, InstallRegPathSetupKey, 0, KEY_QUERY_VALUE, hKey) = ERROR_SUCCESS Then
+            lpcbData = 255
+            lpData = New String(Chr(0), lpcbData)
+            RegQueryValueEx(hKey, HasText, 0, lpType, lpData, lpcbData)
+            If lpType = REG_SZ And IsNumeric(Trim(lpData)) Then bHasText = CBool(Trim(lpData))
+
+            lpcbData = 255
+            lpData = New String(Chr(0), lpcbData)
+            RegQueryValueEx(hKey, HasBorder, 0, lpType, lpData, lpcbData)
+            If lpType = REG_SZ And IsNumeric(Trim(lpData)) Then bHasBorder = CBool(Trim(lpData))
+
+            lpcbData = 255
+            lpData = New String(Chr(0), lpcbData)
+            RegQueryValueEx(hKey, HasShading, 0, lpType, lpData, lpcbData)
+            If lpType = REG_SZ And IsNumeric(Trim(lpData)) Then bHasShading = CBool(Trim(lpData))
+
+            lpcbData = 255
+            lpData = New String(Chr(0), lpcbData)
+            RegQueryValueEx(hKey, HasPattern, 0, lpType, lpData, lpcbData)
+            If lpType = REG_SZ And IsNumeric(Trim(lpData)) Then bHasPattern = CBool(Trim(lpData))
+
+            lpcbData = 255
+            lpData = New String(Chr(0), lpcbData)
+            RegQueryValueEx(hKey, HasAutoShape, 0, lpType, lpData, lpcbData)
+            If lpType = REG_SZ And IsNumeric(Trim(lpData)) Then bHasAutoShape = CBool(Trim(lpData))
+
+            lpcbData = 255
+            lpData = New String(Chr(0), lpcbData)
+            RegQueryValueEx(hKey, HasPicture, 0, lpType, lpData, lpcbData)
+            If lpType = REG_SZ And IsNumeric(Trim(lpData)) Then bHasPicture = CBool(Trim(lpData))
+
+            lpcbData = 255
+            lpData = New String(Chr(0), lpcbData)
+            RegQueryValueEx(hKey, HasChart, 0, lpType, lpData, lpcbData)
+            If lpType = REG_SZ And IsNumeric(Trim(lpData)) Then bHasChart = CBool(Trim(lpData))
+
+            RegCloseKey(hKey)
+        End If
+        Exit Sub
+
+Err_Handle:
+        MsgBox(XlsTable_Addin_Error5, MsgBoxStyle.Critical, XlsTable_MsgBox_Title)
+    End Sub
+
+    '=================================================================================================================
+    ' Insert function: reads the CAD side's export, then asks for the function of the active cell.
+    '=================================================================================================================
+    Private Sub FuncButton_Click(ByVal Ctrl As CommandBarButton, ByRef CancelDefault As Boolean) Handles FuncButton.Click, FuncMenuItem.Click
+        On Error GoTo Err_Handle
+
+        Call GetAcadInfo()
+        m_Frm_InsertFunc.ShowDialog()
+        Exit Sub
+
+Err_Handle:
+        MsgBox(XlsTable_Addin_Error1, MsgBoxStyle.Critical, XlsTable_MsgBox_Title)
+    End Sub
+
+    '=================================================================================================================
+    ' Delete function: removes the function comments from the selected cells; other comments stay.
+    '=================================================================================================================
+    Private Sub DeleteFuncButton_Click(ByVal Ctrl As CommandBarButton, ByRef CancelDefault As Boolean) Handles DeleteFuncButton.Click, DeleteFuncMenuItem.Click
+        On Error GoTo Err_Handle
+        Dim XlsRange As xls.Range
+
+        For Each XlsRange In oXL.XlsApp.Selection.Cells
+            If Not XlsRange.Comment Is Nothing Then
+                If IsRightFunction(XlsRange.Comment.Text) Then XlsRange.Comment.Delete()
+            End If
+        Next
+        Exit Sub
+
+Err_Handle:
+        MsgBox(Err.Description, MsgBoxStyle.Critical, XlsTable_MsgBox_Title)
+    End Sub
+
+    Private Sub SetupButton_Click(ByVal Ctrl As CommandBarButton, ByRef CancelDefault As Boolean) Handles SetupButton.Click, SetupMenuItem.Click
+        m_Frm_Setup_All.ShowDialog()
+    End Sub
+
+    Private Sub ToolsButton_Click(ByVal Ctrl As CommandBarButton, ByRef CancelDefault As Boolean) Handles ToolsButton.Click, ToolsMenuItem.Click
+        m_Frm_WidthAndHeight.ShowDialog()
+    End Sub
+
+    Private Sub FontButton_Click(ByVal Ctrl As CommandBarButton, ByRef CancelDefault As Boolean) Handles FontButton.Click, FontMenuItem.Click
+        m_Frm_Font.ShowDialog()
+    End Sub
 #End Region
 End Class
 End Namespace

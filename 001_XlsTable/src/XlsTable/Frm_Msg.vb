@@ -34,5 +34,22 @@ Err_Msg:
         Exit Sub
     End Sub
 
+    Private Sub Txt_List_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        ' The CAD side writes the values of a list one after another into Txt_List; each becomes an
+        ' item of List_Result. An empty text adds nothing.
+        If Txt_List.Text <> "" Then List_Result.Items.Add(Txt_List.Text)
+    End Sub
+
+    Private Sub Txt_Msg_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        ' A message the CAD side writes into Txt_Msg is shown to the user.
+        If Txt_Msg.Text <> "" Then MsgBox(Txt_Msg.Text, MsgBoxStyle.Information, "AutoXlsTable")
+    End Sub
+
+    Private Sub Frm_Msg_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs)
+        ' A closed form is disposed, and QueryResult needs the text boxes of m_Frm_Msg, so a new
+        ' one takes its place.
+        If m_Frm_Msg Is Me Then m_Frm_Msg = New Frm_Msg
+    End Sub
+
 End Class
 End Namespace

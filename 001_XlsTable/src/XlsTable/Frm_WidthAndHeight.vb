@@ -116,6 +116,75 @@ ErrHandle:
 ErrHandle:
     End Sub
 
+    Private Sub Txt_ExcelHeight_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        On Error GoTo ErrHandle
+        ' Height is the same in both units. It is copied only when the value differs, so the copy
+        ' that Txt_CADHeight makes back leaves the text being typed alone.
+        If Val(Txt_CADHeight.Text) <> Val(Txt_ExcelHeight.Text) Then Txt_CADHeight.Text = CStr(Val(Txt_ExcelHeight.Text))
+        Exit Sub
+ErrHandle:
+    End Sub
+
+    Private Sub Opt_Excel_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        ' The sizes are typed in Excel's units; the CAD row follows.
+        If eventSender.Checked Then
+            Txt_ExcelWidth.Enabled = True
+            Txt_ExcelHeight.Enabled = True
+            Txt_CADWidth.Enabled = False
+            Txt_CADHeight.Enabled = False
+        End If
+    End Sub
+
+    Private Sub Opt_CAD_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        ' The sizes are typed in CAD units; the Excel row follows.
+        If eventSender.Checked Then
+            Txt_ExcelWidth.Enabled = False
+            Txt_ExcelHeight.Enabled = False
+            Txt_CADWidth.Enabled = True
+            Txt_CADHeight.Enabled = True
+        End If
+    End Sub
+
+    Private Sub Cmd_OK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        On Error GoTo ErrHandle
+        Dim XlsRange As Microsoft.Office.Interop.Excel.Range
+        Dim hKey As Integer
+        Dim SecAttr As SECURITY_ATTRIBUTES
+        Dim strSizeType As String
+
+        ' A CAD width is converted when its box is left, which Enter skips.
+        If Opt_CAD.Checked Then Txt_CADWidth_Leave(Txt_CADWidth, New System.EventArgs())
+        If Val(Txt_ExcelWidth.Text) <= 0 Then
+            MsgBox(XlsTable_Addin_Error8, MsgBoxStyle.Information, XlsTable_MsgBox_Title)
+            Exit Sub
+        End If
+        If Val(Txt_ExcelHeight.Text) <= 0 Then
+            MsgBox(XlsTable_Addin_Error7, MsgBoxStyle.Information, XlsTable_MsgBox_Title)
+            Exit Sub
+        End If
+
+        ' The selection takes the sizes in Excel's units.
+        XlsRange = oXL.XlsApp.Selection
+        XlsRange.ColumnWidth = Val(Txt_ExcelWidth.Text)
+        XlsRange.RowHeight = Val(Txt_ExcelHeight.Text)
+        XlsRange = Nothing
+
+        ' "0" for sizes typed in Excel's units, "1" for CAD units, as Load reads it.
+        strSizeType = IIf(Opt_Excel.Checked, "0", "1")
+        If RegCreateKeyEx(HKEY_CURRENT_USER, InstallRegPathSetupKey, 0, vbNullString, REG_OPTION_NON_VOLATILE, KEY_SET_VALUE, SecAttr, hKey, 0) = ERROR_SUCCESS Then
+            RegSetValueEx(hKey, SizeType, 0, REG_SZ, strSizeType, LenB(strSizeType))
+            RegCloseKey(hKey)
+        End If
+        Me.Hide()
+        Exit Sub
+ErrHandle:
+        MsgBox(Err.Description, MsgBoxStyle.Critical, XlsTable_MsgBox_Title)
+    End Sub
+
+    Private Sub Cmd_Cancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        Me.Hide()
+    End Sub
+
     Private Sub Frm_WidthAndHeight_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         ' Cancelling the close keeps this instance and its values so it can be shown again.
         e.Cancel = True

@@ -81,7 +81,7 @@ Err_Handle:
 		m_Frm_Msg.Txt_Function.Text = Cmb_Block.Text & vbLf & Cmb_Tag.Text
 		Success = QueryResult(1224, 0)
 		If Success Then
-			For i = 0 To m_Frm_Msg.List_Result.Items.Count Step 1
+			For i = 0 To m_Frm_Msg.List_Result.Items.Count - 1 Step 1
 				ValueStr = VB6.GetItemString(m_Frm_Msg.List_Result, i)
 				If Not ValueStr = "" Then
 					Cmb_Value.Items.Add(ValueStr)
@@ -447,6 +447,39 @@ Err_Handle:
 		
 Err_Handle: 
 		
+	End Sub
+	
+	''' <summary>
+	''' Keeps the formula of the checked kind as the active cell's comment. A Cal function that
+	''' finds a field missing shows its message and returns Nothing, and the dialog stays open.
+	''' </summary>
+	Private Sub Cmd_OK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+		On Error GoTo Err_Handle
+		
+		Dim Formula As String
+		Dim XlsCell As Excel.Range
+		
+		If Opt_Block.Checked Then Formula = BlockCal()
+		If Opt_Area.Checked Then Formula = AreaCal()
+		If Opt_Length.Checked Then Formula = LengthCal()
+		If Formula = "" Then Exit Sub
+		
+		XlsCell = oXL.XlsApp.ActiveCell
+		If Not XlsCell.Comment Is Nothing Then
+			If MsgBox("There has been a function.Do you want to replace it?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, "AutoXlsTable") <> MsgBoxResult.Yes Then Exit Sub
+			XlsCell.Comment.Delete()
+		End If
+		XlsCell.AddComment(Formula)
+		
+		Me.Hide()
+		Exit Sub
+		
+Err_Handle: 
+		MsgBox("InsertFunction Failed! Perhaps there has been a function or the function is error.", MsgBoxStyle.Critical, "AutoXlsTable")
+	End Sub
+	
+	Private Sub Cmd_Cancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+		Me.Hide()
 	End Sub
 	
 	Private Sub Frm_InsertFunc_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing

@@ -493,5 +493,10 @@ ErrHandler:
 
 ErrHandler:
 	End Sub
+
+	Private Sub Cmd_Cancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+		' Nothing is saved; the form is hidden, as on OK.
+		Me.Hide()
+	End Sub
 End Class
 End Namespace

@@ -693,6 +693,10 @@ Err_Handle:
         End If
 
     End Sub
+    Private Sub Cmd_Cancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        ' Nothing is saved; the form is hidden, as on OK.
+        Me.Hide()
+    End Sub
     Private Sub Frm_Setup_All_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         ' This is to make sure that when the user clicks on the top X (close) 
         ' that the form does not get destroyed.
