@@ -689,7 +689,10 @@ namespace Jaltazo.Common.GUI.WinForms
                 }
                 contextMenu.Items.Add(moveTo);
                 contextMenu.Items.Add(new ToolStripMenuItem("Undo", null, (s, a) => Undo()) { Enabled = CanUndo });
-                contextMenu.Items.Add(new ToolStripMenuItem(HasExpanded ? "Collapse all" : "Expand all", null, (s, a) => ExpandCollapse()));
+                if (SourceGroups != null && SourceGroups.Groups.Exists(g => g.Row != -1))
+                {
+                    contextMenu.Items.Add(new ToolStripMenuItem(HasExpanded ? "Collapse all" : "Expand all", null, (s, a) => ExpandCollapse()));
+                }
                 if (files.Count == 1)
                 {
                     int row = files[0].Row;
