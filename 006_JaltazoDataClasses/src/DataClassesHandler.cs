@@ -10,6 +10,7 @@ namespace Jaltazo.DataClasses
     using global::Jaltazo.Common.Generics;
     using global::Jaltazo.Common.WinForms;
     using global::Jaltazo.Common.Data;
+    using Localization = global::Jaltazo.Common.Localization;
 
     public partial class DataClassesHandler : SingletonBase<DataClassesHandler>, IDisposable
     {

@@ -1,6 +1,7 @@
 /*
  * Stands in for ARES with the plug-in's native half (Jaltazo.ARES_*.tx): exports the 28 names
- * that Jaltazo.ARES.Managed.NativeAPI binds and records each call with its values, one line a
+ * that Jaltazo.ARES.Managed.NativeAPI binds (and the 11 of the data-classes panel's events that
+ * Jaltazo.DataClasses.NativeAPI binds) and records each call with its values, one line a
  * call, appended to the file named by ARES_HOST_LOG or, when that is unset, printed to stdout
  * with the prefix "[ARES] ".
  * It keeps what the calls set (transparency, elevation, shift, the cloud transform, the
@@ -281,4 +282,87 @@ EXPORT void FE_Release(void)
 EXPORT void FE_CancelActive(void)
 {
     record("FE_CancelActive");
+}
+
+/* The data-classes panel's events (Jaltazo.DataClasses.NativeAPI). */
+
+EXPORT void DataClassesClosed(void)
+{
+    record("DataClassesClosed");
+}
+
+EXPORT void DataClassesUpdated(int visibleChange, int bbChange)
+{
+    record("DataClassesUpdated %d %d", visibleChange, bbChange);
+}
+
+EXPORT void DataClassesZoom(int id, int activate, int forBrowser)
+{
+    record("DataClassesZoom %d %d %d", id, activate, forBrowser);
+}
+
+/* The ids as one text, "count: id id ...", into a new buffer that the caller frees. */
+static char *idList(const int *ids, int count)
+{
+    char *buf = malloc((size_t)(count < 0 ? 0 : count) * 12 + 16);
+    int i, n = sprintf(buf, "%d:", count);
+    for (i = 0; ids && i < count; i++)
+        n += sprintf(buf + n, " %d", ids[i]);
+    return buf;
+}
+
+EXPORT void DataClassesGroupFull(const int *ids, int count)
+{
+    char *text = idList(ids, count);
+    record("DataClassesGroupFull %s", text);
+    free(text);
+}
+
+EXPORT void DataClassesGroupInside(const int *ids, int count)
+{
+    char *text = idList(ids, count);
+    record("DataClassesGroupInside %s", text);
+    free(text);
+}
+
+EXPORT void DataClassesBBSizeChanged(void)
+{
+    record("DataClassesBBSizeChanged");
+}
+
+EXPORT void ClippingActivate(const uint16_t *id, int idlen, const uint16_t *name, int namelen)
+{
+    char *idText = utf8(id, idlen);
+    char *nameText = utf8(name, namelen);
+    record("ClippingActivate \"%s\" \"%s\"", idText, nameText);
+    free(idText);
+    free(nameText);
+}
+
+EXPORT void ClippingForceShow(const uint16_t *id, int idlen, int doSave)
+{
+    char *text = utf8(id, idlen);
+    record("ClippingForceShow \"%s\" %d", text, doSave);
+    free(text);
+}
+
+EXPORT void ClippingDelete(const uint16_t *id, int idlen)
+{
+    char *text = utf8(id, idlen);
+    record("ClippingDelete \"%s\"", text);
+    free(text);
+}
+
+EXPORT void ClippingRenamed(const uint16_t *id, int idlen, const uint16_t *name, int namelen)
+{
+    char *idText = utf8(id, idlen);
+    char *nameText = utf8(name, namelen);
+    record("ClippingRenamed \"%s\" \"%s\"", idText, nameText);
+    free(idText);
+    free(nameText);
+}
+
+EXPORT void ClippingCommand(int command)
+{
+    record("ClippingCommand %d", command);
 }

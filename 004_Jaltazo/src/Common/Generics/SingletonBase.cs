@@ -11,6 +11,8 @@ namespace Jaltazo.Common.Generics
     public abstract class SingletonBase<T> where T : class
     {
         public static T Instance { get { return SingletonFactory.Instance; } }
+
+        public virtual void Dispose() { }
         #region SingletonNestedBase
 
         private class SingletonFactory
