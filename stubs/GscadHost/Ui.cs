@@ -171,20 +171,23 @@ namespace Gscad.StandIn
             if (string.IsNullOrEmpty(file)) throw new ArgumentException("UI SHOT file.png [form]");
             List<Form> forms = formName != null ? new List<Form> { FindForm(formName) } : Forms().Where(f => f.Visible).Reverse().ToList();
             if (forms.Count == 0) throw new ArgumentException("No visible form");
-            int w = forms.Sum(f => Math.Max(1, f.Width)), h = forms.Max(f => Math.Max(1, f.Height));
+            // The client areas on the screen (under Xvfb no window manager draws frames).
+            List<Rectangle> rects = forms.Select(f => f.RectangleToScreen(f.ClientRectangle)).ToList();
+            int w = rects.Sum(r => Math.Max(1, r.Width)), h = rects.Max(r => Math.Max(1, r.Height));
             using (var bmp = new Bitmap(w, h))
             {
                 using (Graphics g = Graphics.FromImage(bmp)) g.Clear(Color.DimGray);
                 int x = 0;
-                foreach (Form f in forms)
+                for (int i = 0; i < forms.Count; i++)
                 {
+                    Form f = forms[i];
                     // The picture is taken from the screen (the X display), where the form is drawn.
                     f.BringToFront();
                     f.Refresh();
                     Application.DoEvents();
                     using (Graphics g = Graphics.FromImage(bmp))
-                        g.CopyFromScreen(f.Location, new Point(x, 0), f.Size);
-                    x += f.Width;
+                        g.CopyFromScreen(rects[i].Location, new Point(x, 0), rects[i].Size);
+                    x += rects[i].Width;
                 }
                 bmp.Save(file, ImageFormat.Png);
             }
