@@ -29,12 +29,15 @@ Namespace ExcelHost
             m_Grid.AllowUserToDeleteRows = False
             m_Grid.AllowUserToResizeRows = False
             m_Grid.ReadOnly = True
+            m_Grid.VirtualMode = True
             m_Grid.RowHeadersWidth = 50
             m_Grid.ShowCellToolTips = True
             m_Grid.ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.DisableResizing
             m_Grid.SelectionMode = DataGridViewSelectionMode.CellSelect
             AddHandler m_Grid.SelectionChanged, AddressOf Grid_SelectionChanged
             AddHandler m_Grid.CellPainting, AddressOf Grid_CellPainting
+            AddHandler m_Grid.CellValueNeeded, AddressOf Grid_CellValueNeeded
+            AddHandler m_Grid.CellFormatting, AddressOf Grid_CellFormatting
 
             m_CellBar.Dock = DockStyle.Top
             m_CellBar.Height = 22
@@ -167,17 +170,22 @@ Namespace ExcelHost
             For r As Integer = 1 To rows
                 Dim gridRow As DataGridViewRow = m_Grid.Rows(r - 1)
                 gridRow.HeaderCell.Value = CStr(r)
-                gridRow.Height = Math.Max(CInt(Sheet.GetRowHeight(r) * 96 / 72), 3)
-                For c As Integer = 1 To cols
-                    Dim model As ExcelStandIn.Cell = Sheet.GetCell(r, c)
-                    Dim gridCell As DataGridViewCell = gridRow.Cells(c - 1)
-                    gridCell.Value = model.Text
-                    gridCell.ToolTipText = If(model.Comment, "")
-                    gridCell.Style.Font = CellFont(model.Font)
-                Next
+                ' Mono draws no text in a cell too low for it, so rows get some room over the sheet's height.
+                gridRow.Height = CInt(Sheet.GetRowHeight(r) * 96 / 72) + 6
             Next
             m_Syncing = False
+            m_Grid.Invalidate()
             ShowSelection()
+        End Sub
+
+        Private Sub Grid_CellValueNeeded(ByVal sender As Object, ByVal e As DataGridViewCellValueEventArgs)
+            e.Value = Sheet.GetCell(e.RowIndex + 1, e.ColumnIndex + 1).Text
+        End Sub
+
+        Private Sub Grid_CellFormatting(ByVal sender As Object, ByVal e As DataGridViewCellFormattingEventArgs)
+            Dim model As ExcelStandIn.Cell = Sheet.GetCell(e.RowIndex + 1, e.ColumnIndex + 1)
+            e.CellStyle.Font = CellFont(model.Font)
+            m_Grid.Rows(e.RowIndex).Cells(e.ColumnIndex).ToolTipText = If(model.Comment, "")
         End Sub
 
         Private Function CellFont(ByVal f As ExcelStandIn.CellFont) As Drawing.Font
