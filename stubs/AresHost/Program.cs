@@ -1,5 +1,6 @@
 // Stands in for ARES: the host program that loads the plug-in, lets the viewer call it, opens a
 // project in the viewer and unloads the plug-in. Steps: start, viewer, browser, stop.
+// With "dataclasses [FILE]" it shows the data-classes panel on a scan-groups file instead.
 using System;
 using System.IO;
 using Jaltazo.ARES.Managed;
@@ -11,6 +12,9 @@ namespace AresHost
     {
         static int Main(string[] args)
         {
+            if (args.Length > 0 && args[0] == "dataclasses")
+                return DataClassesHost.Run(args.Length > 1 ? Path.GetFullPath(args[1]) : null);
+
             var project = args.Length > 0 ? Path.GetFullPath(args[0]) : Path.Combine(Host.Folder, "Sample", "Site Survey.ipcp");
 
             Host.Start();
