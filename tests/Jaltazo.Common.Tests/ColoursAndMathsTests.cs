@@ -43,6 +43,37 @@ namespace Jaltazo.Common.Tests
         }
 
         [Fact]
+        public void ColourChosenInOneRowGoesToEverySelectedScan()
+        {
+            var colors = new ColorItemCollection(Color.Violet.ToArgb());
+            var groups = new DataGroupsCollection();
+            var root = new DataGroup(0, -1, 0);
+            root.Files.AddRange(new[] { new FileEntry(1), new FileEntry(2), new FileEntry(3) });
+            groups.Groups.Add(root);
+            using (var grid = new C1FlexGrid())
+            {
+                grid.Rows.Count = 4;
+                grid.Cols.Count = GridConst.colCount;
+                for (int r = 1; r <= 3; r++)
+                {
+                    grid[r, GridConst.colPath] = "scan" + r;
+                    grid[r, GridConst.colID] = r.ToString();
+                }
+                grid.Rows[1].Selected = grid.Rows[3].Selected = true;
+                // Without the localization library every colour name is "", which reads as red.
+                string red = ColorItemCollection.ID_To_KWord(Color.Red.ToArgb());
+                grid[1, GridConst.colColor] = red;
+
+                groups.UpdateColorAfterEdit(new RowColEventArgs(1, GridConst.colColor), grid, colors, null);
+
+                Assert.Equal(Color.Red.ToArgb(), groups.GetFile(1).Color);
+                Assert.Equal(Color.Red.ToArgb(), groups.GetFile(3).Color);
+                Assert.Equal(0, groups.GetFile(2).Color);
+                Assert.Equal(Color.Red.ToArgb(), grid.GetCellStyle(3, GridConst.colV).BackColor.ToArgb());
+            }
+        }
+
+        [Fact]
         public void IntensityAndPlaneAreOfferedOnlyWhenTheyApply()
         {
             var flat = new ColorItemCollection(Color.Violet.ToArgb(), false, Intensity(5, 5));

@@ -701,16 +701,7 @@ namespace Jaltazo.Common.Data
                 // leaves the colour unchanged.
                 if (c == -2)
                 {
-                    System.Drawing.Color TColor = System.Drawing.Color.FromArgb(fe.ColorCustom);
-
-                    ColorPickerWindow cpw = new(){ Owner = (System.Windows.Window)owner, WindowStartupLocation = System.Windows.WindowStartupLocation.CenterOwner, Value = System.Windows.Media.Color.FromArgb(TColor.A, TColor.R, TColor.G, TColor.B) };
-                    cpw.ShowDialog();
-
-                    if (cpw.Success)
-                    {
-                        TColor = System.Drawing.Color.FromArgb(cpw.Value.Value.A, cpw.Value.Value.R, cpw.Value.Value.G, cpw.Value.Value.B);
-                        fe.ColorCustom = fe.Color = TColor.ToArgb();
-                    }
+                    PickCustomColor(fe, owner);
                 }
                 else
                 {
@@ -740,6 +731,23 @@ namespace Jaltazo.Common.Data
                 }
 
                 SetRowColor(fe, flex, e.Row, GridConst.colColor, GridConst.colV, colors);
+            }
+        }
+
+        // Kept apart from UpdateColorAfterEdit so that only choosing the custom colour needs WPF
+        // (the JIT loads the picker's assembly when it compiles this method).
+        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
+        private static void PickCustomColor(FileEntry fe, object owner)
+        {
+            System.Drawing.Color TColor = System.Drawing.Color.FromArgb(fe.ColorCustom);
+
+            ColorPickerWindow cpw = new(){ Owner = (System.Windows.Window)owner, WindowStartupLocation = System.Windows.WindowStartupLocation.CenterOwner, Value = System.Windows.Media.Color.FromArgb(TColor.A, TColor.R, TColor.G, TColor.B) };
+            cpw.ShowDialog();
+
+            if (cpw.Success)
+            {
+                TColor = System.Drawing.Color.FromArgb(cpw.Value.Value.A, cpw.Value.Value.R, cpw.Value.Value.G, cpw.Value.Value.B);
+                fe.ColorCustom = fe.Color = TColor.ToArgb();
             }
         }
 
