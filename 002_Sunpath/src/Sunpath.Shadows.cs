@@ -50,7 +50,6 @@ namespace Sunpath
         /// </summary>
         internal class Building
         {
-            internal ObjectId Id;
             internal Point2d[] Outline;
             internal double Height;
         }
@@ -398,7 +397,7 @@ namespace Sunpath
                 Point2d[] outline = new Point2d[pl.NumberOfVertices];
                 for (int i = 0; i < outline.Length; i++)
                     outline[i] = pl.GetPoint2dAt(i);
-                buildings.Add(new Building { Id = id, Outline = outline, Height = h });
+                buildings.Add(new Building { Outline = outline, Height = h });
             }
             return buildings;
         }
