@@ -102,9 +102,9 @@ namespace Gscad.StandIn
         {
             sb.AppendLine("BLOCK name=" + Q(name) + (r.Origin != Point3d.Origin ? " origin=" + P(r.Origin) : ""));
             foreach (DynamicPropertyDefinition d in r.DynamicProperties)
-                sb.AppendLine("  DYNPROP name=" + Q(d.Name) + " type=" + TypeName(d.TypeCode) + " value=" + Q(Convert.ToString(d.DefaultValue, CI))
+                sb.AppendLine("  DYNPROP name=" + Q(d.Name) + " type=" + TypeName(d.TypeCode) + " value=" + Q(V(d.DefaultValue))
                     + (d.ReadOnly ? " readonly=1" : "") + (d.Follows != null ? " follows=" + Q(d.Follows) + " offset=" + D(d.Offset) : "")
-                    + (d.AllowedValues.Length > 0 ? " allowed=" + Q(string.Join("|", d.AllowedValues.Select(v => Convert.ToString(v, CI)))) : ""));
+                    + (d.AllowedValues.Length > 0 ? " allowed=" + Q(string.Join("|", d.AllowedValues.Select(V))) : ""));
             foreach (Entity e in r.Entities) WriteEntity(e, sb, "  ");
             sb.AppendLine("ENDBLOCK");
         }
@@ -190,7 +190,7 @@ namespace Gscad.StandIn
             if (e is BlockReference bref)
             {
                 foreach (DynamicBlockReferenceProperty p in bref.DynamicBlockReferencePropertyCollection)
-                    sb.AppendLine(sub + "PROP " + Q(p.PropertyName) + " " + Q(Convert.ToString(p.Value, CI)));
+                    sb.AppendLine(sub + "PROP " + Q(p.PropertyName) + " " + Q(V(p.Value)));
                 foreach (ObjectId aid in bref.AttributeCollection)
                 {
                     var a = (AttributeReference)aid.Obj;
@@ -225,7 +225,7 @@ namespace Gscad.StandIn
         }
 
         private static string Values(IEnumerable<TypedValue> values) =>
-            string.Join(" ", values.Select(v => v.TypeCode + " " + (v.Value is Point3d p ? P(p) : Q(Convert.ToString(v.Value, CI)))));
+            string.Join(" ", values.Select(v => v.TypeCode + " " + (v.Value is Point3d p ? P(p) : Q(V(v.Value)))));
 
         private static string TypeName(short code) => code == 1 ? "double" : code == 2 ? "int" : code == 3 ? "short" : code == 4 ? "string" : code.ToString(CI);
         private static short TypeCode(string name)
@@ -241,6 +241,7 @@ namespace Gscad.StandIn
         }
 
         internal static string D(double d) => d.ToString("R", CI);
+        internal static string V(object v) => v is double d ? D(d) : Convert.ToString(v, CI);
         internal static string P(Point3d p) => D(p.X) + "," + D(p.Y) + "," + D(p.Z);
         internal static string ColorText(Color c) => c.IsByColor ? c.Red + "," + c.Green + "," + c.Blue : c.ColorIndex.ToString(CI);
 
