@@ -161,9 +161,9 @@ Frm_Font_Err:
 			
 100:        FontSizeOpt = 1
 101:        Cmb_ExcelFontSize.Enabled = False
-102:        Cmb_ExcelFontSize.BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
+102:        Cmb_ExcelFontSize.BackColor = System.Drawing.SystemColors.Control
 103:        Txt_AcadFontSize.Enabled = True
-104:        Txt_AcadFontSize.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
+104:        Txt_AcadFontSize.BackColor = System.Drawing.SystemColors.Window
 			
 		End If
 	End Sub
@@ -181,9 +181,9 @@ Frm_Font_Err:
 			
 100:        FontSizeOpt = 0
 101:        Cmb_ExcelFontSize.Enabled = True
-102:        Cmb_ExcelFontSize.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
+102:        Cmb_ExcelFontSize.BackColor = System.Drawing.SystemColors.Window
 103:        Txt_AcadFontSize.Enabled = False
-104:        Txt_AcadFontSize.BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
+104:        Txt_AcadFontSize.BackColor = System.Drawing.SystemColors.Control
 			
 		End If
 	End Sub

@@ -15,16 +15,16 @@ Partial Friend Class Frm_InsertFunc
 		' CheckState 1 is Checked.
 		If Chk_AttrCal.CheckState = 1 Then
 			Cmb_Tag.Enabled = True
-			' &H80000005 is the OLE system window colour, used for enabled fields. &H8000000F is
-			' the button-face colour, used for disabled ones.
-			Cmb_Tag.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
+			' The system window colour is used for enabled fields, the button-face colour for
+			' disabled ones (Mono's FromOle reads no system colours, so they are named).
+			Cmb_Tag.BackColor = System.Drawing.SystemColors.Window
 			Cmb_Value.Enabled = True
-			Cmb_Value.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
+			Cmb_Value.BackColor = System.Drawing.SystemColors.Window
 		Else
 			Cmb_Tag.Enabled = False
-			Cmb_Tag.BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
+			Cmb_Tag.BackColor = System.Drawing.SystemColors.Control
 			Cmb_Value.Enabled = False
-			Cmb_Value.BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
+			Cmb_Value.BackColor = System.Drawing.SystemColors.Control
 		End If
 		
 Err_Handle: 
@@ -103,13 +103,22 @@ Err_Handle:
 		
 		Chk_AttrCal.CheckState = 0
 		Cmb_Tag.Enabled = False
-		Cmb_Tag.BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
+		Cmb_Tag.BackColor = System.Drawing.SystemColors.Control
 		Cmb_Value.Enabled = False
-		Cmb_Value.BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
+		Cmb_Value.BackColor = System.Drawing.SystemColors.Control
 		
 		' Fires Opt_Block_CheckedChanged, because the designer leaves every option unchecked. That
 		' handler sets the enabled state of every field.
 		Opt_Block.Checked = True
+		
+		' Mono raises Load at every ShowDialog, not only at the first, so the lists are refilled
+		' rather than added to.
+		Cmb_Func.Items.Clear()
+		Cmb_ALayer.Items.Clear()
+		Cmb_LLayer.Items.Clear()
+		Cmb_Block.Items.Clear()
+		Cmb_AEntity.Items.Clear()
+		Cmb_LEntity.Items.Clear()
 		
 		' The lists are 1-based and index 0 is not shown. Cmb_Func holds the layer list, and its
 		' selection becomes the second argument of BlockCount and AttCount.
@@ -146,30 +155,30 @@ Err_Handle:
 			If Opt_Area.Checked Then
 				
 				Cmb_Block.Enabled = False
-				Cmb_Block.BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
+				Cmb_Block.BackColor = System.Drawing.SystemColors.Control
 				Cmb_Func.Enabled = False
-				Cmb_Func.BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
+				Cmb_Func.BackColor = System.Drawing.SystemColors.Control
 				Chk_AttrCal.Enabled = False
 				
 				Cmb_Tag.Enabled = False
-				Cmb_Tag.BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
+				Cmb_Tag.BackColor = System.Drawing.SystemColors.Control
 				Cmb_Value.Enabled = False
-				Cmb_Value.BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
+				Cmb_Value.BackColor = System.Drawing.SystemColors.Control
 				
 				Cmb_AEntity.Enabled = True
-				Cmb_AEntity.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
+				Cmb_AEntity.BackColor = System.Drawing.SystemColors.Window
 				Cmb_ALayer.Enabled = True
-				Cmb_ALayer.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
+				Cmb_ALayer.BackColor = System.Drawing.SystemColors.Window
 				
 				Cmb_LEntity.Enabled = False
-				Cmb_LEntity.BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
+				Cmb_LEntity.BackColor = System.Drawing.SystemColors.Control
 				Cmb_LLayer.Enabled = False
-				Cmb_LLayer.BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
+				Cmb_LLayer.BackColor = System.Drawing.SystemColors.Control
 				
 				Txt_AFactor.Enabled = True
-				Txt_AFactor.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
+				Txt_AFactor.BackColor = System.Drawing.SystemColors.Window
 				Txt_LFactor.Enabled = False
-				Txt_LFactor.BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
+				Txt_LFactor.BackColor = System.Drawing.SystemColors.Control
 				
 			End If
 		End If
@@ -181,37 +190,37 @@ Err_Handle:
 			If Opt_Block.Checked Then
 				
 				Cmb_Block.Enabled = True
-				Cmb_Block.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
+				Cmb_Block.BackColor = System.Drawing.SystemColors.Window
 				Cmb_Func.Enabled = True
-				Cmb_Func.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
+				Cmb_Func.BackColor = System.Drawing.SystemColors.Window
 				Chk_AttrCal.Enabled = True
 				
 				If Chk_AttrCal.CheckState = 1 Then
 					Cmb_Tag.Enabled = True
-					Cmb_Tag.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
+					Cmb_Tag.BackColor = System.Drawing.SystemColors.Window
 					Cmb_Value.Enabled = True
-					Cmb_Value.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
+					Cmb_Value.BackColor = System.Drawing.SystemColors.Window
 				Else
 					Cmb_Tag.Enabled = False
-					Cmb_Tag.BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
+					Cmb_Tag.BackColor = System.Drawing.SystemColors.Control
 					Cmb_Value.Enabled = False
-					Cmb_Value.BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
+					Cmb_Value.BackColor = System.Drawing.SystemColors.Control
 				End If
 				
 				Cmb_AEntity.Enabled = False
-				Cmb_AEntity.BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
+				Cmb_AEntity.BackColor = System.Drawing.SystemColors.Control
 				Cmb_ALayer.Enabled = False
-				Cmb_ALayer.BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
+				Cmb_ALayer.BackColor = System.Drawing.SystemColors.Control
 				
 				Cmb_LEntity.Enabled = False
-				Cmb_LEntity.BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
+				Cmb_LEntity.BackColor = System.Drawing.SystemColors.Control
 				Cmb_LLayer.Enabled = False
-				Cmb_LLayer.BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
+				Cmb_LLayer.BackColor = System.Drawing.SystemColors.Control
 				
 				Txt_AFactor.Enabled = False
-				Txt_AFactor.BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
+				Txt_AFactor.BackColor = System.Drawing.SystemColors.Control
 				Txt_LFactor.Enabled = False
-				Txt_LFactor.BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
+				Txt_LFactor.BackColor = System.Drawing.SystemColors.Control
 				
 			End If
 			
@@ -224,30 +233,30 @@ Err_Handle:
 			If Opt_Length.Checked Then
 				
 				Cmb_Block.Enabled = False
-				Cmb_Block.BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
+				Cmb_Block.BackColor = System.Drawing.SystemColors.Control
 				Cmb_Func.Enabled = False
-				Cmb_Func.BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
+				Cmb_Func.BackColor = System.Drawing.SystemColors.Control
 				Chk_AttrCal.Enabled = False
 				
 				Cmb_Tag.Enabled = False
-				Cmb_Tag.BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
+				Cmb_Tag.BackColor = System.Drawing.SystemColors.Control
 				Cmb_Value.Enabled = False
-				Cmb_Value.BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
+				Cmb_Value.BackColor = System.Drawing.SystemColors.Control
 				
 				Cmb_AEntity.Enabled = False
-				Cmb_AEntity.BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
+				Cmb_AEntity.BackColor = System.Drawing.SystemColors.Control
 				Cmb_ALayer.Enabled = False
-				Cmb_ALayer.BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
+				Cmb_ALayer.BackColor = System.Drawing.SystemColors.Control
 				
 				Cmb_LEntity.Enabled = True
-				Cmb_LEntity.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
+				Cmb_LEntity.BackColor = System.Drawing.SystemColors.Window
 				Cmb_LLayer.Enabled = True
-				Cmb_LLayer.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
+				Cmb_LLayer.BackColor = System.Drawing.SystemColors.Window
 				
 				Txt_AFactor.Enabled = False
-				Txt_AFactor.BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
+				Txt_AFactor.BackColor = System.Drawing.SystemColors.Control
 				Txt_LFactor.Enabled = True
-				Txt_LFactor.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
+				Txt_LFactor.BackColor = System.Drawing.SystemColors.Window
 				
 			End If
 			
@@ -395,9 +404,9 @@ Err_Handle:
 			If AttFormulaParse(Formula, BlkName, FuncName, TagName, ValueStr) Then
 				
 				Cmb_Tag.Enabled = True
-				Cmb_Tag.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
+				Cmb_Tag.BackColor = System.Drawing.SystemColors.Window
 				Cmb_Value.Enabled = True
-				Cmb_Value.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
+				Cmb_Value.BackColor = System.Drawing.SystemColors.Window
 				
 				Cmb_Block.Text = BlkName
 				Cmb_Func.Text = FuncName

@@ -361,7 +361,7 @@ ErrHandler:
 		' acts. eventSender.Checked is late bound under Option Strict Off.
 		If eventSender.Checked Then
 			Txt_LineClrIndex.Enabled = True
-			Txt_LineClrIndex.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
+			Txt_LineClrIndex.BackColor = System.Drawing.SystemColors.Window
 			Cmd_LineClr.Enabled = True
 			LineColorOpt = 2
 		End If
@@ -370,7 +370,7 @@ ErrHandler:
 	Private Sub Opt_LineClrByExcel_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Opt_LineClrByExcel.CheckedChanged
 		If eventSender.Checked Then
 			Txt_LineClrIndex.Enabled = False
-			Txt_LineClrIndex.BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
+			Txt_LineClrIndex.BackColor = System.Drawing.SystemColors.Control
 			Cmd_LineClr.Enabled = False
 			LineColorOpt = 1
 		End If
@@ -379,7 +379,7 @@ ErrHandler:
 	Private Sub Opt_LineClrByLayer_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Opt_LineClrByLayer.CheckedChanged
 		If eventSender.Checked Then
 			Txt_LineClrIndex.Enabled = False
-			Txt_LineClrIndex.BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
+			Txt_LineClrIndex.BackColor = System.Drawing.SystemColors.Control
 			Cmd_LineClr.Enabled = False
 			LineColorOpt = 0
 		End If
@@ -388,7 +388,7 @@ ErrHandler:
 	Private Sub Opt_TxtClrByAcad_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Opt_TxtClrByAcad.CheckedChanged
 		If eventSender.Checked Then
 			Txt_TxtClrIndex.Enabled = True
-			Txt_TxtClrIndex.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
+			Txt_TxtClrIndex.BackColor = System.Drawing.SystemColors.Window
 			Cmd_TxtClr.Enabled = True
 			TextColorOpt = 2
 		End If
@@ -397,7 +397,7 @@ ErrHandler:
 	Private Sub Opt_TxtClrByExcel_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Opt_TxtClrByExcel.CheckedChanged
 		If eventSender.Checked Then
 			Txt_TxtClrIndex.Enabled = False
-			Txt_TxtClrIndex.BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
+			Txt_TxtClrIndex.BackColor = System.Drawing.SystemColors.Control
 			Cmd_TxtClr.Enabled = False
 			TextColorOpt = 1
 		End If
@@ -406,7 +406,7 @@ ErrHandler:
 	Private Sub Opt_TxtClrByLayer_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Opt_TxtClrByLayer.CheckedChanged
 		If eventSender.Checked Then
 			Txt_TxtClrIndex.Enabled = False
-			Txt_TxtClrIndex.BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
+			Txt_TxtClrIndex.BackColor = System.Drawing.SystemColors.Control
 			Cmd_TxtClr.Enabled = False
 			TextColorOpt = 0
 		End If

@@ -291,9 +291,9 @@ Err_Handle:
     Private Sub Opt_LineClrByLayer_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Opt_LineClrByLayer.CheckedChanged
         If eventSender.Checked Then
             Txt_LineClrIndex.Enabled = False
-            ' &H8000000F is the system button-face colour; &H80000005, used below, is the window
-            ' background. Together they show a field as greyed or editable.
-            Txt_LineClrIndex.BackColor = ColorTranslator.FromOle(&H8000000F)
+            ' The system button-face colour; the window background, used below. Together they
+            ' show a field as greyed or editable.
+            Txt_LineClrIndex.BackColor = System.Drawing.SystemColors.Control
             Cmd_LineClr.Enabled = False
             LineColorOpt = 0
         End If
@@ -301,7 +301,7 @@ Err_Handle:
     Private Sub Opt_LineClrByExcel_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Opt_LineClrByExcel.CheckedChanged
         If eventSender.Checked Then
             Txt_LineClrIndex.Enabled = False
-            Txt_LineClrIndex.BackColor = ColorTranslator.FromOle(&H8000000F)
+            Txt_LineClrIndex.BackColor = System.Drawing.SystemColors.Control
             Cmd_LineClr.Enabled = False
             LineColorOpt = 1
         End If
@@ -309,21 +309,21 @@ Err_Handle:
     Private Sub Opt_LineClrByAcad_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Opt_LineClrByAcad.CheckedChanged
         If eventSender.Checked Then
             Txt_LineClrIndex.Enabled = True
-            Txt_LineClrIndex.BackColor = ColorTranslator.FromOle(&H80000005)
+            Txt_LineClrIndex.BackColor = System.Drawing.SystemColors.Window
             Cmd_LineClr.Enabled = True
             LineColorOpt = 2
         End If
     End Sub
     Private Sub Opt_LineClrByLineWeight_Click()
         Txt_LineClrIndex.Enabled = True
-        Txt_LineClrIndex.BackColor = ColorTranslator.FromOle(&H8000000F)
+        Txt_LineClrIndex.BackColor = System.Drawing.SystemColors.Control
         Cmd_LineClr.Enabled = False
         LineColorOpt = 3
     End Sub
     Private Sub Opt_TxtClrByLayer_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Opt_TxtClrByLayer.CheckedChanged
         If eventSender.Checked Then
             Txt_TxtClrIndex.Enabled = False
-            Txt_TxtClrIndex.BackColor = ColorTranslator.FromOle(&H8000000F)
+            Txt_TxtClrIndex.BackColor = System.Drawing.SystemColors.Control
             Cmd_TxtClr.Enabled = False
             TextColorOpt = 0
         End If
@@ -331,7 +331,7 @@ Err_Handle:
     Private Sub Opt_TxtClrByExcel_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Opt_TxtClrByExcel.CheckedChanged
         If eventSender.Checked Then
             Txt_TxtClrIndex.Enabled = False
-            Txt_TxtClrIndex.BackColor = ColorTranslator.FromOle(&H8000000F)
+            Txt_TxtClrIndex.BackColor = System.Drawing.SystemColors.Control
             Cmd_TxtClr.Enabled = False
             TextColorOpt = 1
         End If
@@ -339,7 +339,7 @@ Err_Handle:
     Private Sub Opt_TxtClrByAcad_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Opt_TxtClrByAcad.CheckedChanged
         If eventSender.Checked Then
             Txt_TxtClrIndex.Enabled = True
-            Txt_TxtClrIndex.BackColor = ColorTranslator.FromOle(&H80000005)
+            Txt_TxtClrIndex.BackColor = System.Drawing.SystemColors.Window
             Cmd_TxtClr.Enabled = True
             TextColorOpt = 2
         End If
@@ -347,7 +347,7 @@ Err_Handle:
 
     Private Sub Opt_TxtClrByFontStyle_Click()
         Txt_TxtClrIndex.Enabled = False
-        Txt_TxtClrIndex.BackColor = ColorTranslator.FromOle(&H8000000F)
+        Txt_TxtClrIndex.BackColor = System.Drawing.SystemColors.Control
         Cmd_TxtClr.Enabled = False
         TextColorOpt = 3
     End Sub

@@ -125,13 +125,22 @@ Namespace ExcelHost
                         item.Enabled = ctl.Enabled
                         item.ToolTipText = ctl.TooltipText
                         Dim button As CommandBarButton = TryCast(ctl, CommandBarButton)
-                        If button IsNot Nothing Then AddHandler item.Click, Sub() button.Execute()
+                        If button IsNot Nothing Then AddHandler item.Click, Sub() Execute(button)
                         strip.Items.Add(item)
                     Next
                     m_Bars.Join(strip)
                 End If
             Next
             m_Menu.Visible = m_Menu.Items.Count > 0
+        End Sub
+
+        ''' <summary>
+        ''' Runs a button's command. Mono leaves the other windows disabled when a modal dialog
+        ''' ends by hiding itself, as the add-in's dialogs do, so the window is enabled again after.
+        ''' </summary>
+        Private Sub Execute(ByVal button As CommandBarButton)
+            button.Execute()
+            Enabled = True
         End Sub
 
         Private Function MenuItem(ByVal ctl As CommandBarControl) As ToolStripMenuItem
@@ -146,7 +155,7 @@ Namespace ExcelHost
                 Next
             End If
             Dim button As CommandBarButton = TryCast(ctl, CommandBarButton)
-            If button IsNot Nothing Then AddHandler item.Click, Sub() button.Execute()
+            If button IsNot Nothing Then AddHandler item.Click, Sub() Execute(button)
             Return item
         End Function
 
