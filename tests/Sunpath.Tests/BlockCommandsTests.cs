@@ -168,5 +168,29 @@ namespace Sunpath.Tests
             Assert.Equal("11:00", atts["CZAS_KON_I"]);
             Assert.Equal("8", atts["OPCJE"]);
         }
+
+        [Fact]
+        public void DraggedEndPointerOfALockedRulerTakesTheStartAlong()
+        {
+            Run("LSIBL", c => c.InsertBlockLin(), "0,0");
+            Sunpath env = Environment;
+            ObjectId id = References(Sunpath.BLOCK_NAME).Single().ObjectId;
+            Host.SetImpliedSelection(doc, References(Sunpath.BLOCK_NAME));
+            env.SetLock(1, true);
+            // a grip drag of the first end pointer to the sun's direction at 12:00
+            Host.RaiseCommandWillStart(doc, "GRIP_STRETCH");
+            using (Transaction tr = doc.Database.TransactionManager.StartTransaction())
+            {
+                BlockReference br = (BlockReference)tr.GetObject(id, OpenMode.ForWrite);
+                foreach (DynamicBlockReferenceProperty p in br.DynamicBlockReferencePropertyCollection)
+                    if (p.PropertyName == "Obr. wskazówki czas kon I")
+                        p.Value = new BlockState(env).AngleEndToRaw(Sunpath.HourToAngle(12.0, env));
+                tr.Commit();
+            }
+            Host.RaiseCommandEnded(doc, "GRIP_STRETCH");
+            Dictionary<string, string> atts = Attributes(References(Sunpath.BLOCK_NAME).Single());
+            Assert.Equal("09:00", atts["CZAS_POCZ_I"]);
+            Assert.Equal("12:00", atts["CZAS_KON_I"]);
+        }
     }
 }

@@ -1,10 +1,12 @@
+using Gscad.StandIn;
+using Gssoft.Gscad.ApplicationServices;
 using PL.Symeza;
 using Xunit;
 
 namespace Sunpath.Tests
 {
     /// <summary>
-    /// Custom locations kept in the registry (issue 6).
+    /// Custom locations kept in the registry, settings kept in the drawing (issue 6).
     /// </summary>
     [Collection("Sunpath")]
     public class RegistryTests
@@ -28,6 +30,27 @@ namespace Sunpath.Tests
             GeographicLocation.Remove(back);
             Sunpath.RestoreCustomLocations();
             Assert.False(GeographicLocation.Cities.ContainsKey("Testowo"));
+        }
+
+        [Fact]
+        public void DrawingOpensWithTheSettingsSavedInIt()
+        {
+            Host.Commands.ExternalReader = () => null;
+            Document doc = Host.NewDocument();
+            Sunpath env = new Sunpath();
+            env.city = GeographicLocation.Cities["Kraków"];
+            env.SetHoursRange(true);
+            env.SetMinimalSunTime(90);
+            env.wiosna = false;
+            env.StoreEnvironmentToDatabase(doc.Database);
+
+            Sunpath back = new Sunpath();
+            Assert.Equal("Kraków", back.city.City);
+            Assert.Equal(8.0, back.GetScaleStartHour());
+            Assert.Equal(90.0, back.min_czas_naslonecznienia);
+            // September: the ruler's hours are in summer time
+            Assert.Equal(Sunpath.AngleToHour(0, env) + Sunpath.TimeOffset(env.TimeEquationYear, false, env.dlugosc_geogr)
+                - Sunpath.TimeOffset(env.TimeEquationYear, true, env.dlugosc_geogr), Sunpath.AngleToHour(0, back), 9);
         }
     }
 }
