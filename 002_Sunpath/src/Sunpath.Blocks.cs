@@ -212,20 +212,7 @@ namespace Sunpath
         internal void SetNorthDirection(double northDeg)
         {
             new_north_rotation = -northDeg;
-            Document doc = Application.DocumentManager.MdiActiveDocument;
-            if (doc == null)
-                return;
-            ObjectIdCollection rulers;
-            using (doc.LockDocument())
-            using (Transaction tr = doc.Database.TransactionManager.StartTransaction())
-            {
-                rulers = BlockUtilities.GetDynamicBlocksByName(BLOCK_NAME, tr);
-                tr.Commit();
-            }
-            List<ObjectId> ids = new List<ObjectId>();
-            foreach (ObjectId id in rulers)
-                ids.Add(id);
-            ChangeBlocks(ids, (br, tr) =>
+            ChangeBlocks(AllRulers(), (br, tr) =>
             {
                 br.Rotation = NorthRotation();
                 BlockState state = new BlockState(br, tr, this);
@@ -240,18 +227,7 @@ namespace Sunpath
         {
             skala = scale;
             rozmiar_linijki = skala * 3.0 / wspolczynnik_konwersji_skali;
-            Document doc = Application.DocumentManager.MdiActiveDocument;
-            if (doc == null)
-                return;
-            List<ObjectId> ids = new List<ObjectId>();
-            using (doc.LockDocument())
-            using (Transaction tr = doc.Database.TransactionManager.StartTransaction())
-            {
-                foreach (ObjectId id in BlockUtilities.GetDynamicBlocksByName(BLOCK_NAME, tr))
-                    ids.Add(id);
-                tr.Commit();
-            }
-            ChangeBlocks(ids, (br, tr) => br.ScaleFactors = new Scale3d(rozmiar_linijki));
+            ChangeBlocks(AllRulers(), (br, tr) => br.ScaleFactors = new Scale3d(rozmiar_linijki));
         }
 
         #endregion
@@ -264,6 +240,25 @@ namespace Sunpath
         double NorthRotation()
         {
             return -new_north_rotation * Math.PI / 180.0;
+        }
+
+        /// <summary>
+        /// The rulers in the active drawing.
+        /// </summary>
+        List<ObjectId> AllRulers()
+        {
+            List<ObjectId> ids = new List<ObjectId>();
+            Document doc = Application.DocumentManager.MdiActiveDocument;
+            if (doc == null)
+                return ids;
+            using (doc.LockDocument())
+            using (Transaction tr = doc.Database.TransactionManager.StartTransaction())
+            {
+                foreach (ObjectId id in BlockUtilities.GetDynamicBlocksByName(BLOCK_NAME, tr))
+                    ids.Add(id);
+                tr.Commit();
+            }
+            return ids;
         }
 
         void SetUcsRotation(Editor ed)

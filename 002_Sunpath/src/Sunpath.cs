@@ -304,9 +304,14 @@ namespace Sunpath
             return true;
         }
 
+        /// <summary>
+        /// The range of hours the sun time is counted in (7-17 or 8-16); the rulers' sun time
+        /// (CZAS_NAS) follows it.
+        /// </summary>
         internal void SetHoursRange(bool hours8_16)
         {
             zakres_godzin_8_16 = hours8_16;
+            ChangeBlocks(AllRulers(), (br, tr) => new BlockState(br, tr, this).SetBlock(br, tr));
         }
 
         internal void SetMinimalSunTime(int minutes)

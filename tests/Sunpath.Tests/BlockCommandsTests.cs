@@ -192,5 +192,14 @@ namespace Sunpath.Tests
             Assert.Equal("09:00", atts["CZAS_POCZ_I"]);
             Assert.Equal("12:00", atts["CZAS_KON_I"]);
         }
+
+        [Fact]
+        public void SunTimeOfTheRulersIsCountedWithinTheHoursRange()
+        {
+            Run("LSIBL", c => c.InsertBlockLin(), "0,0");
+            Environment.SetHoursRange(true);
+            // 07:00-10:00 counts from 08:00 only
+            Assert.Equal("02:00", Attributes(References(Sunpath.BLOCK_NAME).Single())["CZAS_NAS"]);
+        }
     }
 }
