@@ -50,6 +50,11 @@ namespace Sunpath
         /// UpdateTimeRules.
         /// </summary>
         double time_offset;
+        /// <summary>
+        /// The longitude time_offset was worked out for (in solar time not the city's, which the
+        /// palette puts back into dlugosc_geogr when it shows the location); kept in the drawing.
+        /// </summary>
+        double rules_longitude;
 
         internal double min_czas_naslonecznienia = 180;
         internal bool zakres_godzin_8_16 = false;
@@ -189,6 +194,7 @@ namespace Sunpath
         /// </summary>
         internal void UpdateTimeRules()
         {
+            rules_longitude = dlugosc_geogr;
             if (mergeEquinox)
             {
                 time_offset = (TimeOffset(TimeEquationYear, true, dlugosc_geogr) + TimeOffset(TimeEquationYear, false, dlugosc_geogr)) / 2;
@@ -519,7 +525,7 @@ namespace Sunpath
                     new TypedValue((int)DxfCode.Real, city.Latitude),
                     new TypedValue((int)DxfCode.Real, city.Longitude),
                     new TypedValue((int)DxfCode.Real, szerokosc_geogr),
-                    new TypedValue((int)DxfCode.Real, dlugosc_geogr),
+                    new TypedValue((int)DxfCode.Real, rules_longitude),
                     new TypedValue((int)DxfCode.Int16, (short)(official ? 1 : 0)),
                     new TypedValue((int)DxfCode.Int16, (short)(wiosna ? 1 : 0)),
                     new TypedValue((int)DxfCode.Int16, (short)(mergeEquinox ? 1 : 0)),

@@ -52,5 +52,24 @@ namespace Sunpath.Tests
             Assert.Equal(Sunpath.AngleToHour(0, env) + Sunpath.TimeOffset(env.TimeEquationYear, false, env.dlugosc_geogr)
                 - Sunpath.TimeOffset(env.TimeEquationYear, true, env.dlugosc_geogr), Sunpath.AngleToHour(0, back), 9);
         }
+
+        [Fact]
+        public void DrawingSavedInSolarTimeOpensInSolarTime()
+        {
+            Host.Commands.ExternalReader = () => null;
+            Document doc = Host.NewDocument();
+            Sunpath env = new Sunpath();
+            env.official = false;
+            using (Gssoft.Gscad.DatabaseServices.Transaction tr = doc.Database.TransactionManager.StartTransaction())
+            {
+                // as the palette does for solar time: the 17th meridian's correction
+                env.SetCoordsWithdAskDlg(env.city.Latitude, 16.9185, true, tr, 2015, 1);
+                tr.Commit();
+            }
+            // showing the location puts the city's longitude back
+            env.dlugosc_geogr = env.city.Longitude;
+            env.StoreEnvironmentToDatabase(doc.Database);
+            Assert.Equal(12.0, Sunpath.AngleToHour(0, new Sunpath()), 1);
+        }
     }
 }
