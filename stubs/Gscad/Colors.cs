@@ -4,7 +4,7 @@ using System;
 
 namespace Gssoft.Gscad.Colors
 {
-    public enum ColorMethod { ByLayer = 192, ByBlock = 193, ByColor = 194, ByAci = 195, ByPen = 196, Foreground = 197, None = 200 }
+    internal enum ColorMethod { ByLayer = 192, ByBlock = 193, ByColor = 194, ByAci = 195, ByPen = 196, Foreground = 197, None = 200 }
 
     public sealed class Color
     {
@@ -12,24 +12,21 @@ namespace Gssoft.Gscad.Colors
         {
             ColorMethod = method; ColorIndex = index; Red = r; Green = g; Blue = b;
         }
-        public ColorMethod ColorMethod { get; }
+        internal ColorMethod ColorMethod { get; }
         /// <summary>The index; a true colour gives the nearest of the basic seven.</summary>
-        public short ColorIndex { get; }
-        public byte Red { get; }
-        public byte Green { get; }
-        public byte Blue { get; }
-        public bool IsByLayer => ColorMethod == ColorMethod.ByLayer;
-        public bool IsByBlock => ColorMethod == ColorMethod.ByBlock;
-        public bool IsByAci => ColorMethod == ColorMethod.ByAci;
-        public bool IsByColor => ColorMethod == ColorMethod.ByColor;
-        public System.Drawing.Color ColorValue => System.Drawing.Color.FromArgb(Red, Green, Blue);
+        internal short ColorIndex { get; }
+        internal byte Red { get; }
+        internal byte Green { get; }
+        internal byte Blue { get; }
+        internal bool IsByLayer => ColorMethod == ColorMethod.ByLayer;
+        internal bool IsByBlock => ColorMethod == ColorMethod.ByBlock;
+        internal bool IsByAci => ColorMethod == ColorMethod.ByAci;
+        internal bool IsByColor => ColorMethod == ColorMethod.ByColor;
 
         public static Color FromRgb(byte red, byte green, byte blue) =>
             new Color(ColorMethod.ByColor, Nearest(red, green, blue), red, green, blue);
 
-        public static Color FromColor(System.Drawing.Color c) => FromRgb(c.R, c.G, c.B);
-
-        public static Color FromColorIndex(ColorMethod colorMethod, short colorIndex)
+        internal static Color FromColorIndex(ColorMethod colorMethod, short colorIndex)
         {
             if (colorIndex == 256 || colorMethod == ColorMethod.ByLayer) return new Color(ColorMethod.ByLayer, 256, 255, 255, 255);
             if (colorIndex == 0 || colorMethod == ColorMethod.ByBlock) return new Color(ColorMethod.ByBlock, 0, 255, 255, 255);
@@ -79,9 +76,5 @@ namespace Gssoft.Gscad.Colors
             return best;
         }
 
-        public override string ToString() =>
-            IsByLayer ? "BYLAYER" : IsByBlock ? "BYBLOCK" : IsByColor ? Red + "," + Green + "," + Blue : ColorIndex.ToString();
-        public override bool Equals(object obj) => obj is Color c && c.ColorMethod == ColorMethod && c.ColorIndex == ColorIndex && c.Red == Red && c.Green == Green && c.Blue == Blue;
-        public override int GetHashCode() => ColorIndex ^ (Red << 16) ^ (Green << 8) ^ Blue;
     }
 }

@@ -1,9 +1,9 @@
 // Stand-in for the GstarCAD .NET API, namespace Gssoft.Gscad.EditorInput: the editor of a
 // document, which writes messages to the command line and answers its prompts from typed lines
 // (see Gscad.StandIn.CommandLine): points "x,y[,z]" (or "@dx,dy" from the base point), numbers,
-// keywords (whole name or unique start), strings, entities and selections by handle. An empty
-// line is Enter (a default value or None where the prompt allows it, else Cancel); "*cancel*" or
-// the end of input is Cancel.
+// entities and selections by handle. An empty line is Enter (the default value, or None where the
+// prompt allows it, else Cancel); "*cancel*" or the end of input is Cancel. Wrong input is
+// refused with a message and asked for again.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -18,70 +18,14 @@ using Gscad.StandIn;
 
 namespace Gssoft.Gscad.EditorInput
 {
-    public enum PromptStatus { None = 5000, Modeless = 5027, Other = 5028, OK = 5100, Keyword = -5005, Cancel = -5002, Error = -5001 }
-
-    public class Keyword
-    {
-        internal Keyword(string global, string local, string display) { GlobalName = global; LocalName = local; DisplayName = display; }
-        public string GlobalName { get; set; }
-        public string LocalName { get; set; }
-        public string DisplayName { get; set; }
-        public bool Enabled { get; set; } = true;
-        public bool Visible { get; set; } = true;
-    }
-
-    public class KeywordCollection : IEnumerable
-    {
-        private readonly List<Keyword> items = new List<Keyword>();
-        public void Add(string globalName) => Add(globalName, globalName, globalName);
-        public void Add(string globalName, string localName) => Add(globalName, localName, localName);
-        public void Add(string globalName, string localName, string displayName) => items.Add(new Keyword(globalName, localName, displayName));
-        public void Add(string globalName, string localName, string displayName, bool visible, bool enabled) =>
-            items.Add(new Keyword(globalName, localName, displayName) { Visible = visible, Enabled = enabled });
-        public void Clear() => items.Clear();
-        public int Count => items.Count;
-        public Keyword this[int index] => items[index];
-        public string Default { get; set; }
-        public string GetDisplayString(bool showNoDefault) =>
-            items.Count == 0 ? "" : "[" + string.Join("/", items.Where(k => k.Visible).Select(k => k.DisplayName)) + "]" +
-            (!showNoDefault && !string.IsNullOrEmpty(Default) ? " <" + Default + ">" : "");
-        public IEnumerator GetEnumerator() => items.GetEnumerator();
-
-        /// <summary>The keyword the input names: a whole name, or the start of only one.</summary>
-        internal Keyword Match(string input)
-        {
-            var live = items.Where(k => k.Enabled).ToList();
-            Keyword k0 = live.FirstOrDefault(k => k.LocalName.Equals(input, StringComparison.OrdinalIgnoreCase) || k.GlobalName.Equals(input, StringComparison.OrdinalIgnoreCase)
-                || ("_" + k.GlobalName).Equals(input, StringComparison.OrdinalIgnoreCase));
-            if (k0 != null) return k0;
-            var starts = live.Where(k => k.LocalName.StartsWith(input, StringComparison.OrdinalIgnoreCase)).ToList();
-            return starts.Count == 1 ? starts[0] : null;
-        }
-    }
+    public enum PromptStatus { None = 5000, OK = 5100, Cancel = -5002, Error = -5001 }
 
     public abstract class PromptOptions
     {
         protected PromptOptions(string message) { Message = message ?? ""; }
-        public string Message { get; set; }
-        public KeywordCollection Keywords { get; } = new KeywordCollection();
-        public bool AppendKeywordsToMessage { get; set; } = true;
-        public bool IsReadOnly => false;
+        internal string Message { get; }
 
-        /// <summary>Message with keywords in brackets, e.g. "Pick [Yes/No]", and the keywords' global names.</summary>
-        public void SetMessageAndKeywords(string messageAndKeywords, string globalKeywords)
-        {
-            Match m = Regex.Match(messageAndKeywords, @"\[([^\]]*)\]");
-            Message = messageAndKeywords;
-            AppendKeywordsToMessage = false;
-            if (!m.Success) return;
-            string[] locals = m.Groups[1].Value.Split('/');
-            string[] globals = (globalKeywords ?? "").Split(new[] { ' ' }, StringSplitOptions.RemoveEmptyEntries);
-            Keywords.Clear();
-            for (int i = 0; i < locals.Length; i++)
-                Keywords.Add(i < globals.Length ? globals[i] : locals[i], locals[i], locals[i]);
-        }
-
-        internal virtual string FullMessage => Colon(Message, AppendKeywordsToMessage && Keywords.Count > 0 ? " " + Keywords.GetDisplayString(false) : "");
+        internal virtual string FullMessage => Colon(Message, "");
 
         /// <summary>The message with the extra text put before its closing colon (a colon is added when it has none).</summary>
         internal static string Colon(string message, string extra)
@@ -95,135 +39,80 @@ namespace Gssoft.Gscad.EditorInput
     public class PromptPointOptions : PromptOptions
     {
         public PromptPointOptions(string message) : base(message) { }
-        public PromptPointOptions(string messageAndKeywords, string globalKeywords) : base(messageAndKeywords) { SetMessageAndKeywords(messageAndKeywords, globalKeywords); }
-        public bool AllowNone { get; set; }
-        public bool UseBasePoint { get; set; }
-        public Point3d BasePoint { get; set; }
-        public bool UseDashedLine { get; set; }
-        public bool AllowArbitraryInput { get; set; }
-        public bool LimitsChecked { get; set; }
+        public bool UseBasePoint { internal get; set; }
+        public Point3d BasePoint { internal get; set; }
     }
 
     public abstract class PromptNumericalOptions : PromptOptions
     {
         protected PromptNumericalOptions(string message) : base(message) { }
-        public bool AllowNone { get; set; }
-        public bool AllowZero { get; set; } = true;
-        public bool AllowNegative { get; set; } = true;
-        public bool AllowArbitraryInput { get; set; }
-        public bool UseDefaultValue { get; set; }
+        public bool AllowNone { internal get; set; }
+        public bool AllowZero { internal get; set; } = true;
+        public bool AllowNegative { internal get; set; } = true;
+        public bool UseDefaultValue { internal get; set; }
+        internal abstract string DefaultText { get; }
+        internal override string FullMessage => UseDefaultValue ? Colon(Message, " <" + DefaultText + ">") : base.FullMessage;
     }
 
     public class PromptDoubleOptions : PromptNumericalOptions
     {
         public PromptDoubleOptions(string message) : base(message) { }
-        public double DefaultValue { get; set; }
-        internal override string FullMessage => UseDefaultValue ? WithDefault(base.FullMessage, DefaultValue.ToString(CultureInfo.InvariantCulture)) : base.FullMessage;
-        internal static string WithDefault(string msg, string def) => Colon(msg, " <" + def + ">");
-    }
-
-    public class PromptDistanceOptions : PromptDoubleOptions
-    {
-        public PromptDistanceOptions(string message) : base(message) { }
-        public bool UseBasePoint { get; set; }
-        public Point3d BasePoint { get; set; }
-        public bool Only2d { get; set; }
-        public bool UseDashedLine { get; set; }
-    }
-
-    public class PromptAngleOptions : PromptDoubleOptions
-    {
-        public PromptAngleOptions(string message) : base(message) { }
-        public bool UseBasePoint { get; set; }
-        public Point3d BasePoint { get; set; }
+        public double DefaultValue { internal get; set; }
+        internal override string DefaultText => DefaultValue.ToString(CultureInfo.InvariantCulture);
     }
 
     public class PromptIntegerOptions : PromptNumericalOptions
     {
         public PromptIntegerOptions(string message) : base(message) { }
-        public int DefaultValue { get; set; }
-        public int LowerLimit { get; set; } = int.MinValue;
-        public int UpperLimit { get; set; } = int.MaxValue;
-        internal override string FullMessage => UseDefaultValue ? PromptDoubleOptions.WithDefault(base.FullMessage, DefaultValue.ToString(CultureInfo.InvariantCulture)) : base.FullMessage;
-    }
-
-    public class PromptKeywordOptions : PromptOptions
-    {
-        public PromptKeywordOptions(string message) : base(message) { }
-        public PromptKeywordOptions(string messageAndKeywords, string globalKeywords) : base(messageAndKeywords) { SetMessageAndKeywords(messageAndKeywords, globalKeywords); }
-        public bool AllowNone { get; set; }
-        public bool AllowArbitraryInput { get; set; }
-    }
-
-    public class PromptStringOptions : PromptOptions
-    {
-        public PromptStringOptions(string message) : base(message) { }
-        public bool AllowSpaces { get; set; }
-        public string DefaultValue { get; set; } = "";
-        public bool UseDefaultValue { get; set; }
-        internal override string FullMessage => UseDefaultValue ? PromptDoubleOptions.WithDefault(base.FullMessage, DefaultValue) : base.FullMessage;
+        public int DefaultValue { internal get; set; }
+        internal override string DefaultText => DefaultValue.ToString(CultureInfo.InvariantCulture);
     }
 
     public class PromptEntityOptions : PromptOptions
     {
         private readonly List<KeyValuePair<Type, bool>> allowed = new List<KeyValuePair<Type, bool>>();
-        internal string RejectMessage = "\nObject of wrong type.";
+        private string rejectMessage = "\nObject of wrong type.";
         public PromptEntityOptions(string message) : base(message) { }
-        public PromptEntityOptions(string messageAndKeywords, string globalKeywords) : base(messageAndKeywords) { SetMessageAndKeywords(messageAndKeywords, globalKeywords); }
-        public bool AllowNone { get; set; }
-        public bool AllowObjectOnLockedLayer { get; set; }
-        public void SetRejectMessage(string message) => RejectMessage = message;
+        public void SetRejectMessage(string message) => rejectMessage = message;
         public void AddAllowedClass(Type type, bool match) => allowed.Add(new KeyValuePair<Type, bool>(type, match));
-        public void RemoveAllowedClass(Type type) => allowed.RemoveAll(a => a.Key == type);
+        internal string RejectMessage => rejectMessage;
         internal bool Allows(DBObject o) =>
             allowed.Count == 0 || allowed.Any(a => a.Value ? o.GetType() == a.Key : a.Key.IsInstanceOfType(o));
     }
 
     public class PromptSelectionOptions
     {
-        public string MessageForAdding { get; set; } = "Select objects";
-        public string MessageForRemoval { get; set; } = "Remove objects";
-        public bool SingleOnly { get; set; }
-        public bool SinglePickInSpace { get; set; }
-        public bool AllowDuplicates { get; set; }
-        public bool RejectObjectsFromNonCurrentSpace { get; set; }
-        public bool RejectObjectsOnLockedLayers { get; set; }
-        public bool RejectPaperspaceViewport { get; set; }
-        public bool SelectEverythingInAperture { get; set; }
-        public KeywordCollection Keywords { get; } = new KeywordCollection();
+        public string MessageForAdding { internal get; set; } = "Select objects";
     }
 
     public class PromptResult
     {
-        internal PromptResult(PromptStatus status, string stringResult) { Status = status; StringResult = stringResult; }
+        internal PromptResult(PromptStatus status) { Status = status; }
         public PromptStatus Status { get; }
-        public string StringResult { get; }
-        public override string ToString() => "(" + Status + "," + StringResult + ")";
     }
 
     public class PromptPointResult : PromptResult
     {
-        internal PromptPointResult(PromptStatus status, string s, Point3d value) : base(status, s) { Value = value; }
+        internal PromptPointResult(PromptStatus status, Point3d value) : base(status) { Value = value; }
         public Point3d Value { get; }
     }
 
     public class PromptDoubleResult : PromptResult
     {
-        internal PromptDoubleResult(PromptStatus status, string s, double value) : base(status, s) { Value = value; }
+        internal PromptDoubleResult(PromptStatus status, double value) : base(status) { Value = value; }
         public double Value { get; }
     }
 
     public class PromptIntegerResult : PromptResult
     {
-        internal PromptIntegerResult(PromptStatus status, string s, int value) : base(status, s) { Value = value; }
+        internal PromptIntegerResult(PromptStatus status, int value) : base(status) { Value = value; }
         public int Value { get; }
     }
 
     public class PromptEntityResult : PromptResult
     {
-        internal PromptEntityResult(PromptStatus status, string s, ObjectId id, Point3d picked) : base(status, s) { ObjectId = id; PickedPoint = picked; }
+        internal PromptEntityResult(PromptStatus status, ObjectId id) : base(status) { ObjectId = id; }
         public ObjectId ObjectId { get; }
-        public Point3d PickedPoint { get; }
     }
 
     public class PromptSelectionResult
@@ -233,40 +122,34 @@ namespace Gssoft.Gscad.EditorInput
         public SelectionSet Value { get; }
     }
 
-    public enum SelectionMethod { NonGraphical = 0, PickPoint = 1, Window = 2, Crossing = 3, Fence = 4, SubEntity = 5, Unavailable = 6 }
-
     public class SelectedObject
     {
         internal SelectedObject(ObjectId id) { ObjectId = id; }
         public ObjectId ObjectId { get; }
-        public SelectionMethod SelectionMethod => SelectionMethod.NonGraphical;
     }
 
     public class SelectionSet : IEnumerable
     {
         private readonly List<SelectedObject> items;
         internal SelectionSet(IEnumerable<ObjectId> ids) { items = ids.Select(i => new SelectedObject(i)).ToList(); }
-        public static SelectionSet FromObjectIds(ObjectId[] ids) => new SelectionSet(ids);
         public int Count => items.Count;
-        public SelectedObject this[int index] => items[index];
         public ObjectId[] GetObjectIds() => items.Select(i => i.ObjectId).ToArray();
         public IEnumerator GetEnumerator() => items.GetEnumerator();
     }
 
     /// <summary>
     /// Filter of a selection: group 0 entity type ("LWPOLYLINE", "INSERT"...), 2 block name, 8
-    /// layer, 62 colour index; text values may hold several patterns separated by commas, with *
-    /// and ? wildcards. Conditions of different groups must all hold; -4 operators are not read.
+    /// layer; text values may hold several patterns separated by commas, with * and ? wildcards.
+    /// Conditions of different groups must all hold.
     /// </summary>
     public class SelectionFilter
     {
         private readonly TypedValue[] values;
         public SelectionFilter(TypedValue[] value) { values = value ?? new TypedValue[0]; }
-        public TypedValue[] GetFilter() => values;
 
         internal bool Matches(DBObject o)
         {
-            foreach (var g in values.Where(v => v.TypeCode != -4).GroupBy(v => v.TypeCode))
+            foreach (var g in values.GroupBy(v => v.TypeCode))
             {
                 string actual;
                 switch (g.Key)
@@ -274,7 +157,6 @@ namespace Gssoft.Gscad.EditorInput
                     case 0: actual = o.GetRXClass().DxfName; break;
                     case 2: actual = (o as BlockReference)?.Name; break;
                     case 8: actual = (o as Entity)?.Layer; break;
-                    case 62: actual = (o as Entity)?.ColorIndex.ToString(CultureInfo.InvariantCulture); break;
                     default: continue;
                 }
                 if (actual == null || !g.Any(v => Wild(Convert.ToString(v.Value, CultureInfo.InvariantCulture), actual))) return false;
@@ -294,60 +176,40 @@ namespace Gssoft.Gscad.EditorInput
 
         internal Editor(Document document) { this.document = document; }
 
-        public Document Document => document;
-        public Matrix3d CurrentUserCoordinateSystem { get; set; } = Matrix3d.Identity;
-        public bool IsQuiescent => Host.Commands.CurrentCommand == null;
+        /// <summary>The user coordinate system: the world one (the stand-in has no other).</summary>
+        public Matrix3d CurrentUserCoordinateSystem => Matrix3d.Identity;
 
         public void WriteMessage(string message) => Host.Out.Write(message);
-        public void WriteMessage(string message, params object[] parameter) => Host.Out.Write(string.Format(message, parameter));
-        public void Regen() { }
-        public void UpdateScreen() { }
-        public void PostCommandPrompt() { }
 
-        private enum Kind { Value, Enter, Cancel, Keyword }
+        private enum Kind { Value, Enter, Cancel }
 
-        /// <summary>Reads one answer; UI lines are run by the host while waiting.</summary>
-        private Kind Read(PromptOptions opts, string message, out string text, out Keyword keyword)
+        /// <summary>Reads one answer (UI lines are run by the host meanwhile).</summary>
+        private static Kind Read(string message, out string text)
         {
-            keyword = null;
             text = Host.Commands.ReadInput(message);
             if (text == null || text.Trim().Equals("*cancel*", StringComparison.OrdinalIgnoreCase)) return Kind.Cancel;
             text = text.Trim();
-            if (text.Length == 0) return Kind.Enter;
-            if (opts != null && opts.Keywords.Count > 0)
-            {
-                keyword = opts.Keywords.Match(text);
-                if (keyword != null) return Kind.Keyword;
-            }
-            return Kind.Value;
+            return text.Length == 0 ? Kind.Enter : Kind.Value;
         }
 
         private void Invalid(string what) => WriteMessage("\n" + what);
 
-        public PromptPointResult GetPoint(string message) => GetPoint(new PromptPointOptions(message));
         public PromptPointResult GetPoint(PromptPointOptions options)
         {
             while (true)
             {
-                switch (Read(options, options.FullMessage, out string text, out Keyword kw))
-                {
-                    case Kind.Cancel: return new PromptPointResult(PromptStatus.Cancel, "", Point3d.Origin);
-                    case Kind.Enter:
-                        if (options.AllowNone) return new PromptPointResult(PromptStatus.None, "", Point3d.Origin);
-                        return new PromptPointResult(PromptStatus.Cancel, "", Point3d.Origin);
-                    case Kind.Keyword: return new PromptPointResult(PromptStatus.Keyword, kw.GlobalName, Point3d.Origin);
-                }
+                Kind k = Read(options.FullMessage, out string text);
+                if (k != Kind.Value) return new PromptPointResult(PromptStatus.Cancel, Point3d.Origin);
                 if (TryPoint(text, options.UseBasePoint ? options.BasePoint : lastPoint, out Point3d p))
                 {
                     lastPoint = p;
-                    return new PromptPointResult(PromptStatus.OK, "", p);
+                    return new PromptPointResult(PromptStatus.OK, p);
                 }
-                if (options.AllowArbitraryInput) return new PromptPointResult(PromptStatus.Keyword, text, Point3d.Origin);
-                Invalid("Point or option keyword required.");
+                Invalid("Point required (x,y or x,y,z or @dx,dy).");
             }
         }
 
-        internal static bool TryPoint(string text, Point3d basePoint, out Point3d p)
+        private static bool TryPoint(string text, Point3d basePoint, out Point3d p)
         {
             p = Point3d.Origin;
             bool relative = text.StartsWith("@");
@@ -358,137 +220,61 @@ namespace Gssoft.Gscad.EditorInput
             for (int i = 0; i < parts.Length; i++)
                 if (!double.TryParse(parts[i], NumberStyles.Float, CultureInfo.InvariantCulture, out v[i])) return false;
             p = new Point3d(v[0], v[1], v[2]);
-            if (relative) p = basePoint + p.GetAsVector();
+            if (relative) p = Point3d.Add(basePoint, p.GetAsVector());
             return true;
         }
 
-        public PromptDoubleResult GetDouble(string message) => GetDouble(new PromptDoubleOptions(message));
-        public PromptDoubleResult GetDouble(PromptDoubleOptions options) => ReadDouble(options, null);
-        public PromptDoubleResult GetDistance(string message) => GetDistance(new PromptDistanceOptions(message));
-        public PromptDoubleResult GetDistance(PromptDistanceOptions options) =>
-            ReadDouble(options, t => options.UseBasePoint && TryPoint(t, options.BasePoint, out Point3d p) ? p.DistanceTo(options.BasePoint) : (double?)null);
-        public PromptDoubleResult GetAngle(string message) => GetAngle(new PromptAngleOptions(message));
-        /// <summary>An angle typed in degrees, or a point whose direction from the base point gives it; the result is in radians.</summary>
-        public PromptDoubleResult GetAngle(PromptAngleOptions options)
-        {
-            PromptDoubleResult r = ReadDouble(options, t => options.UseBasePoint && TryPoint(t, options.BasePoint, out Point3d p)
-                ? new Vector2d(p.X - options.BasePoint.X, p.Y - options.BasePoint.Y).Angle * 180 / Math.PI : (double?)null);
-            return r.Status == PromptStatus.OK ? new PromptDoubleResult(PromptStatus.OK, r.StringResult, r.Value * Math.PI / 180) : r;
-        }
-
-        private PromptDoubleResult ReadDouble(PromptDoubleOptions options, Func<string, double?> alt)
+        public PromptDoubleResult GetDouble(PromptDoubleOptions options)
         {
             while (true)
             {
-                switch (Read(options, options.FullMessage, out string text, out Keyword kw))
+                switch (Read(options.FullMessage, out string text))
                 {
-                    case Kind.Cancel: return new PromptDoubleResult(PromptStatus.Cancel, "", 0);
+                    case Kind.Cancel: return new PromptDoubleResult(PromptStatus.Cancel, 0);
                     case Kind.Enter:
-                        if (options.UseDefaultValue) return new PromptDoubleResult(PromptStatus.OK, "", options.DefaultValue);
-                        if (options.AllowNone) return new PromptDoubleResult(PromptStatus.None, "", 0);
-                        return new PromptDoubleResult(PromptStatus.Cancel, "", 0);
-                    case Kind.Keyword: return new PromptDoubleResult(PromptStatus.Keyword, kw.GlobalName, 0);
+                        if (options.UseDefaultValue) return new PromptDoubleResult(PromptStatus.OK, options.DefaultValue);
+                        return new PromptDoubleResult(options.AllowNone ? PromptStatus.None : PromptStatus.Cancel, 0);
                 }
-                double? v = double.TryParse(text, NumberStyles.Float, CultureInfo.InvariantCulture, out double d) ? d : alt?.Invoke(text);
-                if (v == null)
-                {
-                    if (options.AllowArbitraryInput) return new PromptDoubleResult(PromptStatus.Keyword, text, 0);
-                    Invalid("Requires numeric value.");
-                    continue;
-                }
-                if (!options.AllowZero && v.Value == 0) { Invalid("Value must be nonzero."); continue; }
-                if (!options.AllowNegative && v.Value < 0) { Invalid("Value must be positive."); continue; }
-                return new PromptDoubleResult(PromptStatus.OK, "", v.Value);
+                if (!double.TryParse(text, NumberStyles.Float, CultureInfo.InvariantCulture, out double v)) { Invalid("Requires numeric value."); continue; }
+                if (!options.AllowZero && v == 0) { Invalid("Value must be nonzero."); continue; }
+                if (!options.AllowNegative && v < 0) { Invalid("Value must be positive."); continue; }
+                return new PromptDoubleResult(PromptStatus.OK, v);
             }
         }
 
-        public PromptIntegerResult GetInteger(string message) => GetInteger(new PromptIntegerOptions(message));
         public PromptIntegerResult GetInteger(PromptIntegerOptions options)
         {
             while (true)
             {
-                switch (Read(options, options.FullMessage, out string text, out Keyword kw))
+                switch (Read(options.FullMessage, out string text))
                 {
-                    case Kind.Cancel: return new PromptIntegerResult(PromptStatus.Cancel, "", 0);
+                    case Kind.Cancel: return new PromptIntegerResult(PromptStatus.Cancel, 0);
                     case Kind.Enter:
-                        if (options.UseDefaultValue) return new PromptIntegerResult(PromptStatus.OK, "", options.DefaultValue);
-                        if (options.AllowNone) return new PromptIntegerResult(PromptStatus.None, "", 0);
-                        return new PromptIntegerResult(PromptStatus.Cancel, "", 0);
-                    case Kind.Keyword: return new PromptIntegerResult(PromptStatus.Keyword, kw.GlobalName, 0);
+                        if (options.UseDefaultValue) return new PromptIntegerResult(PromptStatus.OK, options.DefaultValue);
+                        return new PromptIntegerResult(options.AllowNone ? PromptStatus.None : PromptStatus.Cancel, 0);
                 }
-                if (!int.TryParse(text, NumberStyles.Integer, CultureInfo.InvariantCulture, out int v))
-                {
-                    if (options.AllowArbitraryInput) return new PromptIntegerResult(PromptStatus.Keyword, text, 0);
-                    Invalid("Requires an integer value.");
-                    continue;
-                }
+                if (!int.TryParse(text, NumberStyles.Integer, CultureInfo.InvariantCulture, out int v)) { Invalid("Requires an integer value."); continue; }
                 if (!options.AllowZero && v == 0) { Invalid("Value must be nonzero."); continue; }
                 if (!options.AllowNegative && v < 0) { Invalid("Value must be positive."); continue; }
-                if (v < options.LowerLimit || v > options.UpperLimit) { Invalid("Value out of range."); continue; }
-                return new PromptIntegerResult(PromptStatus.OK, "", v);
+                return new PromptIntegerResult(PromptStatus.OK, v);
             }
         }
 
-        public PromptResult GetKeywords(string message, params string[] globalKeywords)
-        {
-            var o = new PromptKeywordOptions(message);
-            foreach (string k in globalKeywords) o.Keywords.Add(k);
-            return GetKeywords(o);
-        }
-        public PromptResult GetKeywords(PromptKeywordOptions options)
-        {
-            while (true)
-            {
-                switch (Read(options, options.FullMessage, out string text, out Keyword kw))
-                {
-                    case Kind.Cancel: return new PromptResult(PromptStatus.Cancel, "");
-                    case Kind.Enter:
-                        if (!string.IsNullOrEmpty(options.Keywords.Default)) return new PromptResult(PromptStatus.OK, options.Keywords.Default);
-                        if (options.AllowNone) return new PromptResult(PromptStatus.None, "");
-                        return new PromptResult(PromptStatus.Cancel, "");
-                    case Kind.Keyword: return new PromptResult(PromptStatus.OK, kw.GlobalName);
-                }
-                if (options.AllowArbitraryInput) return new PromptResult(PromptStatus.OK, text);
-                Invalid("Invalid option keyword.");
-            }
-        }
-
-        public PromptResult GetString(string message) => GetString(new PromptStringOptions(message));
-        /// <summary>Enter gives the default value, or an empty string (status OK), as the host does.</summary>
-        public PromptResult GetString(PromptStringOptions options)
-        {
-            string text = Host.Commands.ReadInput(options.FullMessage);
-            if (text == null || text.Trim().Equals("*cancel*", StringComparison.OrdinalIgnoreCase)) return new PromptResult(PromptStatus.Cancel, "");
-            if (!options.AllowSpaces) text = text.Trim().Split(' ')[0];
-            if (text.Length == 0 && options.UseDefaultValue) text = options.DefaultValue;
-            return new PromptResult(PromptStatus.OK, text);
-        }
-
-        public PromptEntityResult GetEntity(string message) => GetEntity(new PromptEntityOptions(message));
         /// <summary>Answered by an entity's handle (as the host's LIST shows it) or "last".</summary>
         public PromptEntityResult GetEntity(PromptEntityOptions options)
         {
             while (true)
             {
-                switch (Read(options, options.FullMessage, out string text, out Keyword kw))
-                {
-                    case Kind.Cancel: return new PromptEntityResult(PromptStatus.Cancel, "", ObjectId.Null, Point3d.Origin);
-                    case Kind.Enter:
-                        if (options.AllowNone) return new PromptEntityResult(PromptStatus.None, "", ObjectId.Null, Point3d.Origin);
-                        return new PromptEntityResult(PromptStatus.Cancel, "", ObjectId.Null, Point3d.Origin);
-                    case Kind.Keyword: return new PromptEntityResult(PromptStatus.Keyword, kw.GlobalName, ObjectId.Null, Point3d.Origin);
-                }
+                if (Read(options.FullMessage, out string text) != Kind.Value) return new PromptEntityResult(PromptStatus.Cancel, ObjectId.Null);
                 List<Entity> found = Host.FindEntities(document.Database, text);
-                if (found == null || found.Count != 1) { Invalid("Select an object by its handle."); continue; }
+                if (found == null || found.Count != 1) { Invalid("Select one object by its handle."); continue; }
                 if (!options.Allows(found[0])) { WriteMessage(options.RejectMessage); continue; }
-                Point3d picked = found[0].DefiningPoints().FirstOrDefault();
-                return new PromptEntityResult(PromptStatus.OK, "", found[0].ObjectId, picked);
+                return new PromptEntityResult(PromptStatus.OK, found[0].ObjectId);
             }
         }
 
         public PromptSelectionResult GetSelection() => GetSelection(new PromptSelectionOptions(), null);
-        public PromptSelectionResult GetSelection(SelectionFilter filter) => GetSelection(new PromptSelectionOptions(), filter);
-        public PromptSelectionResult GetSelection(PromptSelectionOptions options) => GetSelection(options, null);
+
         /// <summary>
         /// A command with UsePickSet takes the implied selection when there is one. Otherwise the
         /// answer is handles separated by spaces or commas, "all" or "last"; the filter then
@@ -503,16 +289,8 @@ namespace Gssoft.Gscad.EditorInput
             }
             while (true)
             {
-                string msg = PromptOptions.Colon(options.MessageForAdding, options.Keywords.Count > 0 ? " " + options.Keywords.GetDisplayString(true) : "");
-                string text = Host.Commands.ReadInput(msg);
-                if (text == null || text.Trim().Length == 0 || text.Trim().Equals("*cancel*", StringComparison.OrdinalIgnoreCase))
+                if (Read(PromptOptions.Colon(options.MessageForAdding, ""), out string text) != Kind.Value)
                     return new PromptSelectionResult(PromptStatus.Cancel, null);
-                text = text.Trim();
-                if (options.Keywords.Count > 0 && options.Keywords.Match(text) is Keyword kw)
-                {
-                    WriteMessage("\n" + kw.GlobalName);
-                    return new PromptSelectionResult(PromptStatus.Keyword, null);
-                }
                 if (text.Equals("none", StringComparison.OrdinalIgnoreCase))
                 {
                     WriteMessage("\n0 found");
@@ -521,18 +299,10 @@ namespace Gssoft.Gscad.EditorInput
                 List<Entity> found = Host.FindEntities(document.Database, text);
                 if (found == null) { Invalid("Type handles, \"all\", \"last\" or \"none\"."); continue; }
                 ObjectId[] sel = found.Where(e => filter == null || filter.Matches(e)).Select(e => e.ObjectId).Distinct().ToArray();
-                if (options.SingleOnly && sel.Length > 1) sel = sel.Take(1).ToArray();
                 WriteMessage("\n" + sel.Length + " found");
                 if (sel.Length == 0) return new PromptSelectionResult(PromptStatus.Error, null);
                 return new PromptSelectionResult(PromptStatus.OK, new SelectionSet(sel));
             }
-        }
-
-        public PromptSelectionResult SelectAll() => SelectAll(null);
-        public PromptSelectionResult SelectAll(SelectionFilter filter)
-        {
-            ObjectId[] ids = Host.FindEntities(document.Database, "all").Where(e => filter == null || filter.Matches(e)).Select(e => e.ObjectId).ToArray();
-            return ids.Length == 0 ? new PromptSelectionResult(PromptStatus.Error, null) : new PromptSelectionResult(PromptStatus.OK, new SelectionSet(ids));
         }
 
         /// <summary>The pickfirst selection (set with the host's SELECT command).</summary>
@@ -549,6 +319,5 @@ namespace Gssoft.Gscad.EditorInput
             implied = ids;
             if (changed) document.RaiseImpliedSelectionChanged();
         }
-        public void SetImpliedSelection(SelectionSet selectionSet) => SetImpliedSelection(selectionSet?.GetObjectIds());
     }
 }

@@ -6,19 +6,16 @@ using System.Windows.Forms;
 
 namespace Gssoft.Gscad.Windows
 {
-    public class PaletteSet : IDisposable
+    public class PaletteSet
     {
         private readonly Form form;
         private TabControl tabs;
         private Control single;
         private string name;
 
-        public PaletteSet(string name) : this(name, "", Guid.Empty) { }
-        public PaletteSet(string name, Guid toolID) : this(name, "", toolID) { }
         public PaletteSet(string name, string cmd, Guid toolID)
         {
             this.name = name;
-            Id = toolID;
             form = new Form
             {
                 Name = "PaletteSet_" + name,
@@ -36,21 +33,14 @@ namespace Gssoft.Gscad.Windows
             };
         }
 
-        public Guid Id { get; }
-        public string Name { get => name; set { name = value; if (string.IsNullOrEmpty(form.Text)) form.Text = value; } }
-        public string Text { get => form.Text; set => form.Text = value; }
-        public Size MinimumSize { get => form.MinimumSize; set => form.MinimumSize = value; }
-        public Size Size { get => form.Size; set => form.Size = value; }
-        public Point Location { get => form.Location; set => form.Location = value; }
-        public int Count => tabs?.TabCount ?? (single == null ? 0 : 1);
+        public string Name { set { name = value; if (string.IsNullOrEmpty(form.Text)) form.Text = value; } }
+        public string Text { set => form.Text = value; }
+        public Size MinimumSize { set => form.MinimumSize = value; }
         public bool Visible
         {
             get => form.Visible;
             set { if (value) { form.Show(); form.BringToFront(); } else form.Hide(); }
         }
-
-        /// <summary>The window that shows the palettes (for the host's screenshots and UI commands).</summary>
-        public Form Window => form;
 
         public void Add(string name, Control control)
         {
@@ -76,7 +66,5 @@ namespace Gssoft.Gscad.Windows
             page.Controls.Add(control);
             tabs.TabPages.Add(page);
         }
-
-        public void Dispose() => form.Dispose();
     }
 }

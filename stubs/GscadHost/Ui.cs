@@ -24,7 +24,7 @@ namespace Gscad.StandIn
 {
     internal static class Ui
     {
-        private static List<Form> Forms() => Application.OpenForms.Cast<Form>().Where(f => f.Text != "GscadHost").Reverse().ToList();
+        private static List<Form> Forms() => Application.OpenForms.Cast<Form>().Reverse().ToList();
 
         private static Form FindForm(string name)
         {

@@ -15,9 +15,7 @@ namespace Gssoft.Gscad.DatabaseServices
     {
         private readonly BlockReference owner;
         internal AttributeCollection(BlockReference owner) { this.owner = owner; }
-        public int Count => Live.Count();
         private IEnumerable<ObjectId> Live => owner.attributes.Where(id => id.IsValid && !id.IsErased);
-        public ObjectId this[int index] => Live.ElementAt(index);
 
         /// <summary>Makes the attribute resident, owned by the reference (which must be in a database and open for write).</summary>
         public ObjectId AppendAttribute(AttributeReference attributeToAppend)
@@ -32,24 +30,12 @@ namespace Gssoft.Gscad.DatabaseServices
         public IEnumerator GetEnumerator() => Live.ToList().GetEnumerator();
     }
 
-    public enum DynamicBlockReferencePropertyUnitsType { NoUnits = 0, Angular = 1, Distance = 2, Area = 3 }
-
     public class DynamicBlockReferenceProperty
     {
         private readonly BlockReference owner;
         internal DynamicBlockReferenceProperty(BlockReference owner, string name) { this.owner = owner; PropertyName = name; }
         public string PropertyName { get; }
         private DynamicPropertyDefinition Definition => owner.DynamicDefinitions.FirstOrDefault(d => d.Name == PropertyName);
-        public short PropertyTypeCode => Definition?.TypeCode ?? 1;
-        public bool ReadOnly => Definition?.ReadOnly ?? false;
-        public string Description => Definition?.Description ?? "";
-        public bool Show => true;
-        public bool VisibleInCurrentVisibilityState => true;
-        public DynamicBlockReferencePropertyUnitsType UnitsType =>
-            PropertyName.IndexOf("Obr", StringComparison.OrdinalIgnoreCase) >= 0 || PropertyName.IndexOf("Angle", StringComparison.OrdinalIgnoreCase) >= 0
-                ? DynamicBlockReferencePropertyUnitsType.Angular : DynamicBlockReferencePropertyUnitsType.Distance;
-        public object[] GetAllowedValues() => Definition?.AllowedValues ?? new object[0];
-
         /// <summary>The value; setting it converts to the property's type and moves the reference onto its anonymous block.</summary>
         public object Value
         {
@@ -78,15 +64,12 @@ namespace Gssoft.Gscad.DatabaseServices
                 default: return value;
             }
         }
-        public override string ToString() => PropertyName + "=" + Convert.ToString(Value, System.Globalization.CultureInfo.InvariantCulture);
     }
 
     public class DynamicBlockReferencePropertyCollection : IEnumerable
     {
         private readonly List<DynamicBlockReferenceProperty> items;
         internal DynamicBlockReferencePropertyCollection(List<DynamicBlockReferenceProperty> items) { this.items = items; }
-        public int Count => items.Count;
-        public DynamicBlockReferenceProperty this[int index] => items[index];
         public IEnumerator GetEnumerator() => items.GetEnumerator();
     }
 
@@ -115,15 +98,9 @@ namespace Gssoft.Gscad.DatabaseServices
 
         protected override void OnCloned() { attributes = new List<ObjectId>(); }
 
-        public Point3d Position { get => position; set { AssertWriteEnabled(); position = value; } }
+        public Point3d Position => position;
         public double Rotation { get => rotation; set { AssertWriteEnabled(); rotation = value; } }
         public Scale3d ScaleFactors { get => scale; set { AssertWriteEnabled(); scale = value; } }
-        public Vector3d Normal => Vector3d.ZAxis;
-        public ObjectId BlockTableRecord
-        {
-            get => blockTableRecord;
-            set { AssertWriteEnabled(); blockTableRecord = value; }
-        }
         public string Name => (blockTableRecord.Obj as BlockTableRecord)?.Name ?? "";
         private BlockTableRecord Record => blockTableRecord.Obj as BlockTableRecord;
 
@@ -157,14 +134,11 @@ namespace Gssoft.Gscad.DatabaseServices
         public AttributeCollection AttributeCollection => new AttributeCollection(this);
 
         public Matrix3d BlockTransform =>
-            Matrix3d.Displacement(position.GetAsVector())
-            * Matrix3d.Rotation(rotation, Vector3d.ZAxis, Point3d.Origin)
-            * ScalingMatrix(scale)
-            * Matrix3d.Displacement(-(Record?.Origin ?? Point3d.Origin).GetAsVector());
-
-        private static Matrix3d ScalingMatrix(Scale3d s) =>
-            Matrix3d.AlignCoordinateSystem(Point3d.Origin, Vector3d.XAxis, Vector3d.YAxis, Vector3d.ZAxis,
-                Point3d.Origin, Vector3d.XAxis * s.X, Vector3d.YAxis * s.Y, Vector3d.ZAxis * s.Z);
+            Matrix3d.Multiply(Matrix3d.Multiply(Matrix3d.Multiply(
+                Matrix3d.Displacement(position.GetAsVector()),
+                Matrix3d.Rotation(rotation, Vector3d.ZAxis, Point3d.Origin)),
+                Matrix3d.Scaling(scale)),
+                Matrix3d.Displacement((Record?.Origin ?? Point3d.Origin).GetAsVector().Negate()));
 
         internal void SetDynamicValue(string name, object value)
         {
@@ -205,16 +179,6 @@ namespace Gssoft.Gscad.DatabaseServices
             foreach (Entity e in dyn.Entities.Where(x => x is AttributeDefinition).ToList())
                 anon.AppendEntity((Entity)e.Clone());
             blockTableRecord = anonId;
-        }
-
-        /// <summary>Puts the dynamic properties back to the definition's defaults and the reference back on the dynamic block.</summary>
-        public void ResetBlock()
-        {
-            AssertWriteEnabled();
-            ObjectId dyn = DynamicBlockTableRecord;
-            dynamicValues.Clear();
-            foreach (DynamicPropertyDefinition d in DynamicDefinitions) dynamicValues[d.Name] = d.DefaultValue;
-            blockTableRecord = dyn;
         }
 
         internal override IEnumerable<Point3d> DefiningPoints()

@@ -12,55 +12,42 @@ using Gscad.StandIn;
 
 namespace Gssoft.Gscad.DatabaseServices
 {
-    public enum OpenMode { ForRead = 0, ForWrite = 1, ForNotify = 2 }
+    public enum OpenMode { ForRead = 0, ForWrite = 1 }
 
-    public enum FileOpenMode { OpenForReadAndReadShare = 1, OpenForReadAndWriteNoShare = 2, OpenForReadAndAllShare = 3, OpenTryForReadShare = 4 }
-
-    public enum DuplicateRecordCloning { NotApplicable = 0, Ignore = 1, Replace = 2, XrefMangleName = 3, MangleName = 4 }
-
-    public enum DwgVersion { Current = 29, Newest = 29 }
+    public enum DuplicateRecordCloning { Ignore = 1, Replace = 2 }
 
     public struct Handle
     {
-        public Handle(long value) { Value = value; }
-        public long Value { get; }
+        internal Handle(long value) { Value = value; }
+        internal long Value { get; }
+        /// <summary>The handle in hexadecimal, as the host's listing shows it.</summary>
         public override string ToString() => Value.ToString("X");
-        public static bool operator ==(Handle a, Handle b) => a.Value == b.Value;
-        public static bool operator !=(Handle a, Handle b) => a.Value != b.Value;
-        public override bool Equals(object obj) => obj is Handle h && h.Value == Value;
-        public override int GetHashCode() => Value.GetHashCode();
     }
 
-    public struct ObjectId : IComparable<ObjectId>
+    public struct ObjectId
     {
         internal readonly Database db;
         internal readonly long h;
         internal ObjectId(Database db, long h) { this.db = db; this.h = h; }
         public static ObjectId Null => new ObjectId();
         public bool IsNull => db == null;
-        public bool IsValid => db != null && db.Lookup(h) != null;
+        internal bool IsValid => db != null && db.Lookup(h) != null;
         public bool IsErased => db?.Lookup(h)?.IsErased ?? false;
-        public bool IsEffectivelyErased => IsErased;
-        public Handle Handle => new Handle(h);
-        public Database Database => db;
-        public RXClass ObjectClass => db?.Lookup(h)?.GetRXClass();
-        public long OldIdPtr => h;
+        internal Database Database => db;
         internal DBObject Obj => db?.Lookup(h);
 
         /// <summary>Opens the object in the top transaction of its database.</summary>
-        public DBObject GetObject(OpenMode mode) => GetObject(mode, false);
-        public DBObject GetObject(OpenMode mode, bool openErased)
+        public DBObject GetObject(OpenMode mode)
         {
             if (db == null) throw new Runtime.Exception(ErrorStatus.NullObjectId);
             Transaction t = db.TransactionManager.TopTransaction;
             if (t == null) throw new Runtime.Exception(ErrorStatus.NoActiveTransactions);
-            return t.GetObject(this, mode, openErased);
+            return t.GetObject(this, mode, false);
         }
         public static bool operator ==(ObjectId a, ObjectId b) => a.db == b.db && a.h == b.h;
         public static bool operator !=(ObjectId a, ObjectId b) => !(a == b);
         public override bool Equals(object obj) => obj is ObjectId o && o == this;
         public override int GetHashCode() => h.GetHashCode();
-        public int CompareTo(ObjectId other) => h.CompareTo(other.h);
         public override string ToString() => "(" + h.ToString("X") + ")";
     }
 
@@ -75,36 +62,13 @@ namespace Gssoft.Gscad.DatabaseServices
     public class DatabaseIOEventArgs : EventArgs
     {
         internal DatabaseIOEventArgs(string fileName) { FileName = fileName; }
-        public string FileName { get; }
-    }
-
-    public class IdPair
-    {
-        internal IdPair(ObjectId key, ObjectId value) { Key = key; Value = value; }
-        public ObjectId Key { get; }
-        public ObjectId Value { get; }
-        public bool IsCloned => !Value.IsNull;
+        internal string FileName { get; }
     }
 
     /// <summary>Maps source ids to the ids of their copies after a clone between databases.</summary>
-    public class IdMapping : DisposableWrapper, IEnumerable<IdPair>
+    public class IdMapping : DisposableWrapper
     {
         internal readonly Dictionary<ObjectId, ObjectId> map = new Dictionary<ObjectId, ObjectId>();
-        public IdPair this[ObjectId key] => map.TryGetValue(key, out ObjectId v) ? new IdPair(key, v) : throw new Runtime.Exception(ErrorStatus.KeyNotFound);
-        public bool Contains(ObjectId key) => map.ContainsKey(key);
-        public IEnumerator<IdPair> GetEnumerator() => map.Select(kv => new IdPair(kv.Key, kv.Value)).GetEnumerator();
-        IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
-    }
-
-    public static class HostApplicationServices
-    {
-        public static Database WorkingDatabase { get; set; }
-    }
-
-    public static class SymbolUtilityServices
-    {
-        public static ObjectId GetBlockModelSpaceId(Database db) => db.ModelSpaceId;
-        public static ObjectId GetBlockPaperSpaceId(Database db) => db.PaperSpaceId;
     }
 
     public class Database : DisposableWrapper
@@ -112,8 +76,6 @@ namespace Gssoft.Gscad.DatabaseServices
         private readonly Dictionary<long, DBObject> objects = new Dictionary<long, DBObject>();
         private long nextHandle = 1;
         private ObjectId clayer;
-
-        public Database() : this(true, false) { }
 
         /// <summary>With buildDefaultDrawing the database gets its tables, model and paper space and layer "0"; without, it is empty until ReadDwgFile.</summary>
         public Database(bool buildDefaultDrawing, bool noDocument)
@@ -146,13 +108,13 @@ namespace Gssoft.Gscad.DatabaseServices
 
         public TransactionManager TransactionManager { get; }
         public ObjectId BlockTableId { get; private set; }
-        public ObjectId LayerTableId { get; private set; }
+        internal ObjectId LayerTableId { get; private set; }
         public ObjectId RegAppTableId { get; private set; }
         public ObjectId NamedObjectsDictionaryId { get; private set; }
         internal ObjectId ModelSpaceId { get; private set; }
         internal ObjectId PaperSpaceId { get; private set; }
         public ObjectId CurrentSpaceId => ModelSpaceId;
-        public ObjectId Clayer
+        internal ObjectId Clayer
         {
             get => clayer;
             set
@@ -162,28 +124,14 @@ namespace Gssoft.Gscad.DatabaseServices
             }
         }
         public UnitsValue Insunits { get; set; }
-        public string Filename { get; internal set; } = "";
-        public string OriginalFileName => Filename;
+        internal string Filename { get; set; } = "";
 
         public event ObjectEventHandler ObjectAppended;
         public event ObjectEventHandler ObjectModified;
-        public event ObjectEventHandler ObjectErased;
         public event DatabaseIOEventHandler BeginSave;
 
         internal DBObject Lookup(long h) => objects.TryGetValue(h, out DBObject o) ? o : null;
         internal IEnumerable<DBObject> AllObjects => objects.Values;
-
-        public ObjectId GetObjectId(bool createIfNotFound, Handle objHandle, int identifier)
-        {
-            if (objects.ContainsKey(objHandle.Value)) return new ObjectId(this, objHandle.Value);
-            throw new Runtime.Exception(ErrorStatus.InvalidKey, "No object with handle " + objHandle);
-        }
-
-        public bool TryGetObjectId(Handle objHandle, out ObjectId id)
-        {
-            id = objects.ContainsKey(objHandle.Value) ? new ObjectId(this, objHandle.Value) : ObjectId.Null;
-            return !id.IsNull;
-        }
 
         /// <summary>Makes an object resident: gives it a handle, an owner and (while a transaction runs) ties it to that transaction.</summary>
         internal ObjectId Register(DBObject obj, ObjectId owner, long wantedHandle = 0)
@@ -216,10 +164,7 @@ namespace Gssoft.Gscad.DatabaseServices
 
         internal void RaiseAppended(DBObject obj) => ObjectAppended?.Invoke(this, new ObjectEventArgs(obj));
         internal void RaiseModified(DBObject obj) => ObjectModified?.Invoke(this, new ObjectEventArgs(obj));
-        internal void RaiseErased(DBObject obj) => ObjectErased?.Invoke(this, new ObjectEventArgs(obj));
         internal void RaiseBeginSave(string fileName) => BeginSave?.Invoke(this, new DatabaseIOEventArgs(fileName));
-
-        internal void RestoreHandleCounter(long next) { if (next > nextHandle) nextHandle = next; }
 
         /// <summary>Reads a drawing in the stand-in's text format (any extension) into this database.</summary>
         public void ReadDwgFile(string fileName, FileShare fileSharing, bool allowCPConversion, string password)
@@ -230,30 +175,12 @@ namespace Gssoft.Gscad.DatabaseServices
             Filename = Path.GetFullPath(fileName);
         }
 
-        public void ReadDwgFile(string fileName, FileOpenMode mode, bool allowCPConversion, string password) =>
-            ReadDwgFile(fileName, FileShare.Read, allowCPConversion, password);
-
-        public void CloseInput(bool closeFile) { }
-
-        /// <summary>Writes the database in the stand-in's text format.</summary>
-        public void SaveAs(string fileName, DwgVersion version)
+        /// <summary>Writes the database in the stand-in's text format (after BeginSave).</summary>
+        internal void Save(string fileName)
         {
             RaiseBeginSave(fileName);
             File.WriteAllText(fileName, DrawingFile.Write(this));
             Filename = Path.GetFullPath(fileName);
-        }
-
-        /// <summary>
-        /// Inserts the source database as a block definition named blockName (its model space
-        /// becomes the block's entities); the source's own block definitions, layers and
-        /// registered applications come along when they are not here yet.
-        /// </summary>
-        public ObjectId Insert(string blockName, Database dataBase, bool preserveSourceDatabase)
-        {
-            string text = DrawingFile.Write(dataBase, blockName);
-            DrawingFile.Read(this, text, ObjectId.Null, DuplicateRecordCloning.Ignore);
-            var bt = (BlockTable)BlockTableId.Obj;
-            return bt[blockName];
         }
 
         /// <summary>
@@ -289,20 +216,8 @@ namespace Gssoft.Gscad.DatabaseServices
             stack.Add(t);
             return t;
         }
-        public Transaction StartOpenCloseTransaction() => StartTransaction();
         public Transaction TopTransaction => stack.Count == 0 ? null : stack[stack.Count - 1];
         public int NumberOfActiveTransactions => stack.Count;
-        public DBObject GetObject(ObjectId id, OpenMode mode) => GetObject(id, mode, false);
-        public DBObject GetObject(ObjectId id, OpenMode mode, bool openErased)
-        {
-            if (TopTransaction == null) throw new Runtime.Exception(ErrorStatus.NoActiveTransactions);
-            return TopTransaction.GetObject(id, mode, openErased);
-        }
-        public void AddNewlyCreatedDBObject(DBObject obj, bool add)
-        {
-            if (TopTransaction == null) throw new Runtime.Exception(ErrorStatus.NoActiveTransactions);
-            TopTransaction.AddNewlyCreatedDBObject(obj, add);
-        }
     }
 
     /// <summary>
@@ -321,11 +236,9 @@ namespace Gssoft.Gscad.DatabaseServices
         private bool ended;
 
         internal Transaction(TransactionManager manager, Database db) { this.manager = manager; this.db = db; }
-        public TransactionManager TransactionManager => manager;
 
-        public DBObject GetObject(ObjectId id, OpenMode mode) => GetObject(id, mode, false, false);
-        public DBObject GetObject(ObjectId id, OpenMode mode, bool openErased) => GetObject(id, mode, openErased, false);
-        public DBObject GetObject(ObjectId id, OpenMode mode, bool openErased, bool forceOpenOnLockedLayer)
+        public DBObject GetObject(ObjectId id, OpenMode mode) => GetObject(id, mode, false);
+        internal DBObject GetObject(ObjectId id, OpenMode mode, bool openErased)
         {
             CheckActive();
             if (id.IsNull) throw new Runtime.Exception(ErrorStatus.NullObjectId);
@@ -393,11 +306,7 @@ namespace Gssoft.Gscad.DatabaseServices
                 o.Close();
             }
             foreach (DBObject o in created) o.Close();
-            foreach (DBObject o in modified)
-            {
-                if (o.IsErased) db.RaiseErased(o);
-                else db.RaiseModified(o);
-            }
+            foreach (DBObject o in modified) db.RaiseModified(o);
         }
 
         public void Abort()

@@ -10,28 +10,12 @@ using Gssoft.Gscad.Runtime;
 
 namespace Gssoft.Gscad.DatabaseServices
 {
-    public struct Extents3d
-    {
-        public Extents3d(Point3d min, Point3d max) { MinPoint = min; MaxPoint = max; }
-        public Point3d MinPoint { get; private set; }
-        public Point3d MaxPoint { get; private set; }
-        public void AddPoint(Point3d p)
-        {
-            MinPoint = new Point3d(Math.Min(MinPoint.X, p.X), Math.Min(MinPoint.Y, p.Y), Math.Min(MinPoint.Z, p.Z));
-            MaxPoint = new Point3d(Math.Max(MaxPoint.X, p.X), Math.Max(MaxPoint.Y, p.Y), Math.Max(MaxPoint.Z, p.Z));
-        }
-        public void AddExtents(Extents3d e) { AddPoint(e.MinPoint); AddPoint(e.MaxPoint); }
-        public override string ToString() => "(" + MinPoint + "," + MaxPoint + ")";
-    }
-
     public abstract class Entity : DBObject
     {
         private string layer;
         private Color color = Color.FromColorIndex(ColorMethod.ByLayer, 256);
-        private string linetype = "ByLayer";
-        private bool visible = true;
 
-        public string Layer
+        internal string Layer
         {
             get => layer ?? "0";
             set
@@ -42,26 +26,11 @@ namespace Gssoft.Gscad.DatabaseServices
                 layer = value;
             }
         }
-        public ObjectId LayerId
-        {
-            get => db == null ? ObjectId.Null : ((LayerTable)db.LayerTableId.Obj)[Layer];
-            set
-            {
-                if (!(value.Obj is LayerTableRecord l)) throw new Runtime.Exception(ErrorStatus.InvalidInput);
-                AssertWriteEnabled();
-                layer = l.Name;
-            }
-        }
-        public Color Color { get => color; set { AssertWriteEnabled(); color = value; } }
-        public int ColorIndex { get => color.ColorIndex; set { AssertWriteEnabled(); color = Color.FromColorIndex(ColorMethod.ByAci, (short)value); } }
-        public string Linetype { get => linetype; set { AssertWriteEnabled(); linetype = value; } }
-        public bool Visible { get => visible; set { AssertWriteEnabled(); visible = value; } }
-        public ObjectId BlockId => OwnerId;
-        public string BlockName => (OwnerId.Obj as BlockTableRecord)?.Name ?? "";
+        public Color Color { internal get => color; set { AssertWriteEnabled(); color = value; } }
+        public int ColorIndex { internal get => color.ColorIndex; set { AssertWriteEnabled(); color = Color.FromColorIndex(ColorMethod.ByAci, (short)value); } }
 
         /// <summary>Gives the entity the database's current layer when it has none.</summary>
-        public void SetDatabaseDefaults() => SetDatabaseDefaults(db ?? HostApplicationServices.WorkingDatabase);
-        public void SetDatabaseDefaults(Database database)
+        internal void SetDatabaseDefaults(Database database)
         {
             if (layer == null && database != null && database.Clayer.Obj is LayerTableRecord l) layer = l.Name;
         }
@@ -71,8 +40,6 @@ namespace Gssoft.Gscad.DatabaseServices
             AssertWriteEnabled();
             layer = entity.layer;
             color = entity.color;
-            linetype = entity.linetype;
-            visible = entity.visible;
         }
 
         public void TransformBy(Matrix3d transform)
@@ -83,7 +50,7 @@ namespace Gssoft.Gscad.DatabaseServices
 
         protected abstract void Transform(Matrix3d m);
 
-        public Entity GetTransformedCopy(Matrix3d transform)
+        internal Entity GetTransformedCopy(Matrix3d transform)
         {
             var c = (Entity)Clone();
             c.Transform(transform);
@@ -93,23 +60,11 @@ namespace Gssoft.Gscad.DatabaseServices
         /// <summary>The points that define the entity, for its extents and the host's listing.</summary>
         internal abstract IEnumerable<Point3d> DefiningPoints();
 
-        public virtual Extents3d GeometricExtents
-        {
-            get
-            {
-                var pts = DefiningPoints().ToList();
-                if (pts.Count == 0) throw new Runtime.Exception(ErrorStatus.InvalidInput, "No extents");
-                var e = new Extents3d(pts[0], pts[0]);
-                foreach (Point3d p in pts) e.AddPoint(p);
-                return e;
-            }
-        }
-
         public virtual void Explode(DBObjectCollection entitySet) =>
             throw new Runtime.Exception(ErrorStatus.NotApplicable, GetType().Name + " cannot be exploded");
 
         /// <summary>The entity's grips; registered grip overrules get them first while overruling is on.</summary>
-        public void GetGripPoints(GripDataCollection grips, double curViewUnitSize, int gripSize, Vector3d curViewDir, GetGripPointsFlags bitFlags)
+        internal void GetGripPoints(GripDataCollection grips, double curViewUnitSize, int gripSize, Vector3d curViewDir, GetGripPointsFlags bitFlags)
         {
             GripOverrule o = Overrule.For<GripOverrule>(this).FirstOrDefault();
             if (o != null) o.GetGripPoints(this, grips, curViewUnitSize, gripSize, curViewDir, bitFlags);
@@ -124,18 +79,16 @@ namespace Gssoft.Gscad.DatabaseServices
 
     public abstract class Curve : Entity
     {
-        public virtual Point3d StartPoint { get => Sample().First(); set => throw new Runtime.Exception(ErrorStatus.NotApplicable); }
-        public virtual Point3d EndPoint { get => Sample().Last(); set => throw new Runtime.Exception(ErrorStatus.NotApplicable); }
-        public virtual bool Closed { get => false; set => throw new Runtime.Exception(ErrorStatus.NotApplicable); }
-        public bool IsPeriodic => false;
-        public virtual Vector3d Normal => Vector3d.ZAxis;
+        public virtual Point3d StartPoint => Sample().First();
+        public virtual Point3d EndPoint => Sample().Last();
+        public virtual bool Closed { get => false; set => throw new Runtime.Exception(ErrorStatus.NotApplicable, "The curve cannot be closed"); }
 
         /// <summary>The curve as a chain of points (arcs split into short chords).</summary>
         internal abstract List<Point3d> Sample();
 
         internal override IEnumerable<Point3d> DefiningPoints() => Sample();
 
-        public virtual double Area
+        internal virtual double Area
         {
             get
             {
@@ -159,23 +112,6 @@ namespace Gssoft.Gscad.DatabaseServices
                 for (int i = 1; i < pts.Count; i++) l += pts[i].DistanceTo(pts[i - 1]);
                 return l;
             }
-        }
-
-        public Point3d GetClosestPointTo(Point3d givenPoint, bool extend)
-        {
-            var pts = Sample();
-            Point3d best = pts[0];
-            double bd = double.MaxValue;
-            for (int i = 0; i + 1 < pts.Count || (i == 0 && pts.Count == 1); i++)
-            {
-                Point3d a = pts[i], b = pts.Count == 1 ? pts[0] : pts[i + 1];
-                Vector3d ab = b - a;
-                double t = ab.Length == 0 ? 0 : Math.Max(0, Math.Min(1, (givenPoint - a).DotProduct(ab) / ab.DotProduct(ab)));
-                Point3d c = a + ab * t;
-                double d = c.DistanceTo(givenPoint);
-                if (d < bd) { bd = d; best = c; }
-            }
-            return best;
         }
 
         internal static List<Point3d> ArcPoints(Point3d center, double radius, double start, double end)
@@ -203,23 +139,14 @@ namespace Gssoft.Gscad.DatabaseServices
         private List<Vertex> vertices = new List<Vertex>();
         private bool closed;
         private double elevation;
-        private Vector3d normal = Vector3d.ZAxis;
 
         public Polyline() { }
-        public Polyline(int vertices) { }
 
         protected override void CopyLists() { vertices = new List<Vertex>(vertices); }
 
         public int NumberOfVertices => vertices.Count;
         public override bool Closed { get => closed; set { AssertWriteEnabled(); closed = value; } }
-        public double Elevation { get => elevation; set { AssertWriteEnabled(); elevation = value; } }
-        public override Vector3d Normal => normal;
-        public bool HasBulges => vertices.Any(v => v.Bulge != 0);
-        public double ConstantWidth
-        {
-            get => vertices.Count == 0 ? 0 : vertices[0].StartWidth;
-            set { AssertWriteEnabled(); vertices = vertices.Select(v => { v.StartWidth = value; v.EndWidth = value; return v; }).ToList(); }
-        }
+        internal double Elevation { get => elevation; set { AssertWriteEnabled(); elevation = value; } }
 
         public void AddVertexAt(int index, Point2d pt, double bulge, double startWidth, double endWidth)
         {
@@ -227,37 +154,26 @@ namespace Gssoft.Gscad.DatabaseServices
             if (index < 0 || index > vertices.Count) throw new Runtime.Exception(ErrorStatus.InvalidIndex);
             vertices.Insert(index, new Vertex { Point = pt, Bulge = bulge, StartWidth = startWidth, EndWidth = endWidth });
         }
-        public void RemoveVertexAt(int index)
-        {
-            AssertWriteEnabled();
-            Check(index);
-            vertices.RemoveAt(index);
-        }
         private void Check(int index)
         {
             if (index < 0 || index >= vertices.Count) throw new Runtime.Exception(ErrorStatus.InvalidIndex);
         }
         public Point2d GetPoint2dAt(int index) { Check(index); return vertices[index].Point; }
-        public Point3d GetPoint3dAt(int index) { Check(index); return To3d(vertices[index].Point); }
-        public void SetPointAt(int index, Point2d pt)
-        {
-            AssertWriteEnabled(); Check(index);
-            Vertex v = vertices[index]; v.Point = pt; vertices[index] = v;
-        }
-        public double GetBulgeAt(int index) { Check(index); return vertices[index].Bulge; }
+        internal Point3d GetPoint3dAt(int index) { Check(index); return To3d(vertices[index].Point); }
+        internal double GetBulgeAt(int index) { Check(index); return vertices[index].Bulge; }
         public void SetBulgeAt(int index, double bulge)
         {
             AssertWriteEnabled(); Check(index);
             Vertex v = vertices[index]; v.Bulge = bulge; vertices[index] = v;
         }
-        public double GetStartWidthAt(int index) { Check(index); return vertices[index].StartWidth; }
-        public double GetEndWidthAt(int index) { Check(index); return vertices[index].EndWidth; }
+        internal double GetStartWidthAt(int index) { Check(index); return vertices[index].StartWidth; }
+        internal double GetEndWidthAt(int index) { Check(index); return vertices[index].EndWidth; }
 
         private Point3d To3d(Point2d p) => new Point3d(p.X, p.Y, elevation);
 
         public override Point3d StartPoint => vertices.Count == 0 ? Point3d.Origin : GetPoint3dAt(0);
         public override Point3d EndPoint => vertices.Count == 0 ? Point3d.Origin : (closed ? GetPoint3dAt(0) : GetPoint3dAt(vertices.Count - 1));
-        public double Length => SampledLength;
+        internal double Length => SampledLength;
 
         internal override List<Point3d> Sample()
         {
@@ -326,33 +242,27 @@ namespace Gssoft.Gscad.DatabaseServices
         }
     }
 
-    public class Line : Curve
+    /// <summary>A line (the edges of an exploded region or polyline, and lines of block definitions).</summary>
+    internal class Line : Curve
     {
         private Point3d start, end;
-        public Line() { }
-        public Line(Point3d pointer1, Point3d pointer2) { start = pointer1; end = pointer2; }
-        public override Point3d StartPoint { get => start; set { AssertWriteEnabled(); start = value; } }
-        public override Point3d EndPoint { get => end; set { AssertWriteEnabled(); end = value; } }
-        public double Length => start.DistanceTo(end);
-        public double Angle => new Vector2d(end.X - start.X, end.Y - start.Y).Angle;
-        public Vector3d Delta => end - start;
+        internal Line(Point3d pointer1, Point3d pointer2) { start = pointer1; end = pointer2; }
+        public override Point3d StartPoint => start;
+        public override Point3d EndPoint => end;
         internal override List<Point3d> Sample() => new List<Point3d> { start, end };
         protected override void Transform(Matrix3d m) { start = m.Apply(start); end = m.Apply(end); }
     }
 
-    public class Circle : Curve
+    /// <summary>A circle (in block definitions).</summary>
+    internal class Circle : Curve
     {
         private Point3d center;
         private double radius;
-        private Vector3d normal = Vector3d.ZAxis;
-        public Circle() { }
-        public Circle(Point3d center, Vector3d normal, double radius) { this.center = center; this.normal = normal; this.radius = radius; }
-        public Point3d Center { get => center; set { AssertWriteEnabled(); center = value; } }
-        public double Radius { get => radius; set { AssertWriteEnabled(); radius = value; } }
-        public override Vector3d Normal => normal;
+        internal Circle(Point3d center, double radius) { this.center = center; this.radius = radius; }
+        internal Point3d Center => center;
+        internal double Radius => radius;
         public override bool Closed => true;
-        public double Circumference => 2 * Math.PI * radius;
-        public override double Area => Math.PI * radius * radius;
+        internal override double Area => Math.PI * radius * radius;
         internal override List<Point3d> Sample()
         {
             var pts = ArcPoints(center, radius, 0, 2 * Math.PI);
@@ -369,22 +279,17 @@ namespace Gssoft.Gscad.DatabaseServices
     {
         private Point3d center;
         private double radius, startAngle, endAngle;
-        private Vector3d normal = Vector3d.ZAxis;
-        public Arc() { }
-        public Arc(Point3d center, double radius, double startAngle, double endAngle) : this(center, Vector3d.ZAxis, radius, startAngle, endAngle) { }
-        public Arc(Point3d center, Vector3d normal, double radius, double startAngle, double endAngle)
+        internal Arc(Point3d center, double radius, double startAngle, double endAngle)
         {
-            this.center = center; this.normal = normal; this.radius = radius;
+            this.center = center; this.radius = radius;
             this.startAngle = Norm(startAngle); this.endAngle = Norm(endAngle);
         }
         private static double Norm(double a) { a %= 2 * Math.PI; return a < 0 ? a + 2 * Math.PI : a; }
-        public Point3d Center { get => center; set { AssertWriteEnabled(); center = value; } }
-        public double Radius { get => radius; set { AssertWriteEnabled(); radius = value; } }
-        public double StartAngle { get => startAngle; set { AssertWriteEnabled(); startAngle = Norm(value); } }
-        public double EndAngle { get => endAngle; set { AssertWriteEnabled(); endAngle = Norm(value); } }
-        public double TotalAngle { get { double t = endAngle - startAngle; return t <= 0 ? t + 2 * Math.PI : t; } }
-        public double Length => radius * TotalAngle;
-        public override Vector3d Normal => normal;
+        internal Point3d Center => center;
+        internal double Radius => radius;
+        public double StartAngle => startAngle;
+        public double EndAngle => endAngle;
+        private double TotalAngle { get { double t = endAngle - startAngle; return t <= 0 ? t + 2 * Math.PI : t; } }
         public override Point3d StartPoint => new Point3d(center.X + radius * Math.Cos(startAngle), center.Y + radius * Math.Sin(startAngle), center.Z);
         public override Point3d EndPoint => new Point3d(center.X + radius * Math.Cos(endAngle), center.Y + radius * Math.Sin(endAngle), center.Z);
         internal override List<Point3d> Sample() => ArcPoints(center, radius, startAngle, startAngle + TotalAngle);
@@ -397,59 +302,24 @@ namespace Gssoft.Gscad.DatabaseServices
         }
     }
 
-    public enum TextHorizontalMode { TextLeft = 0, TextCenter = 1, TextRight = 2, TextAlign = 3, TextMid = 4, TextFit = 5 }
-    public enum TextVerticalMode { TextBase = 0, TextBottom = 1, TextVerticalMid = 2, TextTop = 3 }
-    public enum AttachmentPoint { TopLeft = 1, TopCenter = 2, TopRight = 3, MiddleLeft = 4, MiddleCenter = 5, MiddleRight = 6, BottomLeft = 7, BottomCenter = 8, BottomRight = 9 }
-
     public class DBText : Entity
     {
-        private Point3d position, alignmentPoint;
+        private Point3d position;
         private string textString = "";
-        private double height = 2.5, rotation, widthFactor = 1;
-        private TextHorizontalMode horizontalMode;
-        private TextVerticalMode verticalMode;
+        private double height = 2.5, rotation;
 
-        public Point3d Position { get => position; set { AssertWriteEnabled(); position = value; } }
-        public Point3d AlignmentPoint { get => alignmentPoint; set { AssertWriteEnabled(); alignmentPoint = value; } }
+        internal DBText() { }
+        internal Point3d Position { get => position; set { AssertWriteEnabled(); position = value; } }
         public string TextString { get => textString; set { AssertWriteEnabled(); textString = value ?? ""; } }
-        public double Height { get => height; set { AssertWriteEnabled(); height = value; } }
-        public double Rotation { get => rotation; set { AssertWriteEnabled(); rotation = value; } }
-        public double WidthFactor { get => widthFactor; set { AssertWriteEnabled(); widthFactor = value; } }
-        public TextHorizontalMode HorizontalMode { get => horizontalMode; set { AssertWriteEnabled(); horizontalMode = value; } }
-        public TextVerticalMode VerticalMode { get => verticalMode; set { AssertWriteEnabled(); verticalMode = value; } }
-        public void AdjustAlignment(Database db) { }
+        internal double Height { get => height; set { AssertWriteEnabled(); height = value; } }
+        internal double Rotation { get => rotation; set { AssertWriteEnabled(); rotation = value; } }
 
         internal override IEnumerable<Point3d> DefiningPoints() => new[] { position };
         protected override void Transform(Matrix3d m)
         {
             Vector3d rot = m.Apply(Vector3d.XAxis);
             position = m.Apply(position);
-            alignmentPoint = m.Apply(alignmentPoint);
             height *= m.GetScale();
-            rotation += Math.Atan2(rot.Y, rot.X);
-        }
-    }
-
-    public class MText : Entity
-    {
-        private Point3d location;
-        private string contents = "";
-        private double textHeight = 2.5, width, rotation;
-        private AttachmentPoint attachment = AttachmentPoint.TopLeft;
-        public Point3d Location { get => location; set { AssertWriteEnabled(); location = value; } }
-        public string Contents { get => contents; set { AssertWriteEnabled(); contents = value ?? ""; } }
-        public string Text => contents.Replace("\\P", "\n");
-        public double TextHeight { get => textHeight; set { AssertWriteEnabled(); textHeight = value; } }
-        public double Width { get => width; set { AssertWriteEnabled(); width = value; } }
-        public double Rotation { get => rotation; set { AssertWriteEnabled(); rotation = value; } }
-        public AttachmentPoint Attachment { get => attachment; set { AssertWriteEnabled(); attachment = value; } }
-        internal override IEnumerable<Point3d> DefiningPoints() => new[] { location };
-        protected override void Transform(Matrix3d m)
-        {
-            Vector3d rot = m.Apply(Vector3d.XAxis);
-            location = m.Apply(location);
-            textHeight *= m.GetScale();
-            width *= m.GetScale();
             rotation += Math.Atan2(rot.Y, rot.X);
         }
     }
@@ -458,18 +328,20 @@ namespace Gssoft.Gscad.DatabaseServices
     {
         private string tag = "", prompt = "";
         private bool constant, invisible;
-        public string Tag { get => tag; set { AssertWriteEnabled(); tag = (value ?? "").ToUpperInvariant(); } }
-        public string Prompt { get => prompt; set { AssertWriteEnabled(); prompt = value ?? ""; } }
-        public bool Constant { get => constant; set { AssertWriteEnabled(); constant = value; } }
-        public bool Invisible { get => invisible; set { AssertWriteEnabled(); invisible = value; } }
+        internal AttributeDefinition() { }
+        internal string Tag { get => tag; set { AssertWriteEnabled(); tag = (value ?? "").ToUpperInvariant(); } }
+        internal string Prompt { get => prompt; set { AssertWriteEnabled(); prompt = value ?? ""; } }
+        public bool Constant { get => constant; internal set { AssertWriteEnabled(); constant = value; } }
+        internal bool Invisible { get => invisible; set { AssertWriteEnabled(); invisible = value; } }
     }
 
     public class AttributeReference : DBText
     {
         private string tag = "";
         private bool invisible;
-        public string Tag { get => tag; set { AssertWriteEnabled(); tag = (value ?? "").ToUpperInvariant(); } }
-        public bool Invisible { get => invisible; set { AssertWriteEnabled(); invisible = value; } }
+        public AttributeReference() { }
+        public string Tag { get => tag; internal set { AssertWriteEnabled(); tag = (value ?? "").ToUpperInvariant(); } }
+        internal bool Invisible { get => invisible; set { AssertWriteEnabled(); invisible = value; } }
 
         /// <summary>Takes tag, text, height and place from the definition, placed by the block's transform.</summary>
         public void SetAttributeFromBlock(AttributeDefinition attDef, Matrix3d blockTransform)
@@ -480,11 +352,8 @@ namespace Gssoft.Gscad.DatabaseServices
             TextString = attDef.TextString;
             Height = attDef.Height;
             Rotation = attDef.Rotation;
-            HorizontalMode = attDef.HorizontalMode;
-            VerticalMode = attDef.VerticalMode;
             Layer = attDef.Layer;
             Position = attDef.Position;
-            AlignmentPoint = attDef.AlignmentPoint;
             Transform(blockTransform);
         }
     }

@@ -55,15 +55,17 @@ namespace Gssoft.Gscad.DatabaseServices
     }
 
     [Flags]
-    public enum GetGripPointsFlags { GripPointsOnly = 1, CyclableGrips = 2, DynamicDimMode = 4 }
+    public enum GetGripPointsFlags { GripPointsOnly = 1 }
 
     public class GripData : RXObject
     {
-        public Point3d GripPoint { get; set; }
+        internal GripData() { }
+        public Point3d GripPoint { get; internal set; }
     }
 
     public class GripDataCollection : Collection<GripData>
     {
+        internal GripDataCollection() { }
     }
 
     /// <summary>Changes the grips an entity shows; the base method gives the entity's own grips.</summary>

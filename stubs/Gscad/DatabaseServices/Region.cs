@@ -27,9 +27,7 @@ namespace Gssoft.Gscad.DatabaseServices
         internal PathsD Paths => paths;
         public Vector3d Normal => Vector3d.ZAxis;
         public double Area => Math.Abs(Clipper.Area(paths));
-        public double Perimeter => paths.Sum(p => Enumerable.Range(0, p.Count).Sum(i => Dist(p[i], p[(i + 1) % p.Count])));
         private static double Dist(PointD a, PointD b) => Math.Sqrt((a.x - b.x) * (a.x - b.x) + (a.y - b.y) * (a.y - b.y));
-        public bool IsEmpty => paths.Count == 0;
 
         /// <summary>One region for each closed loop found among the curves; open curves are chained end to end into loops.</summary>
         public static DBObjectCollection CreateFromCurves(DBObjectCollection curveSegments)

@@ -11,7 +11,7 @@ using Gssoft.Gscad.Runtime;
 
 namespace Gssoft.Gscad.DatabaseServices
 {
-    public abstract class SymbolTable : DBObject, IEnumerable
+    public abstract class SymbolTable : DBObject
     {
         private List<long> records = new List<long>();
         protected override void CopyLists() { records = new List<long>(records); }
@@ -20,7 +20,6 @@ namespace Gssoft.Gscad.DatabaseServices
             records.Select(h => db?.Lookup(h) as SymbolTableRecord).Where(r => r != null && !r.IsErased);
 
         public bool Has(string key) => Find(key) != null;
-        public bool Has(ObjectId id) => id.db == db && records.Contains(id.h) && !id.IsErased;
         internal SymbolTableRecord Find(string key) =>
             Records.FirstOrDefault(r => string.Equals(r.Name, key, StringComparison.OrdinalIgnoreCase));
 
@@ -44,7 +43,8 @@ namespace Gssoft.Gscad.DatabaseServices
             return id;
         }
 
-        public IEnumerator GetEnumerator() => Records.Select(r => r.ObjectId).ToList().GetEnumerator();
+        /// <summary>The ids of the records, in the order they were added.</summary>
+        internal List<ObjectId> Ids => Records.Select(r => r.ObjectId).ToList();
     }
 
     public abstract class SymbolTableRecord : DBObject
@@ -55,38 +55,36 @@ namespace Gssoft.Gscad.DatabaseServices
             get => name;
             set { AssertWriteEnabled(); name = value; }
         }
-        public bool IsDependent => false;
     }
 
     public class BlockTable : SymbolTable
     {
+        internal BlockTable() { }
         private int anonymousCount;
         internal string NextAnonymousName() => "*U" + (++anonymousCount);
     }
 
-    public class LayerTable : SymbolTable { }
-    public class RegAppTable : SymbolTable { }
+    internal class LayerTable : SymbolTable { }
+    public class RegAppTable : SymbolTable
+    {
+        internal RegAppTable() { }
+    }
 
-    public class LayerTableRecord : SymbolTableRecord
+    internal class LayerTableRecord : SymbolTableRecord
     {
         private Color color = Color.FromColorIndex(ColorMethod.ByAci, 7);
-        private bool isOff, isFrozen, isLocked;
-        public Color Color { get => color; set { AssertWriteEnabled(); color = value; } }
-        public bool IsOff { get => isOff; set { AssertWriteEnabled(); isOff = value; } }
-        public bool IsFrozen { get => isFrozen; set { AssertWriteEnabled(); isFrozen = value; } }
-        public bool IsLocked { get => isLocked; set { AssertWriteEnabled(); isLocked = value; } }
+        internal Color Color { get => color; set { AssertWriteEnabled(); color = value; } }
     }
 
     public class RegAppTableRecord : SymbolTableRecord { }
 
     /// <summary>The definition of a dynamic block's property: name, type and default value.</summary>
-    public class DynamicPropertyDefinition
+    internal class DynamicPropertyDefinition
     {
         public string Name;
         public short TypeCode;
         public object DefaultValue;
         public bool ReadOnly;
-        public string Description = "";
         public object[] AllowedValues = new object[0];
         /// <summary>A property linked to another (a parameter chained to an action): it takes the other's value plus Offset.</summary>
         public string Follows;
@@ -97,14 +95,15 @@ namespace Gssoft.Gscad.DatabaseServices
     public class BlockTableRecord : SymbolTableRecord, IEnumerable
     {
         public const string ModelSpace = "*Model_Space";
-        public const string PaperSpace = "*Paper_Space";
+        internal const string PaperSpace = "*Paper_Space";
 
         private List<long> entities = new List<long>();
         private Point3d origin;
-        private string comments = "";
         internal List<DynamicPropertyDefinition> dynamicProperties = new List<DynamicPropertyDefinition>();
         internal bool isAnonymous;
         internal ObjectId dynamicBlock;  // for an anonymous copy: the dynamic block it stands for
+
+        internal BlockTableRecord() { }
 
         protected override void CopyLists()
         {
@@ -112,13 +111,11 @@ namespace Gssoft.Gscad.DatabaseServices
             dynamicProperties = dynamicProperties.Select(p => p.Copy()).ToList();
         }
 
-        public Point3d Origin { get => origin; set { AssertWriteEnabled(); origin = value; } }
-        public string Comments { get => comments; set { AssertWriteEnabled(); comments = value; } }
-        public bool IsLayout => Name == ModelSpace || Name == PaperSpace;
-        public bool IsAnonymous => isAnonymous;
-        public bool IsDynamicBlock => dynamicProperties.Count > 0 && !isAnonymous;
+        internal Point3d Origin { get => origin; set { AssertWriteEnabled(); origin = value; } }
+        internal bool IsLayout => Name == ModelSpace || Name == PaperSpace;
+        internal bool IsAnonymous => isAnonymous;
+        internal bool IsDynamicBlock => dynamicProperties.Count > 0 && !isAnonymous;
         public bool HasAttributeDefinitions => Entities.Any(e => e is AttributeDefinition);
-        public bool IsFromExternalReference => false;
 
         internal IEnumerable<Entity> Entities =>
             entities.Select(h => db?.Lookup(h) as Entity).Where(e => e != null && !e.IsErased);
@@ -146,7 +143,7 @@ namespace Gssoft.Gscad.DatabaseServices
         public IEnumerator GetEnumerator() => Entities.Select(e => e.ObjectId).ToList().GetEnumerator();
 
         /// <summary>The references to this block (for a dynamic block, not those through its anonymous copies).</summary>
-        public ObjectIdCollection GetBlockReferenceIds(bool directOnly, bool forceValidity)
+        internal ObjectIdCollection GetBlockReferenceIds(bool directOnly, bool forceValidity)
         {
             var ids = new ObjectIdCollection();
             if (db == null) return ids;
@@ -157,35 +154,34 @@ namespace Gssoft.Gscad.DatabaseServices
         }
 
         /// <summary>The anonymous records made when references of this dynamic block got their own property values.</summary>
-        public ObjectIdCollection GetAnonymousBlockIds()
+        internal ObjectIdCollection GetAnonymousBlockIds()
         {
             var ids = new ObjectIdCollection();
             if (db == null) return ids;
             var bt = (BlockTable)db.BlockTableId.Obj;
-            foreach (ObjectId id in bt)
+            foreach (ObjectId id in bt.Ids)
                 if (id.Obj is BlockTableRecord r && r.isAnonymous && r.dynamicBlock == ObjectId) ids.Add(id);
             return ids;
         }
     }
 
-    public class DBDictionaryEntry
+    internal class DBDictionaryEntry
     {
         internal DBDictionaryEntry(string key, ObjectId value) { Key = key; Value = value; }
         public string Key { get; }
         public ObjectId Value { get; }
     }
 
-    public class DBDictionary : DBObject, IEnumerable<DBDictionaryEntry>
+    public class DBDictionary : DBObject
     {
+        internal DBDictionary() { }
         private SortedDictionary<string, long> entries = new SortedDictionary<string, long>(StringComparer.OrdinalIgnoreCase);
         protected override void CopyLists() { entries = new SortedDictionary<string, long>(entries, StringComparer.OrdinalIgnoreCase); }
 
         private IEnumerable<KeyValuePair<string, long>> Live =>
             entries.Where(kv => db?.Lookup(kv.Value) is DBObject o && !o.IsErased);
 
-        public int Count => Live.Count();
         public bool Contains(string key) => Live.Any(kv => string.Equals(kv.Key, key, StringComparison.OrdinalIgnoreCase));
-        public bool Contains(ObjectId id) => Live.Any(kv => kv.Value == id.h);
         public ObjectId GetAt(string key)
         {
             foreach (var kv in Live)
@@ -209,24 +205,8 @@ namespace Gssoft.Gscad.DatabaseServices
             return id;
         }
 
-        public ObjectId Remove(string key)
-        {
-            AssertWriteEnabled();
-            if (!entries.TryGetValue(key, out long h)) throw new Runtime.Exception(ErrorStatus.KeyNotFound, "No entry " + key);
-            entries.Remove(key);
-            return new ObjectId(db, h);
-        }
-
-        public void Remove(ObjectId id)
-        {
-            AssertWriteEnabled();
-            string key = entries.FirstOrDefault(kv => kv.Value == id.h).Key;
-            if (key != null) entries.Remove(key);
-        }
-
-        public IEnumerator<DBDictionaryEntry> GetEnumerator() =>
-            Live.Select(kv => new DBDictionaryEntry(kv.Key, new ObjectId(db, kv.Value))).ToList().GetEnumerator();
-        IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
+        internal List<DBDictionaryEntry> Entries =>
+            Live.Select(kv => new DBDictionaryEntry(kv.Key, new ObjectId(db, kv.Value))).ToList();
     }
 
     public class Xrecord : DBObject

@@ -1,6 +1,6 @@
 // Part of the GstarCAD stand-in (not of the host's API): the stand-in's plain drawing file, a
-// text format that the host program opens and saves, and that Database.ReadDwgFile, Insert and
-// WblockCloneObjects read (block definitions shipped with a plug-in are files of this format).
+// text format that the host program opens and saves, and that Database.ReadDwgFile reads (block
+// definitions shipped with a plug-in are files of this format, copied with WblockCloneObjects).
 //
 // The format, one item a line; '#' starts a comment line; blank lines are ignored. A line is a
 // keyword followed by tokens "key=value" (or a bare value); a value with spaces, '=' or quotes is
@@ -28,7 +28,6 @@
 //   CIRCLE center=5,5 radius=2
 //   ARC center=5,5 radius=2 start=0 end=1.5708
 //   TEXT at=0,0 height=2.5 rotation=0 text="Hello"
-//   MTEXT at=0,0 height=2.5 width=0 rotation=0 text="Line1\PLine2"
 //   ATTDEF at=0,0 height=2.5 tag=NR_POM prompt="Room" text="default" [invisible=1] [constant=1]
 //   INSERT block=LSSunpath at=100,100 rotation=0 scale=1,1,1 [anon=1]   a block reference
 //     PROP "Length 1" 12.5                   a dynamic property value (anon=1: the reference is
@@ -59,39 +58,35 @@ namespace Gscad.StandIn
 
         // ---------- writing ----------
 
-        /// <summary>The database as text; with asBlock, its model space is written as a block definition of that name.</summary>
-        public static string Write(Database db, string asBlock = null)
+        /// <summary>The database as text.</summary>
+        internal static string Write(Database db)
         {
             var sb = new StringBuilder();
             sb.AppendLine("# GstarCAD stand-in drawing (text format, see stubs/Gscad/StandIn/DrawingFile.cs)");
-            if (asBlock == null) sb.AppendLine("INSUNITS " + db.Insunits);
+            sb.AppendLine("INSUNITS " + db.Insunits);
             WriteSupport(db, sb);
             var bt = (BlockTable)db.BlockTableId.Obj;
-            foreach (ObjectId id in bt)
+            foreach (ObjectId id in bt.Ids)
             {
                 var r = (BlockTableRecord)id.Obj;
                 if (r.IsLayout || r.IsAnonymous) continue;
                 WriteBlock(r, r.Name, sb);
             }
             var ms = (BlockTableRecord)db.ModelSpaceId.Obj;
-            if (asBlock != null) WriteBlock(ms, asBlock, sb);
-            else
-            {
-                foreach (Entity e in ms.Entities) WriteEntity(e, sb, "");
-                WriteDictionary((DBDictionary)db.NamedObjectsDictionaryId.Obj, "", sb);
-            }
+            foreach (Entity e in ms.Entities) WriteEntity(e, sb, "");
+            WriteDictionary((DBDictionary)db.NamedObjectsDictionaryId.Obj, "", sb);
             return sb.ToString();
         }
 
         private static void WriteSupport(Database db, StringBuilder sb)
         {
-            foreach (ObjectId id in (LayerTable)db.LayerTableId.Obj)
+            foreach (ObjectId id in ((LayerTable)db.LayerTableId.Obj).Ids)
             {
                 var l = (LayerTableRecord)id.Obj;
                 if (l.Name != "0" || !l.Color.IsByAci || l.Color.ColorIndex != 7)
                     sb.AppendLine("LAYER name=" + Q(l.Name) + " color=" + ColorText(l.Color));
             }
-            foreach (ObjectId id in (RegAppTable)db.RegAppTableId.Obj)
+            foreach (ObjectId id in ((RegAppTable)db.RegAppTableId.Obj).Ids)
             {
                 var a = (RegAppTableRecord)id.Obj;
                 if (a.Name != "ACAD") sb.AppendLine("REGAPP name=" + Q(a.Name));
@@ -111,7 +106,7 @@ namespace Gscad.StandIn
 
         private static void WriteDictionary(DBDictionary d, string path, StringBuilder sb)
         {
-            foreach (DBDictionaryEntry e in d)
+            foreach (DBDictionaryEntry e in d.Entries)
             {
                 string key = path + e.Key;
                 DBObject o = e.Value.Obj;
@@ -139,9 +134,6 @@ namespace Gscad.StandIn
                     break;
                 case DBText t:
                     line.Append("TEXT at=" + P(t.Position) + " height=" + D(t.Height) + " rotation=" + D(t.Rotation) + " text=" + Q(t.TextString));
-                    break;
-                case MText m:
-                    line.Append("MTEXT at=" + P(m.Location) + " height=" + D(m.TextHeight) + " width=" + D(m.Width) + " rotation=" + D(m.Rotation) + " text=" + Q(m.Contents));
                     break;
                 case Line l:
                     line.Append("LINE from=" + P(l.StartPoint) + " to=" + P(l.EndPoint));
@@ -216,7 +208,7 @@ namespace Gscad.StandIn
                 if (app != null) sb.AppendLine(indent + "XDATA " + Q(app) + (cur.Count > 0 ? " " + Values(cur) : ""));
                 cur.Clear();
             }
-            foreach (TypedValue tv in rb)
+            foreach (TypedValue tv in rb.AsArray())
             {
                 if (tv.TypeCode == 1001) { Flush(); app = Convert.ToString(tv.Value); }
                 else cur.Add(tv);
@@ -332,7 +324,7 @@ namespace Gscad.StandIn
         /// Reads the text into the database: model space entities go into target (model space when
         /// Null means "drop them"). Records already in the database are kept (Ignore) or replaced.
         /// </summary>
-        public static void Read(Database db, string text, ObjectId target, DuplicateRecordCloning cloning = DuplicateRecordCloning.Replace, bool keepHandles = true)
+        internal static void Read(Database db, string text, ObjectId target, DuplicateRecordCloning cloning = DuplicateRecordCloning.Replace, bool keepHandles = true)
         {
             var reader = new Reader(db, target, cloning, keepHandles);
             string[] lines = text.Replace("\r\n", "\n").Split('\n');
@@ -433,7 +425,6 @@ namespace Gscad.StandIn
                                 TypeCode = type,
                                 DefaultValue = DynamicBlockReferenceProperty.ConvertTo(type, it["value"] ?? "0"),
                                 ReadOnly = it["readonly"] == "1",
-                                Description = it["description"] ?? "",
                                 Follows = it["follows"],
                                 Offset = it["offset"] == null ? 0 : Num(it["offset"]),
                             };
@@ -553,20 +544,12 @@ namespace Gscad.StandIn
                             if (it["elevation"] != null) pl.Elevation = Num(it["elevation"]);
                             return pl;
                         }
-                    case "CIRCLE": return new Circle(ParsePoint(it["center"]), Vector3d.ZAxis, Num(it["radius"]));
+                    case "CIRCLE": return new Circle(ParsePoint(it["center"]), Num(it["radius"]));
                     case "ARC": return new Arc(ParsePoint(it["center"]), Num(it["radius"]), Num(it["start"]), Num(it["end"]));
                     case "TEXT":
                         {
                             var t = new DBText { Position = ParsePoint(it["at"]), TextString = it["text"] ?? "" };
                             if (it["height"] != null) t.Height = Num(it["height"]);
-                            if (it["rotation"] != null) t.Rotation = Num(it["rotation"]);
-                            return t;
-                        }
-                    case "MTEXT":
-                        {
-                            var t = new MText { Location = ParsePoint(it["at"]), Contents = it["text"] ?? "" };
-                            if (it["height"] != null) t.TextHeight = Num(it["height"]);
-                            if (it["width"] != null) t.Width = Num(it["width"]);
                             if (it["rotation"] != null) t.Rotation = Num(it["rotation"]);
                             return t;
                         }
@@ -670,7 +653,7 @@ namespace Gscad.StandIn
             {
                 case BlockTableRecord r:
                     // Nested blocks first, then the block itself.
-                    foreach (ObjectId id in bt)
+                    foreach (ObjectId id in bt.Ids)
                     {
                         var other = (BlockTableRecord)id.Obj;
                         if (other != r && !other.IsLayout && !other.IsAnonymous && r.Entities.OfType<BlockReference>().Any(b => b.DynamicBlockTableRecord == other.ObjectId))
@@ -686,7 +669,7 @@ namespace Gscad.StandIn
                     Read(db, sb.ToString(), ObjectId.Null, cloning, false);
                     return ((RegAppTable)db.RegAppTableId.Obj)[a.Name];
                 case Entity e:
-                    foreach (ObjectId id in bt)
+                    foreach (ObjectId id in bt.Ids)
                     {
                         var other = (BlockTableRecord)id.Obj;
                         if (!other.IsLayout && !other.IsAnonymous) WriteBlock(other, other.Name, sb);

@@ -18,6 +18,7 @@ namespace Gscad.StandIn
 {
     public class CommandLine
     {
+        internal CommandLine() { }
         private readonly LinkedList<string> queue = new LinkedList<string>();
         private readonly List<string> deferred = new List<string>();
 
@@ -26,8 +27,8 @@ namespace Gscad.StandIn
         /// <summary>Runs a host line (e.g. "UI ...") typed while a prompt waits; returns whether it was one.</summary>
         public Func<string, bool> HostLineHandler { get; set; }
 
-        public string CurrentCommand { get; private set; }
-        public CommandFlags CurrentFlags { get; private set; }
+        internal string CurrentCommand { get; private set; }
+        internal CommandFlags CurrentFlags { get; private set; }
 
         public void BeginCommand(string name, CommandFlags flags)
         {
@@ -64,8 +65,6 @@ namespace Gscad.StandIn
             else foreach (string t in tokens) queue.AddLast(t);
         }
 
-        public bool HasQueued => queue.Count > 0;
-
         public bool TryDequeue(out string line)
         {
             line = null;
@@ -76,7 +75,7 @@ namespace Gscad.StandIn
         }
 
         /// <summary>Shows the prompt and returns the answer (queued text first, then typed lines), echoed; null at the end of input.</summary>
-        public string ReadInput(string prompt)
+        internal string ReadInput(string prompt)
         {
             Host.Out.Write(prompt.StartsWith("\n") ? prompt : "\n" + prompt);
             while (true)
@@ -100,14 +99,10 @@ namespace Gscad.StandIn
         private static TextWriter output = Console.Out;
         public static TextWriter Out { get => output; set => output = value ?? Console.Out; }
         public static CommandLine Commands { get; } = new CommandLine();
-        public static IntPtr MainWindowHandle { get; set; }
-        /// <summary>How the host shows a modal dialog (ShowModalDialog).</summary>
-        public static Func<IWin32Window, Form, DialogResult> DialogShower { get; set; } = (owner, form) => form.ShowDialog(owner);
-        internal static DialogResult ShowDialog(IWin32Window owner, Form form) => DialogShower(owner, form);
 
         private static int drawingCount;
 
-        public static DocumentCollection Documents => CoreApp.DocumentManager;
+        private static DocumentCollection Documents => CoreApp.DocumentManager;
 
         public static Document NewDocument()
         {
@@ -142,14 +137,12 @@ namespace Gscad.StandIn
         public static void SaveDocument(Document doc, string path)
         {
             path = string.IsNullOrEmpty(path) ? doc.Name : path;
-            doc.Database.SaveAs(path, DwgVersion.Current);
+            doc.Database.Save(path);
             doc.Name = Path.GetFullPath(path);
         }
 
         public static void RaiseCommandWillStart(Document doc, string name) => doc.RaiseCommandWillStart(name);
         public static void RaiseCommandEnded(Document doc, string name) => doc.RaiseCommandEnded(name);
-        public static void RaiseCommandCancelled(Document doc, string name) => doc.RaiseCommandCancelled(name);
-        public static void RaiseCommandFailed(Document doc, string name) => doc.RaiseCommandFailed(name);
 
         /// <summary>
         /// The model space entities the text names: handles (hex, as the listing shows them)
@@ -213,7 +206,7 @@ namespace Gscad.StandIn
         public static string ListBlocks(Database db)
         {
             var sb = new StringBuilder();
-            foreach (ObjectId id in (BlockTable)db.BlockTableId.Obj)
+            foreach (ObjectId id in ((BlockTable)db.BlockTableId.Obj).Ids)
             {
                 var r = (BlockTableRecord)id.Obj;
                 if (r.IsLayout) continue;
