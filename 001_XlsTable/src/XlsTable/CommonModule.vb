@@ -87,7 +87,7 @@ Module CommonModule
 #Region " Constants "
     Public MapFileName As String
     Public MapHandle As Integer
-    Public MapAddress As Integer
+    Public MapAddress As Long
     ''' <summary>
     ''' Each prefix includes the opening parenthesis, so a longer name such as "AreaX(" does not
     ''' match it. The parse functions cut off exactly Len(prefix) characters.
@@ -202,7 +202,7 @@ Module CommonModule
         LenB = strTmp.Length()
     End Function
 
-    Public Sub CopyStructToMem(ByVal MemAddress As Integer, ByVal structTmp As Object)
+    Public Sub CopyStructToMem(ByVal MemAddress As Long, ByVal structTmp As Object)
         ' The size comes from Marshal.SizeOf, which follows the struct's field order and MarshalAs
         ' sizes. MemAddress must point at at least that many writable bytes. The temporary block
         ' is freed right after the copy.
@@ -688,14 +688,46 @@ Err_Handle:
     Private Declare Sub CopyMemoryToStr Lib "kernel32" Alias "RtlMoveMemory" (ByVal strDst As String, ByVal pScr As Integer, ByVal length As Integer)
     Private Declare Sub CopyMemoryStr Lib "kernel32" Alias "RtlMoveMemory" (ByVal strDst As Integer, ByVal pScr As String, ByVal length As Integer)
     Private Declare Function OpenFileMapping Lib "kernel32" Alias "OpenFileMappingA" (ByVal dwDesiredAccess As Integer, ByVal bInheritHandle As Integer, ByVal lpName As String) As Integer
-    Public Declare Function CreateFileMapping Lib "kernel32" Alias "CreateFileMappingA" (ByVal hFile As Integer, ByVal lpFileMappingAttributes As Integer, ByVal flProtect As Integer, ByVal dwMaximumSizeHigh As Integer, ByVal dwMaximumSizeLow As Integer, ByVal lpName As String) As Integer
+    ''' <summary>
+    ''' The shared memory over System.IO.MemoryMappedFiles (there is no kernel32 here): a mapping
+    ''' handle is a number (counted with the registry's) standing for a MemoryMappedFile under the
+    ''' name lpName, a view's address is a Long (an Integer cannot hold a pointer on a 64-bit machine).
+    ''' </summary>
+    Private MapFiles As New Dictionary(Of Integer, System.IO.MemoryMappedFiles.MemoryMappedFile)
+    Private MapViews As New Dictionary(Of Long, System.IO.MemoryMappedFiles.MemoryMappedViewAccessor)
+    Public Function CreateFileMapping(ByVal hFile As Integer, ByVal lpFileMappingAttributes As Integer, ByVal flProtect As Integer, ByVal dwMaximumSizeHigh As Integer, ByVal dwMaximumSizeLow As Integer, ByVal lpName As String) As Integer
+        RegLastHandle = RegLastHandle + 1
+        MapFiles(RegLastHandle) = System.IO.MemoryMappedFiles.MemoryMappedFile.CreateOrOpen(lpName, (CLng(dwMaximumSizeHigh) << 32) Or (dwMaximumSizeLow And &HFFFFFFFFL))
+        Return RegLastHandle
+    End Function
     Private Declare Function CreateEvent Lib "kernel32" Alias "CreateEventA" (ByVal lpEventAttributes As SECURITY_ATTRIBUTES, ByVal bManualReset As Integer, ByVal bInitialState As Integer, ByVal lpName As String) As Integer
     Private Declare Function SetEvent Lib "kernel32" (ByVal hEvent As Integer) As Integer
-    Private Declare Function CloseHandle Lib "kernel32" (ByVal hObject As Integer) As Integer
-    Private Declare Sub ZeroMemory Lib "kernel32" Alias "RtlZeroMemory" (ByVal Destination As Integer, ByVal length As Integer)
-    Private Declare Sub CopyMemory Lib "kernel32" Alias "RtlMoveMemory" (ByVal Destination As Integer, ByVal Source As System.IntPtr, ByVal length As Integer)
-    Public Declare Function UnmapViewOfFile Lib "kernel32" (ByVal lpBaseAddress As Integer) As Integer
-    Public Declare Function MapViewOfFile Lib "kernel32" (ByVal hFileMappingObject As Integer, ByVal dwDesiredAccess As Integer, ByVal dwFileOffsetHigh As Integer, ByVal dwFileOffsetLow As Integer, ByVal dwNumberOfBytesToMap As Integer) As Integer
+    Public Function CloseHandle(ByVal hObject As Integer) As Integer
+        If Not MapFiles.ContainsKey(hObject) Then Return 0
+        MapFiles(hObject).Dispose()
+        Return -MapFiles.Remove(hObject)
+    End Function
+    Public Sub ZeroMemory(ByVal Destination As Long, ByVal length As Integer)
+        System.Runtime.InteropServices.Marshal.Copy(New Byte(length - 1) {}, 0, New IntPtr(Destination), length)
+    End Sub
+    Private Sub CopyMemory(ByVal Destination As Long, ByVal Source As System.IntPtr, ByVal length As Integer)
+        Dim Bytes(length - 1) As Byte
+        System.Runtime.InteropServices.Marshal.Copy(Source, Bytes, 0, length)
+        System.Runtime.InteropServices.Marshal.Copy(Bytes, 0, New IntPtr(Destination), length)
+    End Sub
+    Public Function UnmapViewOfFile(ByVal lpBaseAddress As Long) As Integer
+        If Not MapViews.ContainsKey(lpBaseAddress) Then Return 0
+        MapViews(lpBaseAddress).SafeMemoryMappedViewHandle.DangerousRelease()
+        MapViews(lpBaseAddress).Dispose()
+        Return -MapViews.Remove(lpBaseAddress)
+    End Function
+    Public Function MapViewOfFile(ByVal hFileMappingObject As Integer, ByVal dwDesiredAccess As Integer, ByVal dwFileOffsetHigh As Integer, ByVal dwFileOffsetLow As Integer, ByVal dwNumberOfBytesToMap As Integer) As Long
+        Dim View As System.IO.MemoryMappedFiles.MemoryMappedViewAccessor = MapFiles(hFileMappingObject).CreateViewAccessor((CLng(dwFileOffsetHigh) << 32) Or (dwFileOffsetLow And &HFFFFFFFFL), dwNumberOfBytesToMap)
+        Dim Success As Boolean
+        View.SafeMemoryMappedViewHandle.DangerousAddRef(Success)
+        MapViewOfFile = View.SafeMemoryMappedViewHandle.DangerousGetHandle().ToInt64() + View.PointerOffset
+        MapViews(MapViewOfFile) = View
+    End Function
 #End Region
 
 #Region " Structs "

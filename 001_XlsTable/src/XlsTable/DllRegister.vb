@@ -37,8 +37,13 @@ Namespace XlsTable
     Private addInInstance As Object
 
     Private Declare Function DllUnregisterServer Lib "XlsTable" () As Integer
-    Private Declare Function CloseHandle Lib "kernel32" (ByVal hObject As Integer) As Integer
-    Private Declare Function UnmapViewOfFile Lib "kernel32" (ByVal lpBaseAddress As Integer) As Integer
+    ' The shared memory's calls are CommonModule's (over memory-mapped files; no kernel32 here).
+    Private Function CloseHandle(ByVal hObject As Integer) As Integer
+        Return CommonModule.CloseHandle(hObject)
+    End Function
+    Private Function UnmapViewOfFile(ByVal lpBaseAddress As Long) As Integer
+        Return CommonModule.UnmapViewOfFile(lpBaseAddress)
+    End Function
     Private Declare Function SetEvent Lib "kernel32" (ByVal hEvent As Integer) As Integer
     Private Declare Function WaitForSingleObject Lib "kernel32.dll" (ByVal hHandle As Integer, ByVal dwMilliseconds As Integer) As Integer
 

@@ -296,9 +296,11 @@ ErrorHandler:
 		' Only the text is put back. Restoring it before hiding means any reader of Txt_ColorIndex
 		' sees the original value once the form is hidden.
 		Txt_ColorIndex.Text = szOrgColorIndex
-		' Hide rather than Close keeps the instance alive. Load and InitColorIndex do not rerun on
-		' the next show, and Txt_ColorIndex stays readable after the dialog is dismissed.
-		Me.Hide()
+		' Ending the dialog with its result hides it rather than closing it, which keeps the
+		' instance alive: Load and InitColorIndex do not rerun on the next show, and
+		' Txt_ColorIndex stays readable after the dialog is dismissed. (Mono re-enables the
+		' calling form only when a dialog ends this way, not when it is merely hidden.)
+		Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
 		Exit Sub
 ErrorHandler: 
 		Exit Sub
@@ -306,9 +308,9 @@ ErrorHandler:
 
 	Private Sub Cmd_OK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Cmd_OK.Click
 		On Error GoTo ErrorHandler
-		' The choice is already in Txt_ColorIndex from the swatch clicks, so OK only hides the
-		' form and leaves the text as it is.
-		Me.Hide()
+		' The choice is already in Txt_ColorIndex from the swatch clicks, so OK only ends the
+		' dialog and leaves the text as it is.
+		Me.DialogResult = System.Windows.Forms.DialogResult.OK
 		Exit Sub
 ErrorHandler: 
 		Exit Sub
