@@ -93,6 +93,7 @@ Namespace Microsoft.Office.Interop.Excel
                     If v IsNot Nothing Then sheet.GetCell(r + 1, c + 1).Value = v
                 Next
             Next
+            Formats.Load(sheet, Filename)
             m_Books.Add(book)
             sheet.Range("A1").Select()
             Return book
@@ -495,7 +496,7 @@ Namespace Microsoft.Office.Interop.Excel
         ''' <summary>The size in points of the corner cell's font; setting it sets every cell's.</summary>
         Public Property Size As Object
             Get
-                Return m_Range.ModelCell.Font.Size
+                Return Model.Size
             End Get
             Set(ByVal value As Object)
                 Dim s As Double = CDbl(value)

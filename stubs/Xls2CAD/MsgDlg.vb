@@ -110,6 +110,13 @@ Namespace Xls2CAD
                         Note("WM_QUERYVALUE " & formula & " -> not a function")
                         m.Result = IntPtr.Zero
                     End If
+                Case WM_QUERYMEMSIZE
+                    m.Result = QueryMemSize(m)
+                Case WM_FINISH
+                    m.Result = Finish(m)
+                Case WM_UPDATEEND
+                    Note("WM_UPDATEEND")
+                    m.Result = New IntPtr(1)
                 Case WM_STARTUPFINISH
                     Note("WM_STARTUPFINISH")
                     m.Result = New IntPtr(1)

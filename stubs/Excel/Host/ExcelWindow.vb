@@ -248,13 +248,26 @@ Namespace ExcelHost
             ShowSheet()
         End Sub
 
-        ''' <summary>A red corner marks a cell with a comment, as in the host.</summary>
+        ''' <summary>A red corner marks a cell with a comment, as in the host; a cell's fill and its edges (thick) are drawn.</summary>
         Private Sub Grid_CellPainting(ByVal sender As Object, ByVal e As DataGridViewCellPaintingEventArgs)
             If e.RowIndex < 0 OrElse e.ColumnIndex < 0 Then Return
-            If Sheet.GetCell(e.RowIndex + 1, e.ColumnIndex + 1).Comment Is Nothing Then Return
-            e.Paint(e.CellBounds, DataGridViewPaintParts.All)
+            Dim model As ExcelStandIn.Cell = Sheet.GetCell(e.RowIndex + 1, e.ColumnIndex + 1)
+            If model.Comment Is Nothing AndAlso model.FillColor < 0 AndAlso model.Borders.Count = 0 Then Return
             Dim b As Rectangle = e.CellBounds
-            e.Graphics.FillPolygon(Brushes.Red, {New Point(b.Right - 7, b.Top + 1), New Point(b.Right - 1, b.Top + 1), New Point(b.Right - 1, b.Top + 7)})
+            If model.FillColor >= 0 AndAlso Not m_Grid.Rows(e.RowIndex).Cells(e.ColumnIndex).Selected Then
+                e.CellStyle.BackColor = ColorTranslator.FromWin32(model.FillColor)
+            End If
+            e.Paint(b, DataGridViewPaintParts.All)
+            For Each edge As KeyValuePair(Of Integer, ExcelStandIn.CellBorder) In model.Borders
+                If edge.Value.LineStyle = XL.XlLineStyle.xlLineStyleNone Then Continue For
+                Select Case edge.Key
+                    Case XL.XlBordersIndex.xlEdgeLeft : e.Graphics.FillRectangle(Brushes.Black, b.Left, b.Top, 2, b.Height)
+                    Case XL.XlBordersIndex.xlEdgeTop : e.Graphics.FillRectangle(Brushes.Black, b.Left, b.Top, b.Width, 2)
+                    Case XL.XlBordersIndex.xlEdgeBottom : e.Graphics.FillRectangle(Brushes.Black, b.Left, b.Bottom - 2, b.Width, 2)
+                    Case XL.XlBordersIndex.xlEdgeRight : e.Graphics.FillRectangle(Brushes.Black, b.Right - 2, b.Top, 2, b.Height)
+                End Select
+            Next
+            If model.Comment IsNot Nothing Then e.Graphics.FillPolygon(Brushes.Red, {New Point(b.Right - 7, b.Top + 1), New Point(b.Right - 1, b.Top + 1), New Point(b.Right - 1, b.Top + 7)})
             e.Handled = True
         End Sub
 
