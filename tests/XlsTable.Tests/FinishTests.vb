@@ -22,15 +22,18 @@ Public Class FinishTests
         Ui.Run(Sub()
                    Using s As New Session()
                        Format(s)
+                       s.Sheet.Shapes.AddTextbox(1, 70, 20, 50, 30).TextFrame.Text = "North"
+                       s.App.ActiveWorkbook.Saved = True
                        s.Sheet.Range("B2").Select()
                        Assert.Empty(s.Click("Finish"))
-                       Assert.EndsWith("[" & s.Sheet.Name & "] $A$1:$B$3 (3 x 2): 6 cell(s), 0 shape(s), 0 with text", s.Cad.Table(0))
+                       Assert.EndsWith("[" & s.Sheet.Name & "] $A$1:$B$3 (3 x 2): 6 cell(s), 1 shape(s), 1 with text", s.Cad.Table(0))
                        Assert.Equal({"$A$1 ""Item"" Arial 10 bold | borders none",
                                      "$B$1 ""Count"" Arial 10 bold | borders TBLR",
                                      "$A$2 ""Doors"" Arial 10 | borders none",
                                      "$B$2 """" Arial 10 | borders none | function BlockCount(DOOR,*All*) | blank",
                                      "$A$3 ""Rooms"" Arial 10 | borders none | merge $A$3:$B$3",
-                                     "$B$3 """" Arial 10 | borders none | merge $A$3:$B$3 | blank"}, s.Cad.Table.Skip(1))
+                                     "$B$3 """" Arial 10 | borders none | merge $A$3:$B$3 | blank",
+                                     "shape TextBox 1 type 17 at $B$2 50x30 ""North"" Arial 10"}, s.Cad.Table.Skip(1))
                        Assert.Equal("WM_UPDATEEND", s.Cad.Received.Last())
                        Assert.False(m_Frm_Prog.Visible)
                    End Using
