@@ -54,10 +54,12 @@ Namespace Xls2CAD
                     End Try
                 End Using
             End Using
+            m_List.BeginUpdate()
             Note("WM_FINISH to draw: " & Table(0))
             For Each line As String In Table.Skip(1)
                 Note("  " & line)
             Next
+            m_List.EndUpdate()
             Return New IntPtr(1)
         End Function
 

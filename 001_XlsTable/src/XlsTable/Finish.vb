@@ -108,7 +108,7 @@ Partial Public Class Connect
         m_Frm_Prog.Lbl_Percent.Text = "0%"
         m_Frm_Prog.Lbl_RC.Text = Header.lrows & "  X " & Header.lcols
         m_Frm_Prog.Show()
-        m_Frm_Prog.Refresh()
+        System.Windows.Forms.Application.DoEvents()
 
         ' The shapes are read first: how many of them have text sets the size of the memory.
         Dim ShapeDatas As New List(Of TransShape)
@@ -185,8 +185,10 @@ Err_Handle:
 
     Private Sub ShowProgress(ByVal lDone As Integer, ByVal lTotal As Integer)
         m_Frm_Prog.ProgressBar.Value = lDone
+        ' At each new percent the window is let paint; bFinish keeps a second Finish out meanwhile.
+        If m_Frm_Prog.Lbl_Percent.Text = CInt(lDone * 100 / lTotal) & "%" Then Exit Sub
         m_Frm_Prog.Lbl_Percent.Text = CInt(lDone * 100 / lTotal) & "%"
-        m_Frm_Prog.Refresh()
+        System.Windows.Forms.Application.DoEvents()
     End Sub
 
     '=================================================================================================================
