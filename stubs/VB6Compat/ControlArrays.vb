@@ -5,7 +5,7 @@ Imports System.ComponentModel
 Namespace Microsoft.VisualBasic.Compatibility.VB6
 
     ''' <summary>Controls joined under one name, each with its index; a click on any of them raises Click.</summary>
-    Public MustInherit Class BaseControlArray
+    Public MustInherit Class BaseControlArray(Of T As Control)
         Inherits Component
         Implements ISupportInitialize
 
@@ -20,12 +20,12 @@ Namespace Microsoft.VisualBasic.Compatibility.VB6
             Container.Add(Me)
         End Sub
 
-        Protected Sub SetControlIndex(ByVal o As Control, ByVal Index As Short)
+        Public Sub SetIndex(ByVal o As T, ByVal Index As Short)
             If Not m_Indexes.ContainsKey(o) Then AddHandler o.Click, AddressOf ControlClick
             m_Indexes(o) = Index
         End Sub
 
-        Protected Function GetControlIndex(ByVal o As Control) As Short
+        Public Function GetIndex(ByVal o As T) As Short
             Return m_Indexes(o)
         End Function
 
@@ -41,7 +41,7 @@ Namespace Microsoft.VisualBasic.Compatibility.VB6
     End Class
 
     Public Class PictureBoxArray
-        Inherits BaseControlArray
+        Inherits BaseControlArray(Of PictureBox)
 
         Public Sub New()
         End Sub
@@ -49,18 +49,10 @@ Namespace Microsoft.VisualBasic.Compatibility.VB6
         Public Sub New(ByVal Container As IContainer)
             MyBase.New(Container)
         End Sub
-
-        Public Sub SetIndex(ByVal o As PictureBox, ByVal Index As Short)
-            SetControlIndex(o, Index)
-        End Sub
-
-        Public Function GetIndex(ByVal o As PictureBox) As Short
-            Return GetControlIndex(o)
-        End Function
     End Class
 
     Public Class GroupBoxArray
-        Inherits BaseControlArray
+        Inherits BaseControlArray(Of GroupBox)
 
         Public Sub New()
         End Sub
@@ -68,18 +60,10 @@ Namespace Microsoft.VisualBasic.Compatibility.VB6
         Public Sub New(ByVal Container As IContainer)
             MyBase.New(Container)
         End Sub
-
-        Public Sub SetIndex(ByVal o As GroupBox, ByVal Index As Short)
-            SetControlIndex(o, Index)
-        End Sub
-
-        Public Function GetIndex(ByVal o As GroupBox) As Short
-            Return GetControlIndex(o)
-        End Function
     End Class
 
     Public Class LabelArray
-        Inherits BaseControlArray
+        Inherits BaseControlArray(Of Label)
 
         Public Sub New()
         End Sub
@@ -87,14 +71,6 @@ Namespace Microsoft.VisualBasic.Compatibility.VB6
         Public Sub New(ByVal Container As IContainer)
             MyBase.New(Container)
         End Sub
-
-        Public Sub SetIndex(ByVal o As Label, ByVal Index As Short)
-            SetControlIndex(o, Index)
-        End Sub
-
-        Public Function GetIndex(ByVal o As Label) As Short
-            Return GetControlIndex(o)
-        End Function
     End Class
 
 End Namespace
