@@ -265,8 +265,6 @@ Err_Handle:
     Private Sub GetSetupFlags()
         On Error GoTo Err_Handle
         Dim hKey As Integer
-        Dim lpData As String
-        Dim lpcbData, lpType As Integer
 
         bHasText = True
         bHasBorder = True
@@ -277,41 +275,13 @@ Err_Handle:
         bHasChart = True
 
         If RegOpenKeyEx(HKEY_CURRENT_USER, InstallRegPathSetupKey, 0, KEY_QUERY_VALUE, hKey) = ERROR_SUCCESS Then
-            lpcbData = 255
-            lpData = New String(Chr(0), lpcbData)
-            RegQueryValueEx(hKey, HasText, 0, lpType, lpData, lpcbData)
-            If lpType = REG_SZ And IsNumeric(Trim(lpData)) Then bHasText = CBool(Trim(lpData))
-
-            lpcbData = 255
-            lpData = New String(Chr(0), lpcbData)
-            RegQueryValueEx(hKey, HasBorder, 0, lpType, lpData, lpcbData)
-            If lpType = REG_SZ And IsNumeric(Trim(lpData)) Then bHasBorder = CBool(Trim(lpData))
-
-            lpcbData = 255
-            lpData = New String(Chr(0), lpcbData)
-            RegQueryValueEx(hKey, HasShading, 0, lpType, lpData, lpcbData)
-            If lpType = REG_SZ And IsNumeric(Trim(lpData)) Then bHasShading = CBool(Trim(lpData))
-
-            lpcbData = 255
-            lpData = New String(Chr(0), lpcbData)
-            RegQueryValueEx(hKey, HasPattern, 0, lpType, lpData, lpcbData)
-            If lpType = REG_SZ And IsNumeric(Trim(lpData)) Then bHasPattern = CBool(Trim(lpData))
-
-            lpcbData = 255
-            lpData = New String(Chr(0), lpcbData)
-            RegQueryValueEx(hKey, HasAutoShape, 0, lpType, lpData, lpcbData)
-            If lpType = REG_SZ And IsNumeric(Trim(lpData)) Then bHasAutoShape = CBool(Trim(lpData))
-
-            lpcbData = 255
-            lpData = New String(Chr(0), lpcbData)
-            RegQueryValueEx(hKey, HasPicture, 0, lpType, lpData, lpcbData)
-            If lpType = REG_SZ And IsNumeric(Trim(lpData)) Then bHasPicture = CBool(Trim(lpData))
-
-            lpcbData = 255
-            lpData = New String(Chr(0), lpcbData)
-            RegQueryValueEx(hKey, HasChart, 0, lpType, lpData, lpcbData)
-            If lpType = REG_SZ And IsNumeric(Trim(lpData)) Then bHasChart = CBool(Trim(lpData))
-
+            bHasText = GetSetupFlag(hKey, HasText, bHasText)
+            bHasBorder = GetSetupFlag(hKey, HasBorder, bHasBorder)
+            bHasShading = GetSetupFlag(hKey, HasShading, bHasShading)
+            bHasPattern = GetSetupFlag(hKey, HasPattern, bHasPattern)
+            bHasAutoShape = GetSetupFlag(hKey, HasAutoShape, bHasAutoShape)
+            bHasPicture = GetSetupFlag(hKey, HasPicture, bHasPicture)
+            bHasChart = GetSetupFlag(hKey, HasChart, bHasChart)
             RegCloseKey(hKey)
         End If
         Exit Sub
@@ -319,6 +289,17 @@ Err_Handle:
 Err_Handle:
         MsgBox(XlsTable_Addin_Error5, MsgBoxStyle.Critical, XlsTable_MsgBox_Title)
     End Sub
+
+    ' A saved flag is a number as text; anything else keeps the default.
+    Private Function GetSetupFlag(ByVal hKey As Integer, ByVal Name As String, ByVal NotSaved As Boolean) As Boolean
+        Dim lpData As String
+        Dim lpcbData, lpType As Integer
+        lpcbData = 255
+        lpData = New String(Chr(0), lpcbData)
+        RegQueryValueEx(hKey, Name, 0, lpType, lpData, lpcbData)
+        If lpType = REG_SZ And IsNumeric(Trim(lpData)) Then Return CBool(Trim(lpData))
+        Return NotSaved
+    End Function
 
     '=================================================================================================================
     ' Insert function: reads the CAD side's export, then asks for the function of the active cell.
