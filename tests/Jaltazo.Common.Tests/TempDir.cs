@@ -1,6 +1,9 @@
 using System;
 using System.IO;
 
+// The controls are WinForms, which Mono doesn't let several threads build at once: one test at a time.
+[assembly: Xunit.CollectionBehavior(DisableTestParallelization = true)]
+
 namespace Jaltazo.Common.Tests
 {
     /// <summary>A fresh folder under the temporary folder, deleted at the end of a test.</summary>
