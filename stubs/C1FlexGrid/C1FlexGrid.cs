@@ -90,8 +90,9 @@ namespace C1.Win.C1FlexGrid
         /// <summary>The cursor cell.</summary>
         public int Row { get => cursorRow; set { cursorRow = value; Invalidate(); } }
         public int Col { get => cursorCol; set { cursorCol = value; Invalidate(); } }
-        public int MouseRow { get; private set; } = -1;
-        public int MouseCol { get; private set; } = -1;
+        /// <summary>The cell under the mouse when read, -1 off the grid.</summary>
+        public int MouseRow => MouseHit().Row;
+        public int MouseCol => MouseHit().Column;
         public Control Editor => editor;
 
         public object this[int row, int col]
@@ -494,17 +495,10 @@ namespace C1.Win.C1FlexGrid
 
         // ---- mouse and keys ----
 
-        void TrackMouse(int x, int y)
+        HitTestInfo MouseHit()
         {
-            HitTestInfo hit = HitTest(x, y);
-            MouseRow = hit.Row;
-            MouseCol = hit.Column;
-        }
-
-        protected override void OnMouseMove(MouseEventArgs e)
-        {
-            TrackMouse(e.X, e.Y);
-            base.OnMouseMove(e);
+            Point p = PointToClient(MousePosition);
+            return ClientRectangle.Contains(p) ? HitTest(p.X, p.Y) : new HitTestInfo(-1, -1, HitTestTypeEnum.None);
         }
 
         protected override void OnMouseDown(MouseEventArgs e)
@@ -512,8 +506,6 @@ namespace C1.Win.C1FlexGrid
             if (editor != null) FinishEditing();
             if (CanFocus) Focus();
             HitTestInfo hit = HitTest(e.X, e.Y);
-            MouseRow = hit.Row;
-            MouseCol = hit.Column;
             if (e.Button == MouseButtons.Left && hit.Row >= rows.Fixed && hit.Column >= 0)
             {
                 if (hit.Type == HitTestTypeEnum.OutlineTree)
@@ -528,24 +520,12 @@ namespace C1.Win.C1FlexGrid
             base.OnMouseDown(e);
         }
 
-        protected override void OnMouseUp(MouseEventArgs e)
-        {
-            TrackMouse(e.X, e.Y);
-            base.OnMouseUp(e);
-        }
-
-        protected override void OnMouseClick(MouseEventArgs e)
-        {
-            TrackMouse(e.X, e.Y);
-            base.OnMouseClick(e);
-        }
-
         protected override void OnMouseDoubleClick(MouseEventArgs e)
         {
-            TrackMouse(e.X, e.Y);
+            HitTestInfo hit = HitTest(e.X, e.Y);
             if (e.Button == MouseButtons.Left && AllowEditing && (EditOptions & EditFlags.EditOnRequest) == 0
-                && MouseRow >= rows.Fixed && MouseCol >= cols.Fixed && GetCellCheck(MouseRow, MouseCol) == CheckEnum.None)
-                StartEditing(MouseRow, MouseCol);
+                && hit.Row >= rows.Fixed && hit.Column >= cols.Fixed && GetCellCheck(hit.Row, hit.Column) == CheckEnum.None)
+                StartEditing(hit.Row, hit.Column);
             base.OnMouseDoubleClick(e);
         }
 

@@ -102,6 +102,48 @@ namespace Jaltazo.Common.Tests
             }
         }
 
+        /// <summary>
+        /// Drags a header cell of one grid to a header cell of the other. The pointer is really
+        /// moved, and the events go to the grid the drag began on, as the mouse's capture does; the
+        /// other grid sees no event.
+        /// </summary>
+        static void DragHeader(C1FlexGrid from, int fromCol, C1FlexGrid to, int toCol)
+        {
+            Point start = from.PointToScreen(Centre(from.GetCellRect(0, fromCol)));
+            Point end = to.PointToScreen(Centre(to.GetCellRect(0, toCol)));
+            foreach (var step in new[] { ("MouseDown", start), ("MouseMove", end), ("MouseUp", end) })
+            {
+                Cursor.Position = step.Item2;
+                Point p = from.PointToClient(step.Item2);
+                typeof(Control).GetMethod("On" + step.Item1, BindingFlags.NonPublic | BindingFlags.Instance)
+                    .Invoke(from, new object[] { new MouseEventArgs(MouseButtons.Left, 1, p.X, p.Y, 0) });
+            }
+        }
+
+        static Point Centre(Rectangle r) => new Point(r.X + r.Width / 2, r.Y + r.Height / 2);
+
+        [Fact]
+        public void HeadersDroppedOnTheOtherGridMapTheirColumns()
+        {
+            using (var dir = new TempDir())
+            {
+                File.WriteAllText(dir.File("points.txt"), "1.25 2.5 0.75 200 120 40 87\n");
+                using (FileFormat dialog = Open(dir.File("points.txt")))
+                {
+                    var columns = Modal.Field<C1FlexGrid>(dialog, "flexColumns");
+                    var preview = Modal.Field<C1FlexGrid>(dialog, "flexPreview");
+
+                    // Intensity onto column 4, which R held; then column 7 onto R.
+                    DragHeader(columns, 7, preview, 4);
+                    Assert.Equal("Column 4 (Intensity)", preview[0, 4]);
+                    Assert.Equal(new object[] { "", "Column 4" }, new[] { columns[1, 4], columns[1, 7] });
+
+                    DragHeader(preview, 7, columns, 4);
+                    Assert.Equal(new object[] { "Column 7", "Column 7 (R)" }, new[] { columns[1, 4], preview[0, 7] });
+                }
+            }
+        }
+
         [Fact]
         public void SavedFormatChosenInTheDialogSetsItsColumnsAndSeparators()
         {
