@@ -4,6 +4,8 @@
 ' the formatting side-file that the CSV loader reads: next to "table.csv" a "table.fmt" with one
 ' line a range and its formats, e.g. "A1:C1 bold border", "B4:C4 merge align=center",
 ' "A3 fill=FFFF00" (colour as RRGGBB), "A5 italic"; blank lines and lines starting with # are skipped.
+' A line may instead name a shape placed at its cell's top left with a default size: "C2 textbox=North
+' wing" a text box with the rest of the line as its text, "E4 rect" a rectangle autoshape.
 Imports System.Globalization
 Imports System.IO
 Imports ExcelStandIn
@@ -47,6 +49,9 @@ Namespace ExcelStandIn
     ''' <summary>Reads the formatting side-file of a CSV file (see the top of this file).</summary>
     Public Module Formats
 
+        ''' <summary>The size in points of a shape named in the side-file.</summary>
+        Private Const ShapeWidth As Single = 72, ShapeHeight As Single = 36
+
         Public Sub Load(ByVal Sheet As Microsoft.Office.Interop.Excel.Worksheet, ByVal CsvFile As String)
             Dim fmt As String = Path.ChangeExtension(CsvFile, ".fmt")
             If Not File.Exists(fmt) Then Return
@@ -54,6 +59,14 @@ Namespace ExcelStandIn
                 Dim f() As String = line.Trim().Split({" "c, ControlChars.Tab}, StringSplitOptions.RemoveEmptyEntries)
                 If f.Length < 2 OrElse f(0).StartsWith("#") Then Continue For
                 Dim range As Microsoft.Office.Interop.Excel.Range = Sheet.Range(f(0))
+                Select Case f(1).Split("="c)(0).ToLowerInvariant()
+                    Case "textbox"
+                        Sheet.Shapes.AddTextbox(1, CSng(range.Left), CSng(range.Top), ShapeWidth, ShapeHeight).TextFrame.Text = line.Substring(line.IndexOf("="c) + 1).Trim()
+                        Continue For
+                    Case "rect"
+                        Sheet.Shapes.AddShape(1, CSng(range.Left), CSng(range.Top), ShapeWidth, ShapeHeight)
+                        Continue For
+                End Select
                 For Each word As String In f.Skip(1)
                     Dim kv() As String = word.Split("="c)
                     Select Case kv(0).ToLowerInvariant()

@@ -1,7 +1,7 @@
 ' Stands in for a worksheet's drawing objects in Microsoft.Office.Interop.Excel (Shapes, Shape and
 ' its LineFormat, FillFormat, ColorFormat, Adjustments, TextFrame) and Microsoft.Office.Core's
 ' MsoShapeType and MsoTriState: the members part 001's Finish reads. Shapes are added in code
-' (AddShape, AddTextbox); the CSV loader makes none.
+' (AddShape, AddTextbox) and by the CSV loader's formatting side-file (Format.vb).
 Imports ExcelStandIn
 
 Namespace Microsoft.Office.Core

@@ -46,6 +46,9 @@ Public Class FinishTests
                    Using s As New Session()
                        Format(s)
                        s.Sheet.Range("A2").Value = "Doors 900"
+                       ' Only shapes whose top left cell lies in the selection go.
+                       s.Sheet.Shapes.AddTextbox(1, 70, 20, 50, 30).TextFrame.Text = "North"
+                       s.Sheet.Shapes.AddShape(1, 10, 40, 50, 30)
                        s.Sheet.Range("A1:B2").Select()
                        Dim asked As String = Nothing
                        Assert.Empty(s.Click("Finish selection", Sub(box)
@@ -55,8 +58,9 @@ Public Class FinishTests
                        Assert.Equal(XlsTable_Addin_Prompt3 & s.App.ActiveWorkbook.Name & "'?", asked)
                        Assert.True(s.App.ActiveWorkbook.Saved)
                        Assert.Equal("Item,Count|Doors 900,|Rooms,", String.Join("|", IO.File.ReadAllLines(s.App.ActiveWorkbook.FullName)))
-                       Assert.EndsWith("$A$1:$B$2 (2 x 2, selection): 4 cell(s), 0 shape(s), 0 with text", s.Cad.Table(0))
-                       Assert.Equal({"$A$1", "$B$1", "$A$2", "$B$2"}, s.Cad.Table.Skip(1).Select(Function(l) l.Split(" "c)(0)))
+                       Assert.EndsWith("$A$1:$B$2 (2 x 2, selection): 4 cell(s), 1 shape(s), 1 with text", s.Cad.Table(0))
+                       Assert.Equal({"$A$1", "$B$1", "$A$2", "$B$2", "shape"}, s.Cad.Table.Skip(1).Select(Function(l) l.Split(" "c)(0)))
+                       Assert.StartsWith("shape TextBox 1 type 17 at $B$2", s.Cad.Table(5))
                        Assert.StartsWith("$A$2 ""Doors 900"" Arial 10", s.Cad.Table(3))
                    End Using
                End Sub)
@@ -76,11 +80,14 @@ Public Class FinishTests
     End Sub
 
     <Fact>
-    Public Sub FinishLeavesTheBordersOutWhenTheSetupSaysSo()
+    Public Sub FinishLeavesTheBordersAndAutoShapesOutWhenTheSetupSaysSo()
         Ui.Run(Sub()
-                   Using s As New Session(New Dictionary(Of String, String) From {{"HasCellBorders", "0"}})
+                   Using s As New Session(New Dictionary(Of String, String) From {{"HasCellBorders", "0"}, {"HasAutoShape", "0"}})
                        Format(s)
+                       s.Sheet.Shapes.AddShape(1, 10, 40, 50, 30)
+                       s.App.ActiveWorkbook.Saved = True
                        Assert.Empty(s.Click("Finish"))
+                       Assert.Contains(": 6 cell(s), 0 shape(s)", s.Cad.Table(0))
                        Assert.DoesNotContain(s.Cad.Table, Function(l) l.Contains("TBLR"))
                        Assert.StartsWith("$B$1 ""Count"" Arial 10 bold | borders none", s.Cad.Table(2))
                    End Using
