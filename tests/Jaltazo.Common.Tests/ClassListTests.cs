@@ -31,13 +31,13 @@ namespace Jaltazo.Common.Tests
             return (DataGroupsCollection)new Serializer().DeSerializeObject(file);
         }
 
-        static void Mouse(C1FlexGrid grid, string what, MouseButtons button, Point p)
+        internal static void Mouse(C1FlexGrid grid, string what, MouseButtons button, Point p)
         {
             typeof(Control).GetMethod("On" + what, BindingFlags.NonPublic | BindingFlags.Instance)
                 .Invoke(grid, new object[] { new MouseEventArgs(button, 1, p.X, p.Y, 0) });
         }
 
-        static Point Cell(C1FlexGrid grid, int row, int col)
+        internal static Point Cell(C1FlexGrid grid, int row, int col)
         {
             Rectangle r = grid.GetCellRect(row, col);
             return new Point(r.X + r.Width / 2, r.Y + r.Height / 2);

@@ -109,18 +109,14 @@ namespace Jaltazo.Common.Tests
         /// </summary>
         static void DragHeader(C1FlexGrid from, int fromCol, C1FlexGrid to, int toCol)
         {
-            Point start = from.PointToScreen(Centre(from.GetCellRect(0, fromCol)));
-            Point end = to.PointToScreen(Centre(to.GetCellRect(0, toCol)));
+            Point start = from.PointToScreen(ClassListTests.Cell(from, 0, fromCol));
+            Point end = to.PointToScreen(ClassListTests.Cell(to, 0, toCol));
             foreach (var step in new[] { ("MouseDown", start), ("MouseMove", end), ("MouseUp", end) })
             {
                 Cursor.Position = step.Item2;
-                Point p = from.PointToClient(step.Item2);
-                typeof(Control).GetMethod("On" + step.Item1, BindingFlags.NonPublic | BindingFlags.Instance)
-                    .Invoke(from, new object[] { new MouseEventArgs(MouseButtons.Left, 1, p.X, p.Y, 0) });
+                ClassListTests.Mouse(from, step.Item1, MouseButtons.Left, from.PointToClient(step.Item2));
             }
         }
-
-        static Point Centre(Rectangle r) => new Point(r.X + r.Width / 2, r.Y + r.Height / 2);
 
         [Fact]
         public void HeadersDroppedOnTheOtherGridMapTheirColumns()
