@@ -621,7 +621,7 @@ namespace Sunpath
             double new_val;
             // A comma is turned into a dot before parsing. Values outside 0.5 to 5.0 are ignored,
             // which keeps trackBar1.Value within 5 to 50.
-            if (double.TryParse(tbSkalaLinijki.Text.Replace(',','.'), out new_val))
+            if (double.TryParse(tbSkalaLinijki.Text.Replace(',','.'), System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, out new_val))
             {
                 if (new_val >= 0.5 && new_val <= 5.0)
                 {

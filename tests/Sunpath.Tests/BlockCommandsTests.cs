@@ -1,6 +1,8 @@
 using System;
 using System.Collections.Generic;
+using System.Globalization;
 using System.Linq;
+using System.Threading;
 using Gscad.StandIn;
 using Gssoft.Gscad.ApplicationServices;
 using Gssoft.Gscad.DatabaseServices;
@@ -200,6 +202,25 @@ namespace Sunpath.Tests
             Environment.SetHoursRange(true);
             // 07:00-10:00 counts from 08:00 only
             Assert.Equal("02:00", Attributes(References(Sunpath.BLOCK_NAME).Single())["CZAS_NAS"]);
+        }
+
+        [Fact]
+        public void ScaleTypedWithADecimalCommaResizesTheRulers()
+        {
+            Run("LSIBL", c => c.InsertBlockLin(), "0,0");
+            CultureInfo culture = Thread.CurrentThread.CurrentCulture;
+            Thread.CurrentThread.CurrentCulture = new CultureInfo("pl-PL");
+            try
+            {
+                Run("LSSP", c => c.ShowPalette(), "");
+                CommonData.SunpathPalette.Controls.Find("tbSkalaLinijki", true).Single().Text = "2,5";
+            }
+            finally
+            {
+                CommonData.HideSunpathPalette();
+                Thread.CurrentThread.CurrentCulture = culture;
+            }
+            Assert.Equal(7.5, References(Sunpath.BLOCK_NAME).Single().ScaleFactors.X, 9);
         }
     }
 }
