@@ -102,7 +102,7 @@ namespace Jaltazo.Krpano
                 {
                     gf1.DrawImage(newbmp, 0, 0, bitmap.Width, bitmap.Height);
                 }
-                using (var newbmp = bitmap.Clone(new Rectangle(0, 0, bitmap.Width, bitmap.Height), bmp.PixelFormat))
+                using (var newbmp = bitmap.Clone(new Rectangle(0, 0, bitmap.Width, bitmap.Height), bitmap.PixelFormat))
                 {
                     gf1.DrawImage(newbmp, 0, 0, bitmap.Width, bitmap.Height);
                 }
