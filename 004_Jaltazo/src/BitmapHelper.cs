@@ -20,7 +20,7 @@ namespace Jaltazo
                 public static List<Color> RetreiveColorPalette(string file)
                 {
                     HashSet<Color> colors = new HashSet<Color>();
-                    System.Drawing.Bitmap bitmap = new System.Drawing.Bitmap(file);
+                    using (System.Drawing.Bitmap bitmap = new System.Drawing.Bitmap(file))
                     if (bitmap != null)
                     {
                         int row = (int)(((double)bitmap.Height) / 2.0);
