@@ -101,7 +101,10 @@ namespace Jaltazo.Common.Data
                         // A group listed as its own parent is not followed, which would otherwise
                         // recurse forever.
                         if (Groups[i].ParentID != Groups[i].ID)
-                            return GroupHasFiles(Groups[i].ID);
+                        {
+                            if (GroupHasFiles(Groups[i].ID))
+                                return true;
+                        }
                     }
                 }
             }
