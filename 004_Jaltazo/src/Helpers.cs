@@ -87,7 +87,14 @@ namespace Jaltazo
                                 if (browser != null)
                                 {
                                     Task t1 = browser.OpenProject(project);
-                                    t1.Wait();
+                                    try
+                                    {
+                                        t1.Wait();
+                                    }
+                                    catch (Exception)
+                                    {
+                                        return null;
+                                    }
                                     if (t1.Status != TaskStatus.Faulted)
                                     {
                                         return browser;
