@@ -109,7 +109,8 @@ namespace Jaltazo
                 /// </summary>
                 public List<int> GetAllMerges(int p)
                 {
-                    return GetMergesRecursive(GetMerges(p));
+                    List<int> merges = GetMerges(p);
+                    return GetMergesRecursive(merges == null ? null : new List<int>(merges));
                 }
                 /// <summary>
                 /// Appends all descendants to the given list itself and returns that same list. It
@@ -124,7 +125,8 @@ namespace Jaltazo
                     List<int> localMerges = new List<int>();
                     foreach (int m in merges)
                     {
-                        List<int> subMerges = GetMergesRecursive(GetMerges(m));
+                        List<int> subMerges = GetMerges(m);
+                        subMerges = GetMergesRecursive(subMerges == null ? null : new List<int>(subMerges));
                         if (subMerges != null)
                         {
                             localMerges.AddRange(subMerges);
