@@ -56,7 +56,9 @@ namespace Jaltazo
                     RotationAngle = 0.0;
                     IsBaseOrigin = true;
                     Name = name;
-                    Origin = MoveOrigin = MoveDestination = new double[3];
+                    Origin = new double[3];
+                    MoveOrigin = new double[3];
+                    MoveDestination = new double[3];
                 }
 
                 protected UCS(SerializationInfo info, StreamingContext ctxt)
