@@ -44,7 +44,7 @@ namespace Jaltazo.DataClasses
         {
             _owner = owner ;
             Create(file, locale, createWiondw) ;
-            if (createWiondw)
+            if (createWiondw && dataClassesWindow != null)
             {
                 dataClassesWindow.ShowModeless(owner) ;
             }
@@ -52,7 +52,10 @@ namespace Jaltazo.DataClasses
         
         public void Close()
         {
-            dataClassesWindow.CloseForm() ;
+            if (dataClassesWindow != null)
+            {
+                dataClassesWindow.CloseForm() ;
+            }
         }
 
         public void UpdateColor(int type)
@@ -131,6 +134,7 @@ namespace Jaltazo.DataClasses
         private void Create(string file, int locale, [MarshalAs(UnmanagedType.U1)] Boolean createWiondw)
         {
             Exception exception = null;
+            bool building = false;
             try 
             {
                 if (createWiondw) 
@@ -145,6 +149,7 @@ namespace Jaltazo.DataClasses
                     } 
                     else
                     { 
+                        building = true ;
                         dataClassesWindow = new DataClassesWindow() ;
                         dataClassesUserControl = dataClassesWindow.DataClassesUserControl ;
                         dataClassesWindow.Closed += DataClassList_Closed ;
@@ -161,6 +166,7 @@ namespace Jaltazo.DataClasses
                     {
                         // Without a window, the control is also put in DataClassesWindow's static
                         // property.
+                        building = true ;
                         DataClassesWindow.DataClassesUserControlStatic = new DataClassesUserControl() ;
                         dataClassesUserControl = DataClassesWindow.DataClassesUserControlStatic ;       
                     }
@@ -190,9 +196,17 @@ namespace Jaltazo.DataClasses
             }
             catch (Exception exge)
             {
-                // Failures are only logged and not rethrown, so the host gets no error, and the
-                // fields may be left partly set.
+                // Failures are only logged and not rethrown, so the host gets no error; a control
+                // that was being built is dropped so the next call builds it again.
                 exception = exge;
+                if (building)
+                {
+                    if (createWiondw)
+                    {
+                        dataClassesWindow = null ;
+                    }
+                    dataClassesUserControl = null ;
+                }
                 ExceptionLogger.Instance.Log(exception.ToString());
                 if (exception.InnerException != null)
                 {
