@@ -232,8 +232,8 @@ Module CommonModule
         Dim ret As Short = 0
         Dim lpBuffer As String
         Dim nBufferLength As Short
-        lpBuffer = New String(Chr(0), 260)
-        nBufferLength = GetTempPathA(260, lpBuffer)
+        lpBuffer = New String(Chr(0), MAX_PATH)
+        nBufferLength = GetTempPathA(MAX_PATH, lpBuffer)
         strTmpPath = Left(lpBuffer, nBufferLength)
         ' Strips any nulls left at the end of the cut, so only the path text remains.
         Do While Right(strTmpPath, 1) = Chr(0)

@@ -65,7 +65,7 @@ Cmb_ExcelFontSize_Err:
 		
 106:    x_lRes = 1
 107:    x_strSubKey = InstallRegPathSetupKey
-108:    x_lRes = RegCreateKeyEx(HKEY_CURRENT_USER, x_strSubKey, 0, vbNullString, REG_OPTION_NON_VOLATILE, 2, SecAttr, x_stHandle, 0)
+108:    x_lRes = RegCreateKeyEx(HKEY_CURRENT_USER, x_strSubKey, 0, vbNullString, REG_OPTION_NON_VOLATILE, KEY_SET_VALUE, SecAttr, x_stHandle, 0)
 109:    If x_lRes = ERROR_SUCCESS Then
 110:        x_StringValue = Str
 111:        x_lRes = RegSetValueEx(x_stHandle, "SizeType", 0, REG_SZ, x_StringValue, LenB(x_StringValue))
@@ -104,7 +104,7 @@ Cmd_OK_Err:
 101:    FontSizeOpt = 0
 102:    FontOpt = 1
 103:    x_strSubKey = InstallRegPathSetupKey
-104:    x_lRes = RegOpenKeyEx(HKEY_CURRENT_USER, x_strSubKey, 0, 1, x_stHandle)
+104:    x_lRes = RegOpenKeyEx(HKEY_CURRENT_USER, x_strSubKey, 0, KEY_QUERY_VALUE, x_stHandle)
 105:    If x_lRes = ERROR_SUCCESS Then
 106:        nValueLen = 255
 107:        sValue = New String(vbNullChar, CShort(nValueLen))

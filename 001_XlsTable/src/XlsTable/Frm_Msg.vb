@@ -11,9 +11,9 @@ Friend Class Frm_Msg
 			Exit Sub
 		End If
         Txt_Function.Text = "Hello,World!"
-        ' Message 1225 passes the two text-box handles, not their text, so the receiving window
+        ' WM_QUERYVALUE passes the two text-box handles, not their text, so the receiving window
         ' must know this id.
-        SendMessage(myHwnd, 1225, Txt_Function.Handle.ToInt32, Txt_Result.Handle.ToInt32)
+        SendMessage(myHwnd, WM_QUERYVALUE, Txt_Function.Handle.ToInt32, Txt_Result.Handle.ToInt32)
         Exit Sub
 Err_Msg:
         MsgBox("Querying data fails.", MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "AutoXlsTable")
@@ -27,7 +27,7 @@ Err_Msg:
         If myHwnd = 0 Then
             Exit Sub
         End If
-        SendMessage(myHwnd, 1228, Txt_Msg.Handle.ToInt32, 0)
+        SendMessage(myHwnd, WM_STARTUPFINISH, Txt_Msg.Handle.ToInt32, 0)
         Exit Sub
 Err_Msg:
         MsgBox("Querying data fails.", MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "AutoXlsTable")

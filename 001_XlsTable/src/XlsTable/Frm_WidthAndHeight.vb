@@ -14,9 +14,9 @@ Partial Friend Class Frm_WidthAndHeight
 		
 		lngResult = 1
 		
-		' &H80000001 is HKEY_CURRENT_USER, and access mask 1 is query-only.
-		lngResult = RegOpenKeyEx(&H80000001, InstallRegPathSetupKey, 0, 1, lngHKey)
-		If lngResult = 0 Then
+		' The setup key is opened for reading only.
+		lngResult = RegOpenKeyEx(HKEY_CURRENT_USER, InstallRegPathSetupKey, 0, KEY_QUERY_VALUE, lngHKey)
+		If lngResult = ERROR_SUCCESS Then
 			'OK,key exist!get key value
 			bufLen = 255
 			strbuffer = New String(Chr(0), bufLen)

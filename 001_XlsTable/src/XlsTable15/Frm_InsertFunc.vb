@@ -12,8 +12,7 @@ Partial Friend Class Frm_InsertFunc
 	Private Sub Chk_AttrCal_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Chk_AttrCal.CheckStateChanged
 		On Error GoTo Err_Handle
 		
-		' CheckState 1 is Checked.
-		If Chk_AttrCal.CheckState = 1 Then
+		If Chk_AttrCal.CheckState = CheckState.Checked Then
 			Cmb_Tag.Enabled = True
 			' The system window colour is used for enabled fields, the button-face colour for
 			' disabled ones (Mono's FromOle reads no system colours, so they are named).
@@ -79,7 +78,7 @@ Err_Handle:
 		' Block name and tag are passed in one text, separated by a line feed. The results are
 		' read back from List_Result, and empty strings are skipped.
 		m_Frm_Msg.Txt_Function.Text = Cmb_Block.Text & vbLf & Cmb_Tag.Text
-		Success = QueryResult(1224, 0)
+		Success = QueryResult(WM_QUERYLIST, 0)
 		If Success Then
 			For i = 0 To m_Frm_Msg.List_Result.Items.Count - 1 Step 1
 				ValueStr = VB6.GetItemString(m_Frm_Msg.List_Result, i)
@@ -101,7 +100,7 @@ Err_Handle:
 		
 		Dim i As Short
 		
-		Chk_AttrCal.CheckState = 0
+		Chk_AttrCal.CheckState = CheckState.Unchecked
 		Cmb_Tag.Enabled = False
 		Cmb_Tag.BackColor = System.Drawing.SystemColors.Control
 		Cmb_Value.Enabled = False
@@ -195,7 +194,7 @@ Err_Handle:
 				Cmb_Func.BackColor = System.Drawing.SystemColors.Window
 				Chk_AttrCal.Enabled = True
 				
-				If Chk_AttrCal.CheckState = 1 Then
+				If Chk_AttrCal.CheckState = CheckState.Checked Then
 					Cmb_Tag.Enabled = True
 					Cmb_Tag.BackColor = System.Drawing.SystemColors.Window
 					Cmb_Value.Enabled = True
@@ -283,7 +282,7 @@ Err_Handle:
 			End If
 			
 			
-			If Chk_AttrCal.CheckState = 1 Then
+			If Chk_AttrCal.CheckState = CheckState.Checked Then
 				If Cmb_Tag.SelectedIndex = -1 Then
 					MsgBox("The tag can't be empty.", MsgBoxStyle.Information, "AutoXlsTable")
 					Exit Function
@@ -306,7 +305,7 @@ Err_Handle:
 				End If
 			End If
 			
-			If Chk_AttrCal.CheckState = 1 Then
+			If Chk_AttrCal.CheckState = CheckState.Checked Then
 				' Argument order is block, layer, tag, value, for example
 				' AttCount(DOOR,WALLS,WIDTH,900). AttFormulaParse reads them back in this same
 				' order.
@@ -418,7 +417,7 @@ Err_Handle:
 				Cmb_Value.Text = ValueStr
 				' Setting CheckState fires Chk_AttrCal_CheckStateChanged, which also enables the
 				' tag and value boxes.
-				Chk_AttrCal.CheckState = 1
+				Chk_AttrCal.CheckState = CheckState.Checked
 			End If
 			
 		ElseIf StrComp(VB.Left(Formula, Len("BlockCount(")), "BlockCount(", CompareMethod.Text) = 0 Then

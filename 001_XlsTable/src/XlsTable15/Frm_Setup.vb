@@ -55,17 +55,17 @@ ErrHandler:
 			Exit Sub
 		End If
 		If Not (IsNumeric(Txt_Decimal.Text)) Then
-			MsgBox("Your entry cannot be used. An integer or decimal number may be required.", 64, "AutoXlsTable")
+			MsgBox("Your entry cannot be used. An integer or decimal number may be required.", MsgBoxStyle.Information, "AutoXlsTable")
 			Exit Sub
 		End If
 		' Int rounds down, so "2.7" passes and is saved as 2, while "-0.5" becomes -1 and is
 		' rejected. The accepted range is 0 to 8.
 		If Int(CDbl(Txt_Decimal.Text)) < 0 Then
-			MsgBox("Your entry cannot be used. An integer or decimal number may be required.", 64, "AutoXlsTable")
+			MsgBox("Your entry cannot be used. An integer or decimal number may be required.", MsgBoxStyle.Information, "AutoXlsTable")
 			Exit Sub
 		End If
 		If Int(CDbl(Txt_Decimal.Text)) > 8 Then
-			MsgBox("Your entry cannot be used. An integer or decimal number may be required.", 64, "AutoXlsTable")
+			MsgBox("Your entry cannot be used. An integer or decimal number may be required.", MsgBoxStyle.Information, "AutoXlsTable")
 			Exit Sub
 		End If
 		If TextColorOpt = 2 Then
@@ -160,7 +160,7 @@ ErrHandler:
 			Txt_LineClrIndex.Text = " "
 		End If
 		res = RegCreateKeyEx(HKEY_CURRENT_USER, InstallRegPathSetupKey, 0, vbNullString, REG_OPTION_NON_VOLATILE, KEY_SET_VALUE, SAtt, i, 0)
-		If res = 0 Then
+		If res = ERROR_SUCCESS Then
 			RegSetValueEx(i, "LayerLine", 0, REG_SZ, Txt_LayerLine.Text, LenB(Txt_LayerLine.Text))
 			RegSetValueEx(i, "LayerText", 0, REG_SZ, Txt_LayerText.Text, LenB(Txt_LayerText.Text))
 			RegSetValueEx(i, "TextClrIndex", 0, REG_SZ, Txt_TxtClrIndex.Text, LenB(Txt_TxtClrIndex.Text))
@@ -190,7 +190,7 @@ ErrHandler:
 
 ErrHandler:
 		MsgBox("Saving setting fails.", MsgBoxStyle.Critical, "AutoXlsTable")
-		If res = 0 Then
+		If res = ERROR_SUCCESS Then
 			RegCloseKey(i)
 		End If
 		Me.Hide()
@@ -227,8 +227,8 @@ ErrHandler:
 			MsgBox("Wrong scale.", MsgBoxStyle.Critical, "AutoXlsTable")
 			Exit Sub
 		End If
-		res = RegOpenKeyEx(HKEY_CURRENT_USER, InstallRegPathSetupKey, 0, 1, key)
-		If res = 0 Then
+		res = RegOpenKeyEx(HKEY_CURRENT_USER, InstallRegPathSetupKey, 0, KEY_QUERY_VALUE, key)
+		If res = ERROR_SUCCESS Then
 			' RegQueryValueEx overwrites bufferSize with the size it read, so it is reset to 255
 			' before every query.
 			bufferSize = 255
@@ -349,7 +349,7 @@ ErrHandler:
 ' Any error, including a failed conversion of a stored value, ends loading and hides the form.
 ErrHandler:
 		MsgBox("Reading setting fails.", MsgBoxStyle.Critical, "AutoXlsTable")
-		If res = 0 Then
+		If res = ERROR_SUCCESS Then
 			RegCloseKey(key)
 		End If
 		Me.Hide()

@@ -170,9 +170,8 @@ Err_Handle:
         If Opt_TextReverse_Char.Checked = True Then TextReverse = 2
 
         sKey = InstallRegPathSetupKey
-        ' &H80000001 is HKEY_CURRENT_USER and 2 is KEY_SET_VALUE. The setup key is created if it
-        ' does not exist.
-        RetCode = RegCreateKeyEx(&H80000001, sKey, 0, vbNullString, 0, 2, hSetup, hKey, 0)
+        ' The setup key is created if it does not exist.
+        RetCode = RegCreateKeyEx(HKEY_CURRENT_USER, sKey, 0, vbNullString, REG_OPTION_NON_VOLATILE, KEY_SET_VALUE, hSetup, hKey, 0)
 
         ' If the key cannot be opened, nothing is saved, no message appears, and the form still
         ' hides.
@@ -246,8 +245,8 @@ Err_Handle:
         Exit Sub
 Err_Handle:
         MsgBox("Saving setting fails.", MsgBoxStyle.Critical, "AutoXlsTable")
-        ' 0 means RegCreateKeyEx succeeded and hKey is open.
-        If RetCode = 0 Then RegCloseKey(hKey)
+        ' ERROR_SUCCESS means RegCreateKeyEx succeeded and hKey is open.
+        If RetCode = ERROR_SUCCESS Then RegCloseKey(hKey)
         Me.Hide()
         Exit Sub
     End Sub
@@ -364,8 +363,8 @@ Err_Handle:
         LineColorOpt = 0
 
         sKey = InstallRegPathSetupKey
-        ' 1 is KEY_QUERY_VALUE. If the key is absent, every control keeps its designer default.
-        RetCode = RegOpenKeyEx(&H80000001, sKey, 0, 1, hKey)
+        ' If the key is absent, every control keeps its designer default.
+        RetCode = RegOpenKeyEx(HKEY_CURRENT_USER, sKey, 0, KEY_QUERY_VALUE, hKey)
         If RetCode = ERROR_SUCCESS Then
             ' RegQueryValueEx writes the byte count it returned back into lpcbData. Both the size
             ' and the buffer are reset before every query.
@@ -648,7 +647,7 @@ Err_Handle:
         Exit Sub
 Err_Handle:
         MsgBox("Reading setting fails.", MsgBoxStyle.Critical, "AutoXlsTable")
-        If RetCode = 0 Then RegCloseKey(hKey)
+        If RetCode = ERROR_SUCCESS Then RegCloseKey(hKey)
         Me.Hide()
     End Sub
     Private Sub Default_Renamed_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Default_Renamed.Click
