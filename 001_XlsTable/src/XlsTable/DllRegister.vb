@@ -56,7 +56,7 @@ Namespace XlsTable
         Dim TempFileName As String
         ' The export always uses this fixed name in the temp folder, so only one export is read at
         ' a time.
-        TempFileName = CommonModule.GetTempPath & "{64A39BD7-3978-4194-AAC8-BFFD6C4FD2B7}.dat"
+        TempFileName = CommonModule.GetTempPath & INFOFILE
         ' Slot 0 of each array is never filled; entries start at index 1.
         ReDim BlkTagArray(0)
         ReDim LayerArray(1)
@@ -78,19 +78,19 @@ Namespace XlsTable
             s = LineInput(FileNumber)
             ' Section markers are matched after trimming and ignoring case. The marker line itself
             ' is not stored.
-            If StrComp(Trim(s), "{1C506BA6-F541-4f55-A3F0-574444869B9D}", CompareMethod.Text) = 0 Then
+            If StrComp(Trim(s), BLOCKFLAG, CompareMethod.Text) = 0 Then
                 index = 0
                 FindBlkName = False
             End If
-            If StrComp(Trim(s), "{B74F1CD2-113E-4a64-BE6C-DEE62E7976C7}", CompareMethod.Text) = 0 Then
+            If StrComp(Trim(s), AREAFLAG, CompareMethod.Text) = 0 Then
                 index = 1
                 FindBlkName = False
             End If
-            If StrComp(Trim(s), "{C80B803C-72A5-4dde-810E-288A1CF263E5}", CompareMethod.Text) = 0 Then
+            If StrComp(Trim(s), LENGTHFLAG, CompareMethod.Text) = 0 Then
                 index = 2
                 FindBlkName = False
             End If
-            If StrComp(Trim(s), "{A80FB26E-49DB-488d-BD93-01B4E8B0656A}", CompareMethod.Text) = 0 Then
+            If StrComp(Trim(s), LAYERFLAG, CompareMethod.Text) = 0 Then
                 index = 3
                 FindBlkName = False
             End If

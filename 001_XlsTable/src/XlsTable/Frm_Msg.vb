@@ -6,7 +6,7 @@ Friend Class Frm_Msg
         Dim myHwnd As Integer
         ' Lookup is by exact window title; when no such window exists, nothing is sent and no
         ' error is shown.
-        myHwnd = FindWindow(vbNullString, "{8f16750d-97df-4e1e-b002-1c4fce0bcebe}")
+        myHwnd = FindWindow(vbNullString, Xls2CADMsgDlg)
 		If myHwnd = 0 Then
 			Exit Sub
 		End If
@@ -23,7 +23,7 @@ Err_Msg:
     Private Sub Frm_Msg_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         On Error GoTo Err_Msg
         Dim myHwnd As Integer = 0
-        myHwnd = FindWindow(vbNullString, "{8f16750d-97df-4e1e-b002-1c4fce0bcebe}")
+        myHwnd = FindWindow(vbNullString, Xls2CADMsgDlg)
         If myHwnd = 0 Then
             Exit Sub
         End If

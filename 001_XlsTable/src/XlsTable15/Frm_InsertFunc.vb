@@ -309,9 +309,9 @@ Err_Handle:
 				' Argument order is block, layer, tag, value, for example
 				' AttCount(DOOR,WALLS,WIDTH,900). AttFormulaParse reads them back in this same
 				' order.
-				BlockCal = "AttCount(" & Trim(Cmb_Block.SelectedItem.ToString) & "," & Trim(VB6.GetItemString(Cmb_Func, Cmb_Func.SelectedIndex)) & "," & Trim(VB6.GetItemString(Cmb_Tag, Cmb_Tag.SelectedIndex)) & "," & Trim(Cmb_Value.Text) & ")"
+				BlockCal = ATTFUNCFIX & Trim(Cmb_Block.SelectedItem.ToString) & "," & Trim(VB6.GetItemString(Cmb_Func, Cmb_Func.SelectedIndex)) & "," & Trim(VB6.GetItemString(Cmb_Tag, Cmb_Tag.SelectedIndex)) & "," & Trim(Cmb_Value.Text) & ")"
 			Else
-				BlockCal = "BlockCount(" & Trim(Cmb_Block.SelectedItem.ToString) & "," & Trim(VB6.GetItemString(Cmb_Func, Cmb_Func.SelectedIndex)) & ")"
+				BlockCal = BLOCKFUNCFIX & Trim(Cmb_Block.SelectedItem.ToString) & "," & Trim(VB6.GetItemString(Cmb_Func, Cmb_Func.SelectedIndex)) & ")"
 			End If
 		End If
 		
@@ -344,7 +344,7 @@ Err_Handle:
 			
 			' Argument order is entity, layer, factor, for example Area(HATCH,ROOMS,0.000001).
 			' AreaFormulaParse reads them back in this same order.
-			AreaCal = "Area(" & Trim(VB6.GetItemString(Cmb_AEntity, Cmb_AEntity.SelectedIndex)) & "," & Trim(VB6.GetItemString(Cmb_ALayer, Cmb_ALayer.SelectedIndex)) & "," & Trim(Txt_AFactor.Text) & ")"
+			AreaCal = AREAFUNCFIX & Trim(VB6.GetItemString(Cmb_AEntity, Cmb_AEntity.SelectedIndex)) & "," & Trim(VB6.GetItemString(Cmb_ALayer, Cmb_ALayer.SelectedIndex)) & "," & Trim(Txt_AFactor.Text) & ")"
 		End If
 		
 Err_Handle: 
@@ -371,7 +371,7 @@ Err_Handle:
 			End If
 			
 			' Argument order is the same as in Area, for example Length(LINE,WALLS,1).
-			LengthCal = "Length(" & Trim(VB6.GetItemString(Cmb_LEntity, Cmb_LEntity.SelectedIndex)) & "," & Trim(VB6.GetItemString(Cmb_LLayer, Cmb_LLayer.SelectedIndex)) & "," & Trim(Txt_LFactor.Text) & ")"
+			LengthCal = LENGTHFUNCFIX & Trim(VB6.GetItemString(Cmb_LEntity, Cmb_LEntity.SelectedIndex)) & "," & Trim(VB6.GetItemString(Cmb_LLayer, Cmb_LLayer.SelectedIndex)) & "," & Trim(Txt_LFactor.Text) & ")"
 		End If
 		
 Err_Handle: 
@@ -398,7 +398,7 @@ Err_Handle:
 		End With
 		
 		' Prefixes are matched without regard to case, so "attcount(" is also recognised.
-		If StrComp(VB.Left(Formula, Len("AttCount(")), "AttCount(", CompareMethod.Text) = 0 Then
+		If StrComp(VB.Left(Formula, Len(ATTFUNCFIX)), ATTFUNCFIX, CompareMethod.Text) = 0 Then
 			
 			If AttFormulaParse(Formula, BlkName, FuncName, TagName, ValueStr) Then
 				
@@ -420,14 +420,14 @@ Err_Handle:
 				Chk_AttrCal.CheckState = CheckState.Checked
 			End If
 			
-		ElseIf StrComp(VB.Left(Formula, Len("BlockCount(")), "BlockCount(", CompareMethod.Text) = 0 Then
+		ElseIf StrComp(VB.Left(Formula, Len(BLOCKFUNCFIX)), BLOCKFUNCFIX, CompareMethod.Text) = 0 Then
 			
 			Call BlockFormulaParse(Formula, BlkName, FuncName)
 			
 			Cmb_Block.Text = BlkName
 			Cmb_Func.Text = FuncName
 			
-		ElseIf StrComp(VB.Left(Formula, Len("Area(")), "Area(", CompareMethod.Text) = 0 Then
+		ElseIf StrComp(VB.Left(Formula, Len(AREAFUNCFIX)), AREAFUNCFIX, CompareMethod.Text) = 0 Then
 			
 			If AreaFormulaParse(Formula, EntityName, LayerName, Factor) Then
 				
@@ -440,7 +440,7 @@ Err_Handle:
 				Txt_AFactor.Text = Factor
 			End If
 			
-		ElseIf StrComp(VB.Left(Formula, Len("Length(")), "Length(", CompareMethod.Text) = 0 Then
+		ElseIf StrComp(VB.Left(Formula, Len(LENGTHFUNCFIX)), LENGTHFUNCFIX, CompareMethod.Text) = 0 Then
 			
 			If LengthFormulaParse(Formula, EntityName, LayerName, Factor) Then
 				
