@@ -213,10 +213,10 @@ Module CommonModule
     End Sub
 
     Public Function SetInstallRegPath()
-        Dim bQareRes As Boolean
-        bQareRes = QueryResult(WM_QUERYPATH, -1)
+        Dim bQueryRes As Boolean
+        bQueryRes = QueryResult(WM_QUERYPATH, -1)
 
-        If bQareRes Then
+        If bQueryRes Then
             ' The answer is read from Txt_Result, the box whose handle QueryResult passes as
             ' lParam when Id is -1. On failure the path becomes "" rather than keeping an older
             ' value.

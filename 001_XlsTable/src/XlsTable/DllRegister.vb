@@ -67,47 +67,47 @@ Namespace XlsTable
         LayerArray(1) = "*All*"
         FileNumber = FreeFile()
         FileOpen(FileNumber, TempFileName, OpenMode.Input)
-        Dim FirstBegin As Boolean
-        FirstBegin = True
-        Dim FindBlkName As Boolean
-        FindBlkName = True
+        Dim NewBlock As Boolean
+        NewBlock = True
+        Dim StoreLine As Boolean
+        StoreLine = True
         Dim s As String
         ' Lines before the first section marker are ignored, because -1 matches no case.
-        Dim index As Integer = -1
+        Dim Section As Integer = -1
         Do While Not EOF(FileNumber)
             s = LineInput(FileNumber)
             ' Section markers are matched after trimming and ignoring case. The marker line itself
             ' is not stored.
             If StrComp(Trim(s), BLOCKFLAG, CompareMethod.Text) = 0 Then
-                index = 0
-                FindBlkName = False
+                Section = 0
+                StoreLine = False
             End If
             If StrComp(Trim(s), AREAFLAG, CompareMethod.Text) = 0 Then
-                index = 1
-                FindBlkName = False
+                Section = 1
+                StoreLine = False
             End If
             If StrComp(Trim(s), LENGTHFLAG, CompareMethod.Text) = 0 Then
-                index = 2
-                FindBlkName = False
+                Section = 2
+                StoreLine = False
             End If
             If StrComp(Trim(s), LAYERFLAG, CompareMethod.Text) = 0 Then
-                index = 3
-                FindBlkName = False
+                Section = 3
+                StoreLine = False
             End If
-            If (FindBlkName) Then
-                Select Case (index)
+            If (StoreLine) Then
+                Select Case (Section)
                     Case 0
                         ' In the block section, a blank line ends a block. The next non-empty line
                         ' is a block name and the lines after it are its tags. For example,
                         ' "DOOR", "W", "H", "" gives block DOOR with tags W and H at indexes 1 and
                         ' 2.
                         If (s = "") Then
-                            FirstBegin = True
-                        ElseIf (FirstBegin = True) Then
+                            NewBlock = True
+                        ElseIf (NewBlock = True) Then
                             ReDim Preserve BlkTagArray(UBound(BlkTagArray) + 1)
                             BlkTagArray(UBound(BlkTagArray)).BlockName = Trim(s)
                             ReDim BlkTagArray(UBound(BlkTagArray)).TagArray(0)
-                            FirstBegin = False
+                            NewBlock = False
                         Else
                             ReDim Preserve BlkTagArray(UBound(BlkTagArray)).TagArray(UBound(BlkTagArray(UBound(BlkTagArray)).TagArray) + 1)
                             BlkTagArray(UBound(BlkTagArray)).TagArray(UBound(BlkTagArray(UBound(BlkTagArray)).TagArray)) = Trim(s)
@@ -132,7 +132,7 @@ Namespace XlsTable
                 End Select
             End If
             ' Re-arm storing so that only the marker line is skipped.
-            FindBlkName = True
+            StoreLine = True
         Loop
 
         Dim i, n As Integer

@@ -64,14 +64,14 @@ ErrHandle:
     Private Sub Txt_CADWidth_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Txt_CADWidth.Leave
         On Error GoTo ErrHandle
         Dim dblCadWidth, dblExcelWidth As Double
-        Dim iLoopTime As Integer
+        Dim iSteps As Integer
         dblCadWidth = Val(Txt_CADWidth.Text)
         ' CAD to Excel width, for example 30 gives 30/0.75 = 40 steps, minus 5 = 35, Int(35/2) *
         ' 0.25 = 4.25, and odd steps add 0.12, giving 4.37.
-        iLoopTime = Int(dblCadWidth / 0.75)
-        iLoopTime = iLoopTime - 5
-        dblExcelWidth = Int(iLoopTime / 2) * 0.25
-        If iLoopTime Mod 2 Then
+        iSteps = Int(dblCadWidth / 0.75)
+        iSteps = iSteps - 5
+        dblExcelWidth = Int(iSteps / 2) * 0.25
+        If iSteps Mod 2 Then
             dblExcelWidth = dblExcelWidth + 0.12
         End If
         Txt_ExcelWidth.Text = CStr(dblExcelWidth)
@@ -98,19 +98,19 @@ ErrHandle:
     Private Sub Txt_ExcelWidth_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Txt_ExcelWidth.Leave
         On Error GoTo ErrHandle
         Dim dblCadLength, dblExcelLength As Double
-        Dim iLoopTime As Integer
+        Dim iSteps As Integer
         dblExcelLength = Val(Txt_ExcelWidth.Text)
         dblExcelLength = dblExcelLength * 100
         ' This reverses the CAD-to-Excel rule. 4.37 becomes 437, which gives 17 quarters = 34
         ' steps, and the remainder 12 adds 6 for 40 steps, so 40 * 0.75 = 30. For 4.25, the
         ' remainder is 0, so it adds 5 for 39 steps, giving 29.25.
-        iLoopTime = Int(dblExcelLength / 25) * 2
+        iSteps = Int(dblExcelLength / 25) * 2
         If dblExcelLength Mod 25 Then
-            iLoopTime = iLoopTime + 6
+            iSteps = iSteps + 6
         Else
-            iLoopTime = iLoopTime + 5
+            iSteps = iSteps + 5
         End If
-        dblCadLength = iLoopTime * 0.75
+        dblCadLength = iSteps * 0.75
         Txt_CADWidth.Text = CStr(dblCadLength)
         Exit Sub
 ErrHandle:

@@ -384,7 +384,7 @@ Err_Handle:
 		
 		Dim Formula As String
 		Dim BlkName As String
-		Dim FuncName As String
+		Dim BlkLayerName As String
 		Dim TagName As String
 		Dim ValueStr As String
 		Dim LayerName As String
@@ -400,7 +400,7 @@ Err_Handle:
 		' Prefixes are matched without regard to case, so "attcount(" is also recognised.
 		If StrComp(VB.Left(Formula, Len(ATTFUNCFIX)), ATTFUNCFIX, CompareMethod.Text) = 0 Then
 			
-			If AttFormulaParse(Formula, BlkName, FuncName, TagName, ValueStr) Then
+			If AttFormulaParse(Formula, BlkName, BlkLayerName, TagName, ValueStr) Then
 				
 				Cmb_Tag.Enabled = True
 				Cmb_Tag.BackColor = System.Drawing.SystemColors.Window
@@ -408,7 +408,7 @@ Err_Handle:
 				Cmb_Value.BackColor = System.Drawing.SystemColors.Window
 				
 				Cmb_Block.Text = BlkName
-				Cmb_Func.Text = FuncName
+				Cmb_Func.Text = BlkLayerName
 				' Cmb_Tag is a DropDownList, so the parsed tag is added as an item first. Setting
 				' Text can only select an item that is already in the list.
 				Cmb_Tag.Items.Clear()
@@ -422,10 +422,10 @@ Err_Handle:
 			
 		ElseIf StrComp(VB.Left(Formula, Len(BLOCKFUNCFIX)), BLOCKFUNCFIX, CompareMethod.Text) = 0 Then
 			
-			Call BlockFormulaParse(Formula, BlkName, FuncName)
+			Call BlockFormulaParse(Formula, BlkName, BlkLayerName)
 			
 			Cmb_Block.Text = BlkName
-			Cmb_Func.Text = FuncName
+			Cmb_Func.Text = BlkLayerName
 			
 		ElseIf StrComp(VB.Left(Formula, Len(AREAFUNCFIX)), AREAFUNCFIX, CompareMethod.Text) = 0 Then
 			

@@ -35,11 +35,11 @@ ErrHandler:
 	''' </summary>
 	Private Sub Cmd_OK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Cmd_Ok.Click
 		Dim res As Integer
-		Dim i As Integer
+		Dim hKey As Integer
 		Dim SAtt As SECURITY_ATTRIBUTES
 		On Error GoTo ErrHandler
 		' res starts nonzero so ErrHandler closes the key only when RegCreateKeyEx succeeded and
-		' set i.
+		' set hKey.
 		res = 1
 		If Not (IsNumeric(Txt_Scale.Text)) Then
 			MsgBox("Wrong scale.", MsgBoxStyle.Critical, "AutoXlsTable")
@@ -159,31 +159,31 @@ ErrHandler:
 		If Trim(Txt_LineClrIndex.Text) = "" Then
 			Txt_LineClrIndex.Text = " "
 		End If
-		res = RegCreateKeyEx(HKEY_CURRENT_USER, InstallRegPathSetupKey, 0, vbNullString, REG_OPTION_NON_VOLATILE, KEY_SET_VALUE, SAtt, i, 0)
+		res = RegCreateKeyEx(HKEY_CURRENT_USER, InstallRegPathSetupKey, 0, vbNullString, REG_OPTION_NON_VOLATILE, KEY_SET_VALUE, SAtt, hKey, 0)
 		If res = ERROR_SUCCESS Then
-			RegSetValueEx(i, "LayerLine", 0, REG_SZ, Txt_LayerLine.Text, LenB(Txt_LayerLine.Text))
-			RegSetValueEx(i, "LayerText", 0, REG_SZ, Txt_LayerText.Text, LenB(Txt_LayerText.Text))
-			RegSetValueEx(i, "TextClrIndex", 0, REG_SZ, Txt_TxtClrIndex.Text, LenB(Txt_TxtClrIndex.Text))
-			RegSetValueEx(i, "LineClrIndex", 0, REG_SZ, Txt_LineClrIndex.Text, LenB(Txt_LineClrIndex.Text))
-			Dim key As String
+			RegSetValueEx(hKey, "LayerLine", 0, REG_SZ, Txt_LayerLine.Text, LenB(Txt_LayerLine.Text))
+			RegSetValueEx(hKey, "LayerText", 0, REG_SZ, Txt_LayerText.Text, LenB(Txt_LayerText.Text))
+			RegSetValueEx(hKey, "TextClrIndex", 0, REG_SZ, Txt_TxtClrIndex.Text, LenB(Txt_TxtClrIndex.Text))
+			RegSetValueEx(hKey, "LineClrIndex", 0, REG_SZ, Txt_LineClrIndex.Text, LenB(Txt_LineClrIndex.Text))
+			Dim lpData As String
 			' Trim turns the Short into its digits, for example 2 becomes "2".
-			key = Trim(TextColorOpt)
-			RegSetValueEx(i, "TextClrOpt", 0, REG_SZ, key, LenB(key))
-			key = Trim(LineColorOpt)
-			RegSetValueEx(i, "LineClrOpt", 0, REG_SZ, key, LenB(key))
-			key = Trim(Int(CDbl(Trim(Txt_Decimal.Text))))
-			RegSetValueEx(i, "Decimal", 0, REG_SZ, key, LenB(key))
+			lpData = Trim(TextColorOpt)
+			RegSetValueEx(hKey, "TextClrOpt", 0, REG_SZ, lpData, LenB(lpData))
+			lpData = Trim(LineColorOpt)
+			RegSetValueEx(hKey, "LineClrOpt", 0, REG_SZ, lpData, LenB(lpData))
+			lpData = Trim(Int(CDbl(Trim(Txt_Decimal.Text))))
+			RegSetValueEx(hKey, "Decimal", 0, REG_SZ, lpData, LenB(lpData))
 			' CheckState is saved as its number: 0 unchecked, 1 checked, 2 indeterminate. The same
 			' string is copied to bHasBorder so the current session sees the change without
 			' rereading the registry.
-			key = Trim(Chk_CellBorders.CheckState)
-			bHasBorder = key
-			RegSetValueEx(i, "HasCellBorders", 0, REG_SZ, key, LenB(key))
-			key = Trim(Chk_CellText.CheckState)
-			bHasText = key
-			RegSetValueEx(i, "HasCellText", 0, REG_SZ, key, LenB(key))
-			RegSetValueEx(i, "ConvertScale", 0, REG_SZ, Txt_Scale.Text, LenB(Txt_Scale.Text))
-			RegCloseKey(i)
+			lpData = Trim(Chk_CellBorders.CheckState)
+			bHasBorder = lpData
+			RegSetValueEx(hKey, "HasCellBorders", 0, REG_SZ, lpData, LenB(lpData))
+			lpData = Trim(Chk_CellText.CheckState)
+			bHasText = lpData
+			RegSetValueEx(hKey, "HasCellText", 0, REG_SZ, lpData, LenB(lpData))
+			RegSetValueEx(hKey, "ConvertScale", 0, REG_SZ, Txt_Scale.Text, LenB(Txt_Scale.Text))
+			RegCloseKey(hKey)
 		End If
 		Me.Hide()
 		Exit Sub
@@ -191,7 +191,7 @@ ErrHandler:
 ErrHandler:
 		MsgBox("Saving setting fails.", MsgBoxStyle.Critical, "AutoXlsTable")
 		If res = ERROR_SUCCESS Then
-			RegCloseKey(i)
+			RegCloseKey(hKey)
 		End If
 		Me.Hide()
 		Exit Sub

@@ -111,21 +111,21 @@ Err_Handle:
         On Error GoTo Err_Handle
         ' Seeds the picker with the current text and copies back what it holds once ShowDialog
         ' returns. Any error ends the handler silently.
-        Dim Form1 As New Frm_Color()
-        Form1.Txt_ColorIndex.Text = Txt_LineClrIndex.Text
-        Form1.ShowDialog()
-        Txt_LineClrIndex.Text = Form1.Txt_ColorIndex.Text
-        Form1.Close()
+        Dim FrmColor As New Frm_Color()
+        FrmColor.Txt_ColorIndex.Text = Txt_LineClrIndex.Text
+        FrmColor.ShowDialog()
+        Txt_LineClrIndex.Text = FrmColor.Txt_ColorIndex.Text
+        FrmColor.Close()
 Err_Handle:
     End Sub
     Private Sub Cmd_OK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Cmd_Ok.Click
         Dim RetCode, hKey As Integer
         Dim sKey As String
-        Dim hSetup As CommonModule.SECURITY_ATTRIBUTES
+        Dim SecAttr As CommonModule.SECURITY_ATTRIBUTES
         Dim lpData As String
         Dim FontSize As Double
         Dim UsePline, UseMtext As Short
-        Dim ScalePline, ScaleMline As Short
+        Dim UseExcelFont, TableStyle As Short
         Dim TextClrIndex, LineClrIndex As String
         Dim ReverseExcel, TextReverse As Short
 
@@ -140,14 +140,14 @@ Err_Handle:
         If Option_Border_Line.Checked = True Then UsePline = 0
         If Option_Text_MText.Checked = True Then UseMtext = 1
         If Option_Text_Text.Checked = True Then UseMtext = 0
-        ' ScalePline holds the font choice (1 = Excel fonts, 0 = CAD fonts) and is saved as
-        ' UseExcelFont.
-        If Opt_ExcelFont.Checked = True Then ScalePline = 1
-        If Opt_AcadFont.Checked = True Then ScalePline = 0
-        ' ScaleMline holds the table style (2 = anonymous block, 3 = CAD table) and is saved as
+        ' UseExcelFont holds the font choice (1 = Excel fonts, 0 = CAD fonts) and is saved under
+        ' that name.
+        If Opt_ExcelFont.Checked = True Then UseExcelFont = 1
+        If Opt_AcadFont.Checked = True Then UseExcelFont = 0
+        ' TableStyle holds the table style (2 = anonymous block, 3 = CAD table) and is saved as
         ' AutoCADTable.
-        If Opt_Anon.Checked = True Then ScaleMline = 2
-        If Opt_ACAD.Checked = True Then ScaleMline = 3
+        If Opt_Anon.Checked = True Then TableStyle = 2
+        If Opt_ACAD.Checked = True Then TableStyle = 3
 
         ' The parentheses pass a copy of the text, so GetColor's rewrite of a name into a number
         ' never reaches the textbox. When the option is not 2, the saved index stays " ".
@@ -171,7 +171,7 @@ Err_Handle:
 
         sKey = InstallRegPathSetupKey
         ' The setup key is created if it does not exist.
-        RetCode = RegCreateKeyEx(HKEY_CURRENT_USER, sKey, 0, vbNullString, REG_OPTION_NON_VOLATILE, KEY_SET_VALUE, hSetup, hKey, 0)
+        RetCode = RegCreateKeyEx(HKEY_CURRENT_USER, sKey, 0, vbNullString, REG_OPTION_NON_VOLATILE, KEY_SET_VALUE, SecAttr, hKey, 0)
 
         ' If the key cannot be opened, nothing is saved, no message appears, and the form still
         ' hides.
@@ -185,9 +185,9 @@ Err_Handle:
             RegSetValueEx(hKey, "TextClrOpt", 0, REG_SZ, lpData, LenB(lpData))
             lpData = Trim(CStr(LineColorOpt))
             RegSetValueEx(hKey, "LineClrOpt", 0, REG_SZ, lpData, LenB(lpData))
-            lpData = Trim(CStr(ScalePline))
+            lpData = Trim(CStr(UseExcelFont))
             RegSetValueEx(hKey, "UseExcelFont", 0, REG_SZ, lpData, LenB(lpData))
-            lpData = Trim(CStr(ScaleMline))
+            lpData = Trim(CStr(TableStyle))
             RegSetValueEx(hKey, "AutoCADTable", 0, REG_SZ, lpData, LenB(lpData))
             lpData = Trim(CStr(UsePline))
             RegSetValueEx(hKey, "UsePline", 0, REG_SZ, lpData, LenB(lpData))
@@ -252,7 +252,7 @@ Err_Handle:
     End Sub
     Private Sub Cmd_TxtClr_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Cmd_TxtClr.Click
         On Error GoTo Err_Handle
-        Dim Form2 As New Frm_Color()
+        Dim FrmColor As New Frm_Color()
         ' Only numbers 1 to 256 reach the picker. A colour name such as "red", which Load writes
         ' into the box, is not numeric and is cleared. A number past the Short range throws and
         ' exits through Err_Handle.
@@ -267,10 +267,10 @@ Err_Handle:
                 Exit Sub
             End If
         End If
-        Form2.Txt_ColorIndex.Text = Txt_TxtClrIndex.Text
-        Form2.ShowDialog()
-        Txt_TxtClrIndex.Text = Form2.Txt_ColorIndex.Text
-        Form2.Close()
+        FrmColor.Txt_ColorIndex.Text = Txt_TxtClrIndex.Text
+        FrmColor.ShowDialog()
+        Txt_TxtClrIndex.Text = FrmColor.Txt_ColorIndex.Text
+        FrmColor.Close()
 
 Err_Handle:
     End Sub
