@@ -229,7 +229,6 @@ Module CommonModule
 
     Public Function GetTempPath() As String
         Dim strTmpPath As String
-        Dim ret As Short = 0
         Dim lpBuffer As String
         Dim nBufferLength As Short
         lpBuffer = New String(Chr(0), MAX_PATH)

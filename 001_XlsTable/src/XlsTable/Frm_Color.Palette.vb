@@ -380,16 +380,14 @@ ErrorHandler:
 		' VB 中的数组索引从 0 开始
 		' 用索引 + 1 得出真正的色系
 		On Error GoTo ErrorHandler
-		Dim idx As Short
-		idx = Index
 		' Only swatch indices 0 to 8 are handled, which map to entries 1 to 9. Any other index is
 		' ignored so that no higher entry is reached from this array.
-		If idx >= 9 Then
+		If Index >= 9 Then
 			Exit Sub
 		End If
 		' The names written for entries 1 to 7 must match the Case list in Frm_Color_Activated
 		' exactly, or reopening the dialog will not map the text back to the same entry.
-		Select Case idx + 1
+		Select Case Index + 1
 			Case 1
 				Txt_ColorIndex.Text = "red"
 			Case 2
@@ -406,11 +404,11 @@ ErrorHandler:
 				Txt_ColorIndex.Text = "white"
 			Case Else
 				' Only entries 8 and 9 reach this branch, so they are written as digits.
-				Txt_ColorIndex.Text = CStr(idx + 1)
+				Txt_ColorIndex.Text = CStr(Index + 1)
 		End Select
 		' The text is written before the preview. If the lookup fails, the text already shows the
 		' new entry.
-		Pict_Color.BackColor = System.Drawing.ColorTranslator.FromOle(ColorIndex(idx + 1))
+		Pict_Color.BackColor = System.Drawing.ColorTranslator.FromOle(ColorIndex(Index + 1))
 		Exit Sub
 ErrorHandler: 
 		Exit Sub
@@ -421,18 +419,16 @@ ErrorHandler:
 		' VB 中的数组索引从 0 开始
 		' 用 (索引 * 2) + 11 得出真正的色系
 		On Error GoTo ErrorHandler
-		Dim idx As Short
-		idx = Index
 		' An index of 119 gives 119 * 2 + 11 = 249, the last entry before the gray ramp. The bound
 		' keeps these swatches out of entries 250 to 255.
-		If idx >= 120 Then
+		If Index >= 120 Then
 			Exit Sub
 		End If
 		' Only odd entries are reachable from these swatches. Index 0 maps to 11 (255,127,127) and
 		' index 5 maps to 21. The preview is set before the text, so a failed lookup leaves the
 		' text unchanged.
-		Pict_Color.BackColor = System.Drawing.ColorTranslator.FromOle(ColorIndex(CInt(idx * 2 + 11)))
-		Txt_ColorIndex.Text = CStr(idx * 2 + 11)
+		Pict_Color.BackColor = System.Drawing.ColorTranslator.FromOle(ColorIndex(Index * 2 + 11))
+		Txt_ColorIndex.Text = CStr(Index * 2 + 11)
 		Exit Sub
 ErrorHandler: 
 		Exit Sub
@@ -443,16 +439,14 @@ ErrorHandler:
 		' VB 中的数组索引从 0 开始
 		' 用 索引 + 250 得出真正的色系
 		On Error GoTo ErrorHandler
-		Dim idx As Short
-		idx = Index
 		' An index of 5 gives 255, the top of the table, so indices of 6 and above are ignored.
-		If idx >= 6 Then
+		If Index >= 6 Then
 			Exit Sub
 		End If
 		' Index 0 maps to entry 250 (51,51,51). As in Image_Down_Click, the preview is set before
 		' the text.
-		Pict_Color.BackColor = System.Drawing.ColorTranslator.FromOle(ColorIndex(CInt(idx + 250)))
-		Txt_ColorIndex.Text = CStr(idx + 250)
+		Pict_Color.BackColor = System.Drawing.ColorTranslator.FromOle(ColorIndex(Index + 250))
+		Txt_ColorIndex.Text = CStr(Index + 250)
 		Exit Sub
 ErrorHandler: 
 		Exit Sub

@@ -107,11 +107,11 @@ Cmd_OK_Err:
 104:    x_lRes = RegOpenKeyEx(HKEY_CURRENT_USER, x_strSubKey, 0, KEY_QUERY_VALUE, x_stHandle)
 105:    If x_lRes = ERROR_SUCCESS Then
 106:        nValueLen = 255
-107:        sValue = New String(vbNullChar, CShort(nValueLen))
+107:        sValue = New String(vbNullChar, nValueLen)
 108:        x_lRes = RegQueryValueEx(x_stHandle, "FontSizeOpt", 0, lValueType, sValue, nValueLen)
 109:        If lValueType = REG_SZ And IsNumeric(Trim(sValue)) Then FontSizeOpt = Trim(sValue)
 110:        nValueLen = 255
-111:        sValue = New String(vbNullChar, CShort(nValueLen))
+111:        sValue = New String(vbNullChar, nValueLen)
 112:        x_lRes = RegQueryValueEx(x_stHandle, "FontOpt", 0, lValueType, sValue, nValueLen)
 113:        If lValueType = REG_SZ And IsNumeric(Trim(sValue)) Then FontOpt = Trim(sValue)
 114:        x_lRes = RegCloseKey(x_stHandle)
