@@ -51,7 +51,7 @@ Namespace XlsTable
     '获取CAD中的块名和属性标记
     '=================================================================================================================
     Private Sub GetAcadInfo()
-        On Error GoTo Err_Renamed
+        On Error GoTo Err_Handle
         Dim FileNumber As Integer
         Dim TempFileName As String
         ' The export always uses this fixed name in the temp folder, so only one export is read at
@@ -175,7 +175,7 @@ Namespace XlsTable
 
 ' On any error the file is still closed and deleted, and the arrays keep what was read so far,
 ' unsorted.
-Err_Renamed:
+Err_Handle:
         FileClose(FileNumber)
         Kill(TempFileName)
     End Sub

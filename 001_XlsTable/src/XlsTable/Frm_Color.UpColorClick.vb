@@ -6,7 +6,7 @@ Partial Friend Class Frm_Color
 
 	Private Sub Image_UpColor_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Image_UpColor.Click
 		Dim Index As Short = Image_UpColor.GetIndex(eventSender)
-		On Error GoTo Error_Renamed
+		On Error GoTo ErrorHandler
 		' Swatches numbered 120 or higher are ignored.
 		If Index >= 120 Then Exit Sub
 		' Swatch Index maps to entry Index*2+10; swatch 3 reads entry 16, and the text field shows
@@ -14,7 +14,7 @@ Partial Friend Class Frm_Color
 		Pict_Color.BackColor = System.Drawing.ColorTranslator.FromOle(ColorIndex(Index * 2 + 10))
 		Txt_ColorIndex.Text = CStr(Index * 2 + 10)
 		Exit Sub
-Error_Renamed: 
+ErrorHandler: 
 	End Sub
 End Class
 End Namespace
