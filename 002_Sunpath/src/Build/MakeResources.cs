@@ -3,7 +3,8 @@
 //   Sunpath.Properties.Resources.resources - one flat image for each name that
 //     Properties/Resources.Designer.cs looks up,
 //   Sunpath.SunpathControl.resources - the tooltips (empty), the header images and the three image
-//     lists of SunpathControl.2.Designer.cs, each list filled from Properties.Resources by its key names.
+//     lists of SunpathControl.Components.Designer.cs, each list filled from Properties.Resources by
+//     its key names.
 // Compiled with mcs and run under Mono by Sunpath.csproj; argument: the output folder.
 using System;
 using System.Collections.Generic;
@@ -78,7 +79,7 @@ static class MakeResources
             foreach (var kv in props) w.AddResource(kv.Key, kv.Value);
         }
 
-        string ctrlCode = File.ReadAllText(Path.Combine(srcDir, "SunpathControl.2.Designer.cs"));
+        string ctrlCode = File.ReadAllText(Path.Combine(srcDir, "SunpathControl.Components.Designer.cs"));
         using (ResourceWriter w = new ResourceWriter(Path.Combine(outDir, "Sunpath.SunpathControl.resources")))
         {
             foreach (Match m in Regex.Matches(ctrlCode, "resources\\.GetString\\(\"([^\"]+)\"\\)"))
