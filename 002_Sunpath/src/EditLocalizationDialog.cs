@@ -207,10 +207,10 @@ namespace Sunpath
         /// </summary>
         private GeographicLocation PlaceFromGUI(bool silent)
         {
-            double d;
-            double num2;
+            double longitude;
+            double latitude;
             string message = null;
-            if ((!double.TryParse(this.mtbLatitude.Text, out num2) || (num2 < 49.0)) || (num2 > 55.0))
+            if ((!double.TryParse(this.mtbLatitude.Text, out latitude) || (latitude < 49.0)) || (latitude > 55.0))
             {
                 message = "Szerokość geograficzna powinna być w zakresie " + 49.0.ToString() + "-" + 55.0.ToString();
                 if (!silent)
@@ -220,7 +220,7 @@ namespace Sunpath
                 }
                 return null;
             }
-            if ((!double.TryParse(this.mtbLongitude.Text, out d) || (d < 14.0)) || (d > 25.0))
+            if ((!double.TryParse(this.mtbLongitude.Text, out longitude) || (longitude < 14.0)) || (longitude > 25.0))
             {
                 if (!silent)
                 {
@@ -240,7 +240,7 @@ namespace Sunpath
             }
             // The constructor receives longitude first and latitude second, and the new entry is
             // never read-only.
-            return new GeographicLocation(this.tbCity.Text.Trim(), d, num2, false);
+            return new GeographicLocation(this.tbCity.Text.Trim(), longitude, latitude, false);
         }
 
         private void PlaceToGUI(GeographicLocation place)
