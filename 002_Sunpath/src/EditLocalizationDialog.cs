@@ -202,17 +202,17 @@ namespace Sunpath
         /// <summary>
         /// With silent set to true, the check runs without message boxes, so UpdateGUI can call it
         /// on every keystroke. The checks run in order: latitude, then longitude, then town name,
-        /// and the first failure returns null. The limits written here match the latitude_min to
-        /// longitude_max constants.
+        /// and the first failure returns null. The limits are the latitude_min to longitude_max
+        /// constants.
         /// </summary>
         private GeographicLocation PlaceFromGUI(bool silent)
         {
             double longitude;
             double latitude;
             string message = null;
-            if ((!double.TryParse(this.mtbLatitude.Text, out latitude) || (latitude < 49.0)) || (latitude > 55.0))
+            if ((!double.TryParse(this.mtbLatitude.Text, out latitude) || (latitude < latitude_min)) || (latitude > latitude_max))
             {
-                message = "Szerokość geograficzna powinna być w zakresie " + 49.0.ToString() + "-" + 55.0.ToString();
+                message = "Szerokość geograficzna powinna być w zakresie " + latitude_min.ToString() + "-" + latitude_max.ToString();
                 if (!silent)
                 {
                    
@@ -220,12 +220,12 @@ namespace Sunpath
                 }
                 return null;
             }
-            if ((!double.TryParse(this.mtbLongitude.Text, out longitude) || (longitude < 14.0)) || (longitude > 25.0))
+            if ((!double.TryParse(this.mtbLongitude.Text, out longitude) || (longitude < longitude_min)) || (longitude > longitude_max))
             {
                 if (!silent)
                 {
                     
-                    System.Windows.Forms.MessageBox.Show("Długość geograficzna powinna być w zakresie " + 14.0.ToString() + "-" + 25.0.ToString(), "Linijka Słońca", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Hand);
+                    System.Windows.Forms.MessageBox.Show("Długość geograficzna powinna być w zakresie " + longitude_min.ToString() + "-" + longitude_max.ToString(), "Linijka Słońca", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Hand);
                 }
                 return null;
             }
