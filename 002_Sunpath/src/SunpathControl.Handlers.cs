@@ -229,26 +229,26 @@ namespace Sunpath
             if (!initialized) return;
             if (updating) return;
             // Indices 0 to 3 select start I, end I, start II and end II in the environment. The
-            // value passed is the hour plus the minutes divided by longitude_max.
-            environment.SetHour(0, StartTime1.Value.Hour + StartTime1.Value.Minute / longitude_max);
+            // value passed is the hour plus the minutes divided by 60.
+            environment.SetHour(0, StartTime1.Value.Hour + StartTime1.Value.Minute / 60.0);
         }
         private void EndTime1_ValueChanged(object sender, EventArgs e)
         {
             if (!initialized) return;
             if (updating) return;
-            environment.SetHour(1, EndTime1.Value.Hour + EndTime1.Value.Minute / longitude_max);
+            environment.SetHour(1, EndTime1.Value.Hour + EndTime1.Value.Minute / 60.0);
         }
         private void StartTime2_ValueChanged(object sender, EventArgs e)
         {
             if (!initialized) return;
             if (updating) return;
-            environment.SetHour(2, StartTime2.Value.Hour + StartTime2.Value.Minute / longitude_max);
+            environment.SetHour(2, StartTime2.Value.Hour + StartTime2.Value.Minute / 60.0);
         }
         private void EndTime2_ValueChanged(object sender, EventArgs e)
         {
             if (!initialized) return;
             if (updating) return;
-            environment.SetHour(3, EndTime2.Value.Hour + EndTime2.Value.Minute / longitude_max);
+            environment.SetHour(3, EndTime2.Value.Hour + EndTime2.Value.Minute / 60.0);
         }
 
         /// <summary>
@@ -267,8 +267,8 @@ namespace Sunpath
             if (chkSecondTime.Checked)
             {
                 Double dbl = environment.GetScaleEndHour();
-                int end1 = Math.Min(EndTime2.Value.Hour * 60 + EndTime2.Value.Minute, (int)(dbl * longitude_max));
-                int start1 = Math.Min(StartTime2.Value.Hour * 60 + StartTime2.Value.Minute, (int)(dbl * longitude_max));
+                int end1 = Math.Min(EndTime2.Value.Hour * 60 + EndTime2.Value.Minute, (int)(dbl * 60.0));
+                int start1 = Math.Min(StartTime2.Value.Hour * 60 + StartTime2.Value.Minute, (int)(dbl * 60.0));
                 int difference = end1 - start1;
                 if (difference < (rbTime30.Checked ? 180 : 90))
                 {
@@ -305,8 +305,8 @@ namespace Sunpath
             DateTime datetime = DateTime.MinValue;
             if (chkSecondTime.Checked)
             {
-                int end1 = Math.Min(EndTime2.Value.Hour * 60 + EndTime2.Value.Minute, (int)(endHour * longitude_max));
-                int start1 = Math.Min(StartTime2.Value.Hour * 60 + StartTime2.Value.Minute, (int)(endHour * longitude_max));
+                int end1 = Math.Min(EndTime2.Value.Hour * 60 + EndTime2.Value.Minute, (int)(endHour * 60.0));
+                int start1 = Math.Min(StartTime2.Value.Hour * 60 + StartTime2.Value.Minute, (int)(endHour * 60.0));
                 int difference = end1 - start1;
                 if (difference < (rbTime30.Checked ? 180 : 90))
                 {
@@ -330,8 +330,8 @@ namespace Sunpath
             DateTime before = environment.r_sundialMaxHour.HourToDateTime().AddYears(2011);
             DateTime datetime = DateTime.MinValue;
             double after_hour = environment.GetScaleStartHour();
-            int end1 = Math.Max(EndTime1.Value.Hour * 60 + EndTime1.Value.Minute, (int)(after_hour * longitude_max));
-            int start1 = Math.Max(StartTime1.Value.Hour * 60 + StartTime1.Value.Minute, (int)(after_hour * longitude_max));
+            int end1 = Math.Max(EndTime1.Value.Hour * 60 + EndTime1.Value.Minute, (int)(after_hour * 60.0));
+            int start1 = Math.Max(StartTime1.Value.Hour * 60 + StartTime1.Value.Minute, (int)(after_hour * 60.0));
             int difference = end1 - start1;
             if (difference < (rbTime30.Checked ? 180 : 90))
             {
@@ -361,8 +361,8 @@ namespace Sunpath
             DateTime datetime = DateTime.MinValue;
             {
                 double after_hour = environment.GetScaleStartHour();
-                int end1 = Math.Max(EndTime1.Value.Hour * 60 + EndTime1.Value.Minute, (int)(after_hour * longitude_max));
-                int start1 = Math.Max(StartTime1.Value.Hour * 60 + StartTime1.Value.Minute, (int)(after_hour * longitude_max));
+                int end1 = Math.Max(EndTime1.Value.Hour * 60 + EndTime1.Value.Minute, (int)(after_hour * 60.0));
+                int start1 = Math.Max(StartTime1.Value.Hour * 60 + StartTime1.Value.Minute, (int)(after_hour * 60.0));
                 int difference = end1 - start1;
                 if (difference < (rbTime30.Checked ? 180 : 90))
                 {

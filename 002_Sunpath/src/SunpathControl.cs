@@ -233,10 +233,10 @@ namespace Sunpath {
             // While updating is set, the change handlers of the controls return early, so writing
             // a value from the model does not feed back into the model.
             updating = true;
-            // longitude_max is 60, so h * 60 * 60 turns hours into seconds before scaling to
-            // ticks; 7.5 h gives 27000 s, i.e. 07:30. The cast truncates any fraction of a second
+            // h * 60 * 60 turns hours into seconds before scaling to ticks; 7.5 h gives 27000 s,
+            // i.e. 07:30. The cast truncates any fraction of a second
             // before rounding.
-            DateTime dtEndTime = new DateTime((Int64)(h * longitude_max * longitude_max) * TimeSpan.TicksPerSecond);
+            DateTime dtEndTime = new DateTime((Int64)(h * 60.0 * 60.0) * TimeSpan.TicksPerSecond);
             // Rounding to the quarter hour matches the picker step; a value of 07:08 becomes 07:15
             // or 07:00 depending on RoundDateTime.
             dtEndTime = dtEndTime.RoundDateTime(RoundTo.Quarter);
@@ -258,7 +258,7 @@ namespace Sunpath {
             updating = true;
             // Same conversion as in SetStartHour: hours times 60 times 60 gives seconds, so 16.25
             // h is 58500 s, or 16:15.
-            DateTime dtEndTime = new DateTime((Int64)(h * longitude_max * longitude_max) * TimeSpan.TicksPerSecond);
+            DateTime dtEndTime = new DateTime((Int64)(h * 60.0 * 60.0) * TimeSpan.TicksPerSecond);
             dtEndTime = dtEndTime.RoundDateTime(RoundTo.Quarter);
 
             // AddYears(2011) moves the year-1 value into a date the picker accepts, as in
