@@ -266,10 +266,10 @@ namespace Sunpath
             DateTime datetime = DateTime.MinValue;
             if (chkSecondTime.Checked)
             {
-                Double dbl = environment.GetScaleEndHour();
-                int end1 = Math.Min(EndTime2.Value.Hour * 60 + EndTime2.Value.Minute, (int)(dbl * 60.0));
-                int start1 = Math.Min(StartTime2.Value.Hour * 60 + StartTime2.Value.Minute, (int)(dbl * 60.0));
-                int difference = end1 - start1;
+                Double endHour = environment.GetScaleEndHour();
+                int end2 = Math.Min(EndTime2.Value.Hour * 60 + EndTime2.Value.Minute, (int)(endHour * 60.0));
+                int start2 = Math.Min(StartTime2.Value.Hour * 60 + StartTime2.Value.Minute, (int)(endHour * 60.0));
+                int difference = end2 - start2;
                 if (difference < (rbTime30.Checked ? 180 : 90))
                 {
                     // When window II already covers the whole minimum, datetime stays MinValue and
@@ -305,9 +305,9 @@ namespace Sunpath
             DateTime datetime = DateTime.MinValue;
             if (chkSecondTime.Checked)
             {
-                int end1 = Math.Min(EndTime2.Value.Hour * 60 + EndTime2.Value.Minute, (int)(endHour * 60.0));
-                int start1 = Math.Min(StartTime2.Value.Hour * 60 + StartTime2.Value.Minute, (int)(endHour * 60.0));
-                int difference = end1 - start1;
+                int end2 = Math.Min(EndTime2.Value.Hour * 60 + EndTime2.Value.Minute, (int)(endHour * 60.0));
+                int start2 = Math.Min(StartTime2.Value.Hour * 60 + StartTime2.Value.Minute, (int)(endHour * 60.0));
+                int difference = end2 - start2;
                 if (difference < (rbTime30.Checked ? 180 : 90))
                 {
                     datetime = sunTimeEnd.AddMinutes(rbTime30.Checked ? (double)(-180 + difference) : (double)(-90 + difference));
@@ -483,9 +483,9 @@ namespace Sunpath
         private void SetHeight(int which)
         {
             double value = 0;
-            string text2 = which == 1 ? mtbBuildingHeight.Text.Replace("m", "").Replace("M", "").Trim() :
-                                        mtbBuildingHeight2.Text.Replace("m", "").Replace("M", "").Trim();
-            if (double.TryParse(text2, out value))
+            string heightText = which == 1 ? mtbBuildingHeight.Text.Replace("m", "").Replace("M", "").Trim() :
+                                             mtbBuildingHeight2.Text.Replace("m", "").Replace("M", "").Trim();
+            if (double.TryParse(heightText, out value))
             {
                 environment.SetHeight(which, value);
             }

@@ -236,16 +236,16 @@ namespace Sunpath {
             // h * 60 * 60 turns hours into seconds before scaling to ticks; 7.5 h gives 27000 s,
             // i.e. 07:30. The cast truncates any fraction of a second
             // before rounding.
-            DateTime dtEndTime = new DateTime((Int64)(h * 60.0 * 60.0) * TimeSpan.TicksPerSecond);
+            DateTime dtStartTime = new DateTime((Int64)(h * 60.0 * 60.0) * TimeSpan.TicksPerSecond);
             // Rounding to the quarter hour matches the picker step; a value of 07:08 becomes 07:15
             // or 07:00 depending on RoundDateTime.
-            dtEndTime = dtEndTime.RoundDateTime(RoundTo.Quarter);
+            dtStartTime = dtStartTime.RoundDateTime(RoundTo.Quarter);
             
             // The tick-built DateTime sits in year 1, and AddYears(2011) moves it into year 2012
             // so the value falls inside the picker's accepted date range; only the time of day is
             // used.
-            if (which == 1) this.StartTime1.Value = dtEndTime.AddYears(2011);
-            else this.StartTime2.Value = dtEndTime.AddYears(2011);
+            if (which == 1) this.StartTime1.Value = dtStartTime.AddYears(2011);
+            else this.StartTime2.Value = dtStartTime.AddYears(2011);
             updating = false;
         }
 
