@@ -105,27 +105,27 @@ namespace Sunpath
                         switch (attRef.Tag)
                         {
                             case "OPCJE":
-                                if (int.TryParse(attRef.TextString, out int tmp_int))
+                                if (int.TryParse(attRef.TextString, out int options_bits))
                                 {
                                     Load(ref second_time, ref second_time_status,
-                                        (tmp_int & option_second_time_v) > 0);
+                                        (options_bits & option_second_time_v) > 0);
 
                                     // Marks that this block has no second time window; combined
                                     // with the end-hour test below.
-                                    if ((tmp_int & option_second_time_v) == 0)
+                                    if ((options_bits & option_second_time_v) == 0)
                                     {
                                         int_we_time_restriction = true;
                                     }
 
                                     Load(ref second_building, ref second_building_status,
-                                        (tmp_int & option_second_building_v) > 0);
+                                        (options_bits & option_second_building_v) > 0);
 
 
                                     Load(ref lock_1, ref lock_1_status,
-                                        (tmp_int & option_lock_1_v) > 0);
+                                        (options_bits & option_lock_1_v) > 0);
 
                                     Load(ref lock_2, ref lock_2_status,
-                                        (tmp_int & option_lock_2_v) > 0);
+                                        (options_bits & option_lock_2_v) > 0);
                                 }
                                 break;
 

@@ -45,12 +45,12 @@ namespace Sunpath
                 string assemblyPath = Assembly.GetExecutingAssembly().Location;
                 // Opened per message and positioned at the end so each line is appended; ASCII
                 // encoding turns non-ASCII characters into '?'.
-                FileStream fs2 = File.OpenWrite(Path.Combine(rootFolder, (Path.GetFileNameWithoutExtension(assemblyPath) + "_e.log")));
+                FileStream fs = File.OpenWrite(Path.Combine(rootFolder, (Path.GetFileNameWithoutExtension(assemblyPath) + "_e.log")));
                 byte[] data = System.Text.Encoding.ASCII.GetBytes(msg);
-                fs2.Seek(0, SeekOrigin.End);
-                fs2.Write(data, 0, data.Length);
-                fs2.WriteByte(0x0a);
-                fs2.Close();
+                fs.Seek(0, SeekOrigin.End);
+                fs.Write(data, 0, data.Length);
+                fs.WriteByte(0x0a);
+                fs.Close();
             }
             catch
             {

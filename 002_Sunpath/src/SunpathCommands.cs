@@ -216,8 +216,8 @@ namespace Sunpath
         {
             // Registers the overrule for every block reference in the session; it stays active
             // until removed.
-            RXObject grip = RXObject.GetClass(typeof(BlockReference));
-            Overrule.AddOverrule(grip, new MyGripOverrule(), true);
+            RXObject blockReferenceClass = RXObject.GetClass(typeof(BlockReference));
+            Overrule.AddOverrule(blockReferenceClass, new MyGripOverrule(), true);
             // Overruling is a global switch, so turning it on affects all registered overrules,
             // not just this one.
             Overrule.Overruling = true;
