@@ -14,7 +14,7 @@ namespace Sunpath
         /// Shared tolerance of 1e-5 for both equal-point and equal-vector checks; nothing in this
         /// file reads it.
         /// </summary>
-        public static Tolerance ttt = new(0.00001, 0.00001);
+        public static Tolerance tolerance = new(0.00001, 0.00001);
 
         /// <summary>
         /// Both regions must be non-null for the operation to run; otherwise main is left

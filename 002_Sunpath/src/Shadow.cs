@@ -14,7 +14,7 @@ namespace Sunpath
         /// <summary>
         /// AAA: the outline of one building's shadow at 12:00 of the chosen date.
         /// </summary>
-        internal static void test12()
+        internal static void DrawNoonShadow()
         {
             Document doc = Application.DocumentManager.MdiActiveDocument;
             Editor ed = doc.Editor;
@@ -44,7 +44,7 @@ namespace Sunpath
         /// <summary>
         /// AAA2: unites the selected regions into one (RegionHelpers.CombineRegions).
         /// </summary>
-        internal static void test15()
+        internal static void UniteRegions()
         {
             Document doc = Application.DocumentManager.MdiActiveDocument;
             Editor ed = doc.Editor;
@@ -70,7 +70,7 @@ namespace Sunpath
         /// <summary>
         /// AAA3: the polylines of a selected region's outline (RegionHelpers.PolylinesFromRegion).
         /// </summary>
-        internal static void test16()
+        internal static void DrawRegionOutline()
         {
             Document doc = Application.DocumentManager.MdiActiveDocument;
             Editor ed = doc.Editor;
@@ -100,7 +100,7 @@ namespace Sunpath
         /// <summary>
         /// AAAL: loads the colour sets from the registry.
         /// </summary>
-        internal static void test17()
+        internal static void LoadColorSets()
         {
             SPColors.RestoreColorSettings();
             SPColors.Recalculate();
@@ -111,7 +111,7 @@ namespace Sunpath
         /// <summary>
         /// AAAS: keeps the colour sets in the registry.
         /// </summary>
-        internal static void test18()
+        internal static void StoreColorSets()
         {
             SPColors.StoreColorSettings();
             Application.DocumentManager.MdiActiveDocument.Editor.WriteMessage(

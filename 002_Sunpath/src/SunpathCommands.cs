@@ -226,31 +226,31 @@ namespace Sunpath
         [CommandMethod("AAA")]
         public void AAA()
         {
-            Shadow.test12();
+            Shadow.DrawNoonShadow();
         }
 
         [CommandMethod("AAA2")]
         public void AAA2()
         {
-            Shadow.test15();
+            Shadow.UniteRegions();
         }
 
         [CommandMethod("AAA3")]
         public void AAA3()
         {
-            Shadow.test16();
+            Shadow.DrawRegionOutline();
         }
 
         [CommandMethod("AAAL")]
         public void AAALoad()
         {
-            Shadow.test17();
+            Shadow.LoadColorSets();
         }
 
         [CommandMethod("AAAS")]
         public void AAASet()
         {
-            Shadow.test18();
+            Shadow.StoreColorSets();
         }
     }
 }
