@@ -21,7 +21,7 @@ namespace Sunpath
         /// <summary>
         /// The table of the location's data.
         /// </summary>
-        internal const string BLOCK_NAME3 = "LSTabela";
+        internal const string TABLE_BLOCK_NAME = "LSTabela";
         /// <summary>
         /// The drawing next to the plug-in that holds the definitions of the three blocks.
         /// </summary>
@@ -64,7 +64,7 @@ namespace Sunpath
             PromptPointResult ppr = ed.GetPoint(new PromptPointOptions("\nWskaż punkt wstawienia bloku przesłaniania: "));
             if (ppr.Status != PromptStatus.OK)
                 return;
-            InsertBlock(doc, BLOCK_NAME2, ppr.Value.TransformBy(ed.CurrentUserCoordinateSystem),
+            InsertBlock(doc, SHADING_BLOCK_NAME, ppr.Value.TransformBy(ed.CurrentUserCoordinateSystem),
                 0, 1.0 / wspolczynnik_konwersji_skali, (br, tr) =>
                 {
                     Occultation.BlockState state = new Occultation.BlockState(this);
@@ -114,7 +114,7 @@ namespace Sunpath
             PromptPointResult ppr = ed.GetPoint(new PromptPointOptions("\nWskaż punkt wstawienia tabeli: "));
             if (ppr.Status != PromptStatus.OK)
                 return;
-            InsertBlock(doc, BLOCK_NAME3, ppr.Value.TransformBy(ed.CurrentUserCoordinateSystem),
+            InsertBlock(doc, TABLE_BLOCK_NAME, ppr.Value.TransformBy(ed.CurrentUserCoordinateSystem),
                 0, 1.0 / wspolczynnik_konwersji_skali, (br, tr) =>
                 {
                     Dictionary<string, string> values = LocationTableValues();
@@ -443,7 +443,7 @@ namespace Sunpath
                         continue;
                     BlockReference br = tr.GetObject(id, OpenMode.ForRead) as BlockReference;
                     string name = br == null ? null : BlockUtilities.EffectiveName(br, tr);
-                    if (name == BLOCK_NAME || name == BLOCK_NAME2)
+                    if (name == BLOCK_NAME || name == SHADING_BLOCK_NAME)
                         blocks.Add(id);
                 }
                 tr.Commit();

@@ -26,7 +26,7 @@ namespace Sunpath
         /// <summary>
         /// The occultation block.
         /// </summary>
-        internal const string BLOCK_NAME2 = "LSShading";
+        internal const string SHADING_BLOCK_NAME = "LSShading";
 
         const string ENVIRONMENT_KEY = "SUNPATH_ENVIRONMENT";
         const string LOCATIONS_SECTION = "Locations";
@@ -403,7 +403,7 @@ namespace Sunpath
                         CurrentBlockStates[id] = new BlockState(br, tr, this);
                         blockOptions.LoadValues(tr, id);
                     }
-                    else if (name == BLOCK_NAME2)
+                    else if (name == SHADING_BLOCK_NAME)
                     {
                         Occultation.BlockState state = new Occultation.BlockState(br, tr, this);
                         CurrentShadingBlocks[id] = state;

@@ -575,8 +575,8 @@ namespace Sunpath
 
                     ObjectIdCollection brefs = BlockUtilities.GetDynamicBlocksByName(Sunpath.BLOCK_NAME, acTrans);
                     RescaleBlockReferences(acTrans, brefs, conv_fac);
-                    ObjectIdCollection brefs2 = BlockUtilities.GetDynamicBlocksByName(Sunpath.BLOCK_NAME2, acTrans);
-                    RescaleBlockReferences(acTrans, brefs2, conv_fac);
+                    ObjectIdCollection shadingBrefs = BlockUtilities.GetDynamicBlocksByName(Sunpath.SHADING_BLOCK_NAME, acTrans);
+                    RescaleBlockReferences(acTrans, shadingBrefs, conv_fac);
 
                     acTrans.Commit();
                 }

@@ -125,7 +125,7 @@ namespace Sunpath.Tests
         {
             doc.Database.Insunits = UnitsValue.Millimeters;
             Run("LSIBO", c => c.InsertBlockOcc(), "20,30");
-            BlockReference block = References(Sunpath.BLOCK_NAME2).Single();
+            BlockReference block = References(Sunpath.SHADING_BLOCK_NAME).Single();
             Assert.Equal(new Point3d(20, 30, 0), block.Position);
             Assert.Equal(1000.0, block.ScaleFactors.X, 6);
             Assert.Equal(5000.0, Property(block, "Wysokość_przesłaniania"), 6);
@@ -149,7 +149,7 @@ namespace Sunpath.Tests
         {
             Run("LSIBAT", c => c.InsertBlockAttributeTable(), "5,5");
             Sunpath env = Environment;
-            Dictionary<string, string> atts = Attributes(References(Sunpath.BLOCK_NAME3).Single());
+            Dictionary<string, string> atts = Attributes(References(Sunpath.TABLE_BLOCK_NAME).Single());
             Assert.Equal("Warszawa", atts["MIEJSCOWOSC"]);
             Assert.Equal("52.2590 N", atts["SZEROKOSC"]);
             Assert.Equal(env.TimeEquationDateIII + "." + env.TimeEquationYear, atts["DATA"]);
