@@ -273,15 +273,15 @@ namespace Sunpath
                     if (lock_1 && !environment.f_ignore_times_lock)
                     {
                         // lock: ograniczone czasy - przesun 0 oraz bieżący koniec na podstawie v_angle
-                        double end1_hour = RH(Sunpath.AngleToHour(v_angle, environment) - workingRange1);
-                        if (end1_hour <= environment.r_sundialMinHour)
+                        double start1_hour = RH(Sunpath.AngleToHour(v_angle, environment) - workingRange1);
+                        if (start1_hour <= environment.r_sundialMinHour)
                         {
-                            end1_hour = environment.r_sundialMinHour;
+                            start1_hour = environment.r_sundialMinHour;
                             start_angle_1 = environment.r_sundialMinAngle;
                         }
                         else
-                            this.start_angle_1 = Sunpath.HourToAngle(end1_hour, environment);
-                        hour = RH(end1_hour + workingRange1);
+                            this.start_angle_1 = Sunpath.HourToAngle(start1_hour, environment);
+                        hour = RH(start1_hour + workingRange1);
                         end_angle_1 = Sunpath.HourToAngle(hour, environment);
                     }
                     else
@@ -317,8 +317,8 @@ namespace Sunpath
                         // czas drugi ograniczony - zmień czas końca drugiego
                         if (lock_2 && !environment.f_ignore_times_lock)
                         {
-                            double end1_hour = RH(Sunpath.AngleToHour(v_angle, environment) + workingRange);
-                            end_angle_2 = Sunpath.HourToAngle(end1_hour, environment);
+                            double end2_hour = RH(Sunpath.AngleToHour(v_angle, environment) + workingRange);
+                            end_angle_2 = Sunpath.HourToAngle(end2_hour, environment);
                         }
                         start_angle_2 = v_angle;
                         break;
@@ -360,8 +360,8 @@ namespace Sunpath
                         if (lock_2 && !environment.f_ignore_times_lock)
                         {
                             // lock: ograniczone czasy - przesun początek drugiego na podstawie v_angle
-                            double end1_hour = RH(Sunpath.AngleToHour(v_angle, environment) - workingRange1);
-                            start_angle_2 = Sunpath.HourToAngle(end1_hour, environment);
+                            double start2_hour = RH(Sunpath.AngleToHour(v_angle, environment) - workingRange1);
+                            start_angle_2 = Sunpath.HourToAngle(start2_hour, environment);
                         }
                         end_angle_2 = v_angle;
                         break;
