@@ -23,7 +23,7 @@ namespace Sunpath
                     DBObjectCollection plcol = new DBObjectCollection();
                     plcol.Add(pl);
                     DBObjectCollection rr = Region.CreateFromCurves(plcol);
-                    Region firstRegion = (Region)(rr[0] as Region);
+                    Region firstRegion = rr[0] as Region;
                     btr.AppendEntity(firstRegion);
                     tr.AddNewlyCreatedDBObject(firstRegion, true);
                     regions.Add(firstRegion);

@@ -274,7 +274,7 @@ namespace Sunpath
                 {
                     // When window II already covers the whole minimum, datetime stays MinValue and
                     // nothing changes.
-                    datetime = sunTimeStart.AddMinutes(rbTime30.Checked ? (double)(180 - difference) : (double)(90 - difference));
+                    datetime = sunTimeStart.AddMinutes(rbTime30.Checked ? 180 - difference : 90 - difference);
                 }
             }
             else datetime = sunTimeStart.AddMinutes(rbTime30.Checked ? 180 : 90);
@@ -310,7 +310,7 @@ namespace Sunpath
                 int difference = end2 - start2;
                 if (difference < (rbTime30.Checked ? 180 : 90))
                 {
-                    datetime = sunTimeEnd.AddMinutes(rbTime30.Checked ? (double)(-180 + difference) : (double)(-90 + difference));
+                    datetime = sunTimeEnd.AddMinutes(rbTime30.Checked ? -180 + difference : -90 + difference);
                 }
             }
             else datetime = sunTimeEnd.AddMinutes(rbTime30.Checked ? -180 : -90);
@@ -335,7 +335,7 @@ namespace Sunpath
             int difference = end1 - start1;
             if (difference < (rbTime30.Checked ? 180 : 90))
             {
-                datetime = StartTime2.Value.AddMinutes(rbTime30.Checked ? (double)(180 - difference) : (double)(90 - difference));
+                datetime = StartTime2.Value.AddMinutes(rbTime30.Checked ? 180 - difference : 90 - difference);
             }
             if (datetime != DateTime.MinValue)
             {
@@ -366,7 +366,7 @@ namespace Sunpath
                 int difference = end1 - start1;
                 if (difference < (rbTime30.Checked ? 180 : 90))
                 {
-                    datetime = sunTimeEnd.AddMinutes(rbTime30.Checked ? (double)(-180 + difference) : (double)(-90 + difference));
+                    datetime = sunTimeEnd.AddMinutes(rbTime30.Checked ? -180 + difference : -90 + difference);
                 }
             }
             if (datetime != DateTime.MinValue)
@@ -605,7 +605,7 @@ namespace Sunpath
         private void trackBar1_Scroll(object sender, EventArgs e)
         {
             // The track bar moves in tenths, so position 25 sets the scale to 2.5.
-            environment.UpdateScale(((double)trackBar1.Value) / 10.0);
+            environment.UpdateScale(trackBar1.Value / 10.0);
             tbSkalaLinijki.Text = environment.GetScale().ToString();
         }
 
