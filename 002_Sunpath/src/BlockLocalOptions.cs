@@ -196,7 +196,7 @@ namespace Sunpath
                     // Converts hours to DateTime ticks (1 s = 10,000,000 ticks). Example: 7.5 h →
                     // 27000 s → 270,000,000,000 ticks, shown as 07:30. The seconds are truncated
                     // before scaling to ticks.
-                    DateTime dt1 = new((long)(Sunpath.AngleToHour(start_angle_1, owner) * 60 * 60) * 10000000L);
+                    DateTime dt1 = new((long)(Sunpath.AngleToHour(start_angle_1, owner) * 60 * 60) * TimeSpan.TicksPerSecond);
                     control.ShowStartHour1(start_angle_1_status, dt1);
                     break;
                 case option_status.varies:
@@ -210,7 +210,7 @@ namespace Sunpath
                     control.ShowEndHour1(end_angle_1_status, new DateTime());
                     break;
                 case option_status.value:
-                    DateTime dt2 = new((long)(Sunpath.AngleToHour(end_angle_1, owner) * 60 * 60) * 10000000L);
+                    DateTime dt2 = new((long)(Sunpath.AngleToHour(end_angle_1, owner) * 60 * 60) * TimeSpan.TicksPerSecond);
                     control.ShowEndHour1(end_angle_1_status, dt2);
                     break;
                 case option_status.varies:
@@ -228,7 +228,7 @@ namespace Sunpath
                         control.ShowStartHour2(start_angle_2_status, new DateTime());
                         break;
                     case option_status.value:
-                        DateTime dt1 = new((long)(Sunpath.AngleToHour(start_angle_2, owner) * 60 * 60) * 10000000L);
+                        DateTime dt1 = new((long)(Sunpath.AngleToHour(start_angle_2, owner) * 60 * 60) * TimeSpan.TicksPerSecond);
                         control.ShowStartHour2(start_angle_2_status, dt1);
                         break;
                     case option_status.varies:
@@ -242,7 +242,7 @@ namespace Sunpath
                         control.ShowEndHour2(end_angle_2_status, new DateTime());
                         break;
                     case option_status.value:
-                        DateTime dt2 = new((long)(Sunpath.AngleToHour(end_angle_2, owner) * 60 * 60) * 10000000L);
+                        DateTime dt2 = new((long)(Sunpath.AngleToHour(end_angle_2, owner) * 60 * 60) * TimeSpan.TicksPerSecond);
                         control.ShowEndHour2(end_angle_2_status, dt2);
                         break;
                     case option_status.varies:
