@@ -15,7 +15,8 @@ namespace Sunpath.Tests
 {
     /// <summary>
     /// The block commands LSIBL, LSIBO, LSSND, LSIBAT and the palette's actions on a selected ruler
-    /// (issue 7), run as commands in the stand-in on a new drawing in metres.
+    /// (locked times, a dragged pointer, the hours range, the scale), run as commands in the
+    /// stand-in on a new drawing in metres.
     /// </summary>
     [Collection("Sunpath")]
     public class BlockCommandsTests

@@ -6,7 +6,7 @@ using Xunit;
 namespace Sunpath.Tests
 {
     /// <summary>
-    /// Custom locations kept in the registry, settings kept in the drawing (issue 6).
+    /// Custom locations kept in the registry, settings kept in the drawing (solar time included).
     /// </summary>
     [Collection("Sunpath")]
     public class RegistryTests

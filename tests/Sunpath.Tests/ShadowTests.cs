@@ -14,8 +14,8 @@ using Xunit;
 namespace Sunpath.Tests
 {
     /// <summary>
-    /// Buildings, shadow contours, the overshadowing map and the rest of issue 8, run as commands in
-    /// the stand-in on a drawing made here.
+    /// Buildings, shadow contours, the overshadowing map and its removal, the insolation triangles
+    /// and the colour dialog, run as commands in the stand-in on a drawing made here.
     /// </summary>
     [Collection("Sunpath")]
     public class ShadowTests

@@ -4,7 +4,9 @@ using Xunit;
 namespace Sunpath.Tests
 {
     /// <summary>
-    /// The time and sun rules of Sunpath (issue 6).
+    /// The time and sun rules of Sunpath: the sun's direction at an hour and back, summer time and
+    /// merged equinoxes, solar time, the equinox dates, the shadow factor and the sun time counted
+    /// within the scale.
     /// </summary>
     [Collection("Sunpath")]
     public class SunRulesTests
