@@ -147,34 +147,34 @@ namespace Jaltazo.Common.GUI.WinForms
             try
             {
                 contextMenu.Items.Add("-");
-                ToolStripItem val = new ToolStripMenuItem(SingletonBase<Localization>.Instance.GetString(460u), null, (object s, EventArgs a) =>
+                ToolStripItem menuItem = new ToolStripMenuItem(SingletonBase<Localization>.Instance.GetString(460u), null, (object s, EventArgs a) =>
                 {
                     ToolStripButtonAddClass_Click(s, a);
                 })
                 {
                     Enabled = toolStripButtonAddClass.Enabled
                 };
-                contextMenu.Items.Add(val);
-                val = new ToolStripMenuItem(SingletonBase<Localization>.Instance.GetString(461u), null, (object s, EventArgs a) =>
+                contextMenu.Items.Add(menuItem);
+                menuItem = new ToolStripMenuItem(SingletonBase<Localization>.Instance.GetString(461u), null, (object s, EventArgs a) =>
                 {
                     Merge();
                 })
                 {
                     Enabled = CanMerge
                 };
-                contextMenu.Items.Add(val);
+                contextMenu.Items.Add(menuItem);
                 // The selection is read once, when the menu is built, and decides whether Classify
                 // is enabled.
                 List<FileEntry> selFiles = new List<FileEntry>();
                 GetSelecion(selFiles, null);
-                val = new ToolStripMenuItem(SingletonBase<Localization>.Instance.GetString(462u), null, (object s, EventArgs a) =>
+                menuItem = new ToolStripMenuItem(SingletonBase<Localization>.Instance.GetString(462u), null, (object s, EventArgs a) =>
                 {
                     DoClassify(true);
                 })
                 {
                     Enabled = (selFiles.Count == 1)
                 };
-                contextMenu.Items.Add(val);
+                contextMenu.Items.Add(menuItem);
             }
             catch (Exception e)
             {
@@ -218,12 +218,12 @@ namespace Jaltazo.Common.GUI.WinForms
         {
             if (fromContext)
             {
-                List<FileEntry> list = new List<FileEntry>();
-                GetSelecion(list, null);
-                if (list.Count == 1)
+                List<FileEntry> selectedFiles = new List<FileEntry>();
+                GetSelecion(selectedFiles, null);
+                if (selectedFiles.Count == 1)
                 {
                     // Negative IDs, such as the -1 entry, map to class 0.
-                    return list[0].ID < 0 ? 0 : list[0].ID;
+                    return selectedFiles[0].ID < 0 ? 0 : selectedFiles[0].ID;
                 }
             }
             else
@@ -260,32 +260,32 @@ namespace Jaltazo.Common.GUI.WinForms
             MergedGroup topMergedGroup = merged.GetTopMergedGroup(key);
             if (topMergedGroup != null)
             {
-                int num = -1;
+                int barKey = -1;
                 if (topMergedGroup.Parent != -1)
                 {
-                    num = topMergedGroup.Parent;
+                    barKey = topMergedGroup.Parent;
                 }
-                if (PointBarDictionary.ContainsKey(num))
+                if (PointBarDictionary.ContainsKey(barKey))
                 {
-                    PointBarDictionary[num] += value;
+                    PointBarDictionary[barKey] += value;
                 }
                 else
                 {
-                    PointBarDictionary.Add(num, value);
+                    PointBarDictionary.Add(barKey, value);
                 }
             }
             else
             {
                 // An unmerged key 0 is folded into -1. For example, key 0 with 10 points adds 10
                 // to entry -1.
-                int num3 = ((key == 0) ? (-1) : key);
-                if (PointBarDictionary.ContainsKey(num3))
+                int barKey = ((key == 0) ? (-1) : key);
+                if (PointBarDictionary.ContainsKey(barKey))
                 {
-                    PointBarDictionary[num3] += value;
+                    PointBarDictionary[barKey] += value;
                 }
                 else
                 {
-                    PointBarDictionary.Add(num3, value);
+                    PointBarDictionary.Add(barKey, value);
                 }
             }
         }
@@ -306,38 +306,38 @@ namespace Jaltazo.Common.GUI.WinForms
                 List<FileEntry> fileEntries = SourceGroups.GetFileEntries();
                 // Each entry yields a tuple (ID, [ID]). An entry with merges also yields a second
                 // tuple with the same ID and the merged IDs. All IDs are cast to short.
-                List<ValueTuple<short, List<short>>> list = new List<ValueTuple<short, List<short>>>();
-                List<short> list2 = new List<short>();
+                List<ValueTuple<short, List<short>>> mapping = new List<ValueTuple<short, List<short>>>();
+                List<short> ids = new List<short>();
                 for (int i = 0; i < fileEntries.Count; i++)
                 {
-                    ValueTuple<short, List<short>> item = default(ValueTuple<short, List<short>>);
-                    item.Item1 = (short)fileEntries[i].ID;
+                    ValueTuple<short, List<short>> mapEntry = default(ValueTuple<short, List<short>>);
+                    mapEntry.Item1 = (short)fileEntries[i].ID;
                     // ID -1 is reported as 0.
-                    if (item.Item1 == -1)
+                    if (mapEntry.Item1 == -1)
                     {
-                        item.Item1 = 0;
+                        mapEntry.Item1 = 0;
                     }
-                    list2 = new List<short>();
-                    list2.Add(item.Item1);
-                    item.Item2 = list2;
+                    ids = new List<short>();
+                    ids.Add(mapEntry.Item1);
+                    mapEntry.Item2 = ids;
                     // ValueTuple is a struct, so Add stores a copy. Reassigning Item2 below does
                     // not change the tuple already stored. For example, entry 4 with merges 7 and
                     // 9 gives (4,[4]) and then (4,[7,9]).
-                    list.Add(item);
+                    mapping.Add(mapEntry);
                     List<int> merges = merged.GetMerges(fileEntries[i].ID);
                     if (merges != null)
                     {
-                        list2 = new List<short>();
+                        ids = new List<short>();
                         for (int j = 0; j < merges.Count; j++)
                         {
-                            list2.Add((short)merges[j]);
+                            ids.Add((short)merges[j]);
                         }
-                        item.Item2 = list2;
-                        list.Add(item);
+                        mapEntry.Item2 = ids;
+                        mapping.Add(mapEntry);
                     }
                 }
-                // The list is built before merged.Vacuum(), so it describes the IDs as they were
-                // before compaction.
+                // The mapping is built before merged.Vacuum(), so it describes the IDs as they
+                // were before compaction.
                 merged.Vacuum();
                 SourceGroups.Serialize();
                 merged.Serialize();
@@ -345,7 +345,7 @@ namespace Jaltazo.Common.GUI.WinForms
                 // The search restarts from 1 so that IDs freed by compaction are reused.
                 currentLogicID = 1;
                 FindNextId();
-                this.Vacuum(list);
+                this.Vacuum(mapping);
             }
             catch (Exception e)
             {
@@ -394,12 +394,12 @@ namespace Jaltazo.Common.GUI.WinForms
         /// </summary>
         public void Merge()
         {
-            List<FileEntry> list = new List<FileEntry>();
-            GetSelecion(list, null);
-            for (int i = 1; i < list.Count; i++)
+            List<FileEntry> selectedFiles = new List<FileEntry>();
+            GetSelecion(selectedFiles, null);
+            for (int i = 1; i < selectedFiles.Count; i++)
             {
-                SourceGroups.RemoveFileEntry(list[i].ID);
-                merged.Add(list[0].ID, list[i].ID);
+                SourceGroups.RemoveFileEntry(selectedFiles[i].ID);
+                merged.Add(selectedFiles[0].ID, selectedFiles[i].ID);
             }
             Populate(false);
             SynchChecks(-1, -1);
@@ -522,27 +522,27 @@ namespace Jaltazo.Common.GUI.WinForms
             normal.Border.Direction = BorderDirEnum.Vertical;
             normal.TextAlign = TextAlignEnum.LeftCenter;
             normal.WordWrap = false;
-            CellStyle val = DataGrid.Styles.Add("Data");
-            DataGrid.Cols[GridConst.colColor].Style = val;
-            DataGrid.Cols[GridConst.colBBOX].Style = val;
-            DataGrid.Cols[GridConst.colV].Style = val;
-            val = DataGrid.Styles.Add("FixedGroup");
-            val.BackColor = Color.Silver;
-            val = DataGrid.Styles.Add("SourceNodeFixed");
-            val.BackColor = Color.Silver;
-            val.Font = new Font(DataGrid.Font, FontStyle.Bold);
-            val = DataGrid.Styles.Add("SourceNode");
-            val.Font = new Font(DataGrid.Font, FontStyle.Bold);
+            CellStyle style = DataGrid.Styles.Add("Data");
+            DataGrid.Cols[GridConst.colColor].Style = style;
+            DataGrid.Cols[GridConst.colBBOX].Style = style;
+            DataGrid.Cols[GridConst.colV].Style = style;
+            style = DataGrid.Styles.Add("FixedGroup");
+            style.BackColor = Color.Silver;
+            style = DataGrid.Styles.Add("SourceNodeFixed");
+            style.BackColor = Color.Silver;
+            style.Font = new Font(DataGrid.Font, FontStyle.Bold);
+            style = DataGrid.Styles.Add("SourceNode");
+            style.Font = new Font(DataGrid.Font, FontStyle.Bold);
             // The Check style replaces the Data style on the BBOX and V columns. The color column
             // keeps Data.
-            val = DataGrid.Styles.Add("Check");
-            val.ImageAlign = ImageAlignEnum.CenterCenter;
-            val.TextAlign = TextAlignEnum.CenterCenter;
-            DataGrid.Cols[GridConst.colBBOX].Style = val;
-            DataGrid.Cols[GridConst.colV].Style = val;
+            style = DataGrid.Styles.Add("Check");
+            style.ImageAlign = ImageAlignEnum.CenterCenter;
+            style.TextAlign = TextAlignEnum.CenterCenter;
+            DataGrid.Cols[GridConst.colBBOX].Style = style;
+            DataGrid.Cols[GridConst.colV].Style = style;
             DataGrid.Cols[GridConst.colV].Width = 30;
-            DataGrid.SetCellStyle(0, GridConst.colBBOX, val);
-            DataGrid.SetCellStyle(0, GridConst.colV, val);
+            DataGrid.SetCellStyle(0, GridConst.colBBOX, style);
+            DataGrid.SetCellStyle(0, GridConst.colV, style);
             DataGrid.Tree.Column = GridConst.colFileName;
             DataGrid.Tree.Style = TreeStyleFlags.Complete;
             DataGrid.AllowMerging = AllowMergingEnum.Nodes;
@@ -558,9 +558,9 @@ namespace Jaltazo.Common.GUI.WinForms
             DataGrid.Cols[GridConst.colParentID].Visible = false;
             DataGrid.Cols[GridConst.colID].Visible = false;
             DataGrid.Cols[GridConst.colBBOX].Visible = false;
-            val = DataGrid.Styles.Add("BoldText");
-            val.Font = new Font(DataGrid.Font, FontStyle.Bold);
-            val = DataGrid.Styles.Add("NormalText");
+            style = DataGrid.Styles.Add("BoldText");
+            style.Font = new Font(DataGrid.Font, FontStyle.Bold);
+            style = DataGrid.Styles.Add("NormalText");
             DataGrid.AutoSizeCols();
             DataGrid.AutoSizeRows();
         }
@@ -593,16 +593,16 @@ namespace Jaltazo.Common.GUI.WinForms
                         merged.AddUndoStep();
                     }
                     SourceGroups.Sort();
-                    bool flag = false;
-                    int num = 0;
+                    bool bumpGroupId = false;
+                    int row = 0;
                     if (DataGrid.Rows.Count > 1)
                     {
                         DataGrid.Rows.RemoveRange(1, DataGrid.Rows.Count - 1);
                     }
                     // Row 1 is a hidden placeholder, so data rows start at 2.
-                    num++;
+                    row++;
                     DataGrid.Rows.Add();
-                    DataGrid.Rows[num].Visible = false;
+                    DataGrid.Rows[row].Visible = false;
                     foreach (DataGroup group in SourceGroups.Groups)
                     {
                         // CurrentGroupID is raised to the highest group ID seen. If any group
@@ -611,66 +611,66 @@ namespace Jaltazo.Common.GUI.WinForms
                         if (SourceGroups.CurrentGroupID <= group.ID)
                         {
                             SourceGroups.CurrentGroupID = group.ID;
-                            flag = true;
+                            bumpGroupId = true;
                         }
                         // Groups with ParentID -1 get no header row. Their Row is not set here.
                         if (group.ParentID != -1)
                         {
-                            num++;
+                            row++;
                             DataGrid.Rows.Add();
-                            DataGrid[num, GridConst.colFileName] = group.Name;
-                            DataGrid[num, GridConst.colGroupID] = group.ID.ToString();
-                            DataGrid[num, GridConst.colParentCount] = group.ParentCount.ToString();
-                            DataGrid[num, GridConst.colParentID] = group.ParentID.ToString();
-                            DataGrid.Rows[num].IsNode = true;
-                            DataGrid.Rows[num].Node.Level = group.ParentCount;
-                            DataGrid[num, GridConst.colBBOX] = " ";
-                            DataGrid[num, GridConst.colV] = " ";
-                            DataGrid[num, GridConst.colColor] = " ";
-                            DataGrid.SetCellCheck(num, GridConst.colBBOX, group.BBoxVisible ? CheckEnum.Checked : CheckEnum.Unchecked);
-                            DataGrid.SetCellCheck(num, GridConst.colV, group.Visible ? CheckEnum.Checked : CheckEnum.Unchecked);
-                            group.Row = num;
+                            DataGrid[row, GridConst.colFileName] = group.Name;
+                            DataGrid[row, GridConst.colGroupID] = group.ID.ToString();
+                            DataGrid[row, GridConst.colParentCount] = group.ParentCount.ToString();
+                            DataGrid[row, GridConst.colParentID] = group.ParentID.ToString();
+                            DataGrid.Rows[row].IsNode = true;
+                            DataGrid.Rows[row].Node.Level = group.ParentCount;
+                            DataGrid[row, GridConst.colBBOX] = " ";
+                            DataGrid[row, GridConst.colV] = " ";
+                            DataGrid[row, GridConst.colColor] = " ";
+                            DataGrid.SetCellCheck(row, GridConst.colBBOX, group.BBoxVisible ? CheckEnum.Checked : CheckEnum.Unchecked);
+                            DataGrid.SetCellCheck(row, GridConst.colV, group.Visible ? CheckEnum.Checked : CheckEnum.Unchecked);
+                            group.Row = row;
                         }
-                        List<FileEntry> list = group.Files;
+                        List<FileEntry> files = group.Files;
                         // In filter mode, only entries with a nonzero point count are shown,
                         // largest count first.
                         if (InFilter)
                         {
-                            list = new List<FileEntry>();
-                            foreach (FileEntry item in group.Files)
+                            files = new List<FileEntry>();
+                            foreach (FileEntry file in group.Files)
                             {
-                                double num2 = PointBarDictionary.SafeGetValue(item.ID, 0.0);
-                                if (num2 != 0.0)
+                                double pointCount = PointBarDictionary.SafeGetValue(file.ID, 0.0);
+                                if (pointCount != 0.0)
                                 {
-                                    list.Add(item);
+                                    files.Add(file);
                                 }
                             }
-                            list = list.OrderByDescending((FileEntry fe) => PointBarDictionary.SafeGetValue(fe.ID, 0.0)).ToList();
+                            files = files.OrderByDescending((FileEntry fe) => PointBarDictionary.SafeGetValue(fe.ID, 0.0)).ToList();
                         }
-                        foreach (FileEntry item2 in list)
+                        foreach (FileEntry file in files)
                         {
-                            if (!InFilter || PointBarDictionary.SafeGetValue(item2.ID, 0.0) != 0.0)
+                            if (!InFilter || PointBarDictionary.SafeGetValue(file.ID, 0.0) != 0.0)
                             {
-                                num++;
+                                row++;
                                 DataGrid.Rows.Add();
-                                DataGrid[num, GridConst.colFileName] = item2.FileName;
-                                DataGrid[num, GridConst.colFormat] = item2.FileFormat;
-                                DataGrid[num, GridConst.colPath] = item2.FileFullPath;
-                                DataGrid[num, GridConst.colGroupID] = group.ID.ToString();
-                                DataGrid[num, GridConst.colParentCount] = (group.ParentCount + 1).ToString();
-                                DataGrid[num, GridConst.colParentID] = group.ParentID.ToString();
-                                DataGrid[num, GridConst.colID] = item2.ID.ToString();
-                                DataGrid[num, GridConst.colBBOX] = " ";
-                                DataGrid[num, GridConst.colV] = " ";
-                                SourceGroups.SetRowColor(item2, DataGrid, num, GridConst.colColor, GridConst.colV, Colors);
-                                DataGrid.SetCellCheck(num, GridConst.colBBOX, item2.BBoxVisible ? CheckEnum.Checked : CheckEnum.Unchecked);
-                                DataGrid.SetCellCheck(num, GridConst.colV, item2.Visible ? CheckEnum.Checked : CheckEnum.Unchecked);
-                                if (item2.ID == -1)
+                                DataGrid[row, GridConst.colFileName] = file.FileName;
+                                DataGrid[row, GridConst.colFormat] = file.FileFormat;
+                                DataGrid[row, GridConst.colPath] = file.FileFullPath;
+                                DataGrid[row, GridConst.colGroupID] = group.ID.ToString();
+                                DataGrid[row, GridConst.colParentCount] = (group.ParentCount + 1).ToString();
+                                DataGrid[row, GridConst.colParentID] = group.ParentID.ToString();
+                                DataGrid[row, GridConst.colID] = file.ID.ToString();
+                                DataGrid[row, GridConst.colBBOX] = " ";
+                                DataGrid[row, GridConst.colV] = " ";
+                                SourceGroups.SetRowColor(file, DataGrid, row, GridConst.colColor, GridConst.colV, Colors);
+                                DataGrid.SetCellCheck(row, GridConst.colBBOX, file.BBoxVisible ? CheckEnum.Checked : CheckEnum.Unchecked);
+                                DataGrid.SetCellCheck(row, GridConst.colV, file.Visible ? CheckEnum.Checked : CheckEnum.Unchecked);
+                                if (file.ID == -1)
                                 {
-                                    DataGrid.SetCellStyle(num, GridConst.colFileName, "FixedGroup");
+                                    DataGrid.SetCellStyle(row, GridConst.colFileName, "FixedGroup");
                                 }
-                                DataGrid.Rows[num].IsNode = true;
-                                DataGrid.Rows[num].Node.Level = group.ParentCount + 1;
+                                DataGrid.Rows[row].IsNode = true;
+                                DataGrid.Rows[row].Node.Level = group.ParentCount + 1;
                             }
                         }
                     }
@@ -683,7 +683,7 @@ namespace Jaltazo.Common.GUI.WinForms
                             DataGrid.Rows[SourceGroups.Groups[i].Row].Node.Expanded = SourceGroups.Groups[i].Expanded;
                         }
                     }
-                    if (flag)
+                    if (bumpGroupId)
                     {
                         DataGroupsCollection sourceGroups = SourceGroups;
                         int currentGroupID = sourceGroups.CurrentGroupID + 1;
