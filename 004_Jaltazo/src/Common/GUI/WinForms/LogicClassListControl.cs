@@ -238,17 +238,15 @@ namespace Jaltazo.Common.GUI.WinForms
                 if (logicGroupSelectorWindow.Success)
                 {
                     int? value = logicGroupSelectorWindow.Value;
-                    int num = 0;
                     // Negative dialog values also map to 0.
-                    if (!(value.GetValueOrDefault() < num & value.HasValue))
+                    if (!(value.GetValueOrDefault() < 0 & value.HasValue))
                     {
                         return logicGroupSelectorWindow.Value;
                     }
                     return 0;
                 }
             }
-            int? result = null;
-            return result;
+            return null;
         }
 
         /// <summary>
@@ -575,7 +573,7 @@ namespace Jaltazo.Common.GUI.WinForms
         protected override void Populate(bool isUndoing, DataGroupsCollection selectedGroups = null, List<FileEntry> selectedFiles = null)
         {
             // Rebuilds every grid row from SourceGroups.
-            this.PerformSafely((System.Action)delegate
+            this.PerformSafely(delegate
             {
                 try
                 {
@@ -685,9 +683,7 @@ namespace Jaltazo.Common.GUI.WinForms
                     }
                     if (bumpGroupId)
                     {
-                        DataGroupsCollection sourceGroups = SourceGroups;
-                        int currentGroupID = sourceGroups.CurrentGroupID + 1;
-                        sourceGroups.CurrentGroupID = currentGroupID;
+                        SourceGroups.CurrentGroupID++;
                     }
                     // The next free ID is recomputed on every rebuild.
                     currentLogicID = 1;
