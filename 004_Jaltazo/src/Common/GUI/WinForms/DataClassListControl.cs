@@ -135,20 +135,20 @@ namespace Jaltazo.Common.GUI.WinForms
             normal.Border.Direction = BorderDirEnum.Vertical;
             normal.TextAlign = TextAlignEnum.LeftCenter;
             normal.WordWrap = false;
-            CellStyle val = DataGrid.Styles.Add("Data");
-            DataGrid.Cols[GridConst.colColor].Style = val;
-            val = DataGrid.Styles.Add("FixedGroup");
-            val.BackColor = Color.Silver;
-            val = DataGrid.Styles.Add("Check");
-            val.ImageAlign = ImageAlignEnum.CenterCenter;
-            val.TextAlign = TextAlignEnum.CenterCenter;
-            DataGrid.Cols[GridConst.colBBOX].Style = val;
-            DataGrid.Cols[GridConst.colV].Style = val;
+            CellStyle style = DataGrid.Styles.Add("Data");
+            DataGrid.Cols[GridConst.colColor].Style = style;
+            style = DataGrid.Styles.Add("FixedGroup");
+            style.BackColor = Color.Silver;
+            style = DataGrid.Styles.Add("Check");
+            style.ImageAlign = ImageAlignEnum.CenterCenter;
+            style.TextAlign = TextAlignEnum.CenterCenter;
+            DataGrid.Cols[GridConst.colBBOX].Style = style;
+            DataGrid.Cols[GridConst.colV].Style = style;
             DataGrid.Cols[GridConst.colBBOX].Width = 30;
             DataGrid.Cols[GridConst.colV].Width = 30;
             DataGrid.Cols[GridConst.colColor].Width = 115;
-            DataGrid.SetCellStyle(0, GridConst.colBBOX, val);
-            DataGrid.SetCellStyle(0, GridConst.colV, val);
+            DataGrid.SetCellStyle(0, GridConst.colBBOX, style);
+            DataGrid.SetCellStyle(0, GridConst.colV, style);
             DataGrid.Tree.Column = GridConst.colFileName;
             DataGrid.Tree.Style = TreeStyleFlags.Complete;
             DataGrid.AllowMerging = AllowMergingEnum.Nodes;
@@ -185,65 +185,65 @@ namespace Jaltazo.Common.GUI.WinForms
                         SourceGroups.AddUndoStep();
                     }
                     SourceGroups.Sort();
-                    bool flag = false;
-                    int num = 0;
+                    bool bumpGroupId = false;
+                    int row = 0;
                     if (DataGrid.Rows.Count > 1)
                     {
                         DataGrid.Rows.RemoveRange(1, DataGrid.Rows.Count - 1);
                     }
-                    num++;
+                    row++;
                     DataGrid.Rows.Add();
-                    DataGrid.Rows[num].Visible = false;
+                    DataGrid.Rows[row].Visible = false;
                     foreach (DataGroup group in SourceGroups.Groups)
                     {
                         if (SourceGroups.CurrentGroupID <= group.ID)
                         {
                             SourceGroups.CurrentGroupID = group.ID;
-                            flag = true;
+                            bumpGroupId = true;
                         }
                         group.Row = -1;
                         if (group.ParentID != -1)
                         {
-                            num++;
+                            row++;
                             DataGrid.Rows.Add();
-                            DataGrid[num, GridConst.colFileName] = group.Name;
-                            DataGrid[num, GridConst.colGroupID] = group.ID.ToString();
-                            DataGrid[num, GridConst.colParentCount] = group.ParentCount.ToString();
-                            DataGrid[num, GridConst.colParentID] = group.ParentID.ToString();
-                            DataGrid.Rows[num].IsNode = true;
-                            DataGrid.Rows[num].Node.Level = group.ParentCount;
-                            DataGrid[num, GridConst.colBBOX] = " ";
-                            DataGrid[num, GridConst.colV] = " ";
-                            DataGrid[num, GridConst.colColor] = " ";
-                            DataGrid.SetCellCheck(num, GridConst.colBBOX, group.BBoxVisible ? CheckEnum.Checked : CheckEnum.Unchecked);
-                            DataGrid.SetCellCheck(num, GridConst.colV, group.Visible ? CheckEnum.Checked : CheckEnum.Unchecked);
-                            DataGrid.SetCellStyle(num, GridConst.colFileName, "FixedGroup");
-                            group.Row = num;
+                            DataGrid[row, GridConst.colFileName] = group.Name;
+                            DataGrid[row, GridConst.colGroupID] = group.ID.ToString();
+                            DataGrid[row, GridConst.colParentCount] = group.ParentCount.ToString();
+                            DataGrid[row, GridConst.colParentID] = group.ParentID.ToString();
+                            DataGrid.Rows[row].IsNode = true;
+                            DataGrid.Rows[row].Node.Level = group.ParentCount;
+                            DataGrid[row, GridConst.colBBOX] = " ";
+                            DataGrid[row, GridConst.colV] = " ";
+                            DataGrid[row, GridConst.colColor] = " ";
+                            DataGrid.SetCellCheck(row, GridConst.colBBOX, group.BBoxVisible ? CheckEnum.Checked : CheckEnum.Unchecked);
+                            DataGrid.SetCellCheck(row, GridConst.colV, group.Visible ? CheckEnum.Checked : CheckEnum.Unchecked);
+                            DataGrid.SetCellStyle(row, GridConst.colFileName, "FixedGroup");
+                            group.Row = row;
                         }
-                        List<FileEntry> list = group.Files;
+                        List<FileEntry> files = group.Files;
                         if (InFilter)
                         {
-                            list = group.Files.Where(fe => PointBarDictionary.SafeGetValue(fe.ID, 0.0) != 0.0)
+                            files = group.Files.Where(fe => PointBarDictionary.SafeGetValue(fe.ID, 0.0) != 0.0)
                                 .OrderByDescending(fe => PointBarDictionary.SafeGetValue(fe.ID, 0.0)).ToList();
                         }
-                        foreach (FileEntry item in list)
+                        foreach (FileEntry file in files)
                         {
-                            num++;
+                            row++;
                             DataGrid.Rows.Add();
-                            DataGrid[num, GridConst.colFileName] = item.FileName;
-                            DataGrid[num, GridConst.colFormat] = item.FileFormat;
-                            DataGrid[num, GridConst.colPath] = item.FileFullPath;
-                            DataGrid[num, GridConst.colGroupID] = group.ID.ToString();
-                            DataGrid[num, GridConst.colParentCount] = (group.ParentCount + 1).ToString();
-                            DataGrid[num, GridConst.colParentID] = group.ParentID.ToString();
-                            DataGrid[num, GridConst.colID] = item.ID.ToString();
-                            DataGrid[num, GridConst.colBBOX] = " ";
-                            DataGrid[num, GridConst.colV] = " ";
-                            SourceGroups.SetRowColor(item, DataGrid, num, GridConst.colColor, GridConst.colV, Colors);
-                            DataGrid.SetCellCheck(num, GridConst.colBBOX, item.BBoxVisible ? CheckEnum.Checked : CheckEnum.Unchecked);
-                            DataGrid.SetCellCheck(num, GridConst.colV, item.Visible ? CheckEnum.Checked : CheckEnum.Unchecked);
-                            DataGrid.Rows[num].IsNode = true;
-                            DataGrid.Rows[num].Node.Level = group.ParentCount + 1;
+                            DataGrid[row, GridConst.colFileName] = file.FileName;
+                            DataGrid[row, GridConst.colFormat] = file.FileFormat;
+                            DataGrid[row, GridConst.colPath] = file.FileFullPath;
+                            DataGrid[row, GridConst.colGroupID] = group.ID.ToString();
+                            DataGrid[row, GridConst.colParentCount] = (group.ParentCount + 1).ToString();
+                            DataGrid[row, GridConst.colParentID] = group.ParentID.ToString();
+                            DataGrid[row, GridConst.colID] = file.ID.ToString();
+                            DataGrid[row, GridConst.colBBOX] = " ";
+                            DataGrid[row, GridConst.colV] = " ";
+                            SourceGroups.SetRowColor(file, DataGrid, row, GridConst.colColor, GridConst.colV, Colors);
+                            DataGrid.SetCellCheck(row, GridConst.colBBOX, file.BBoxVisible ? CheckEnum.Checked : CheckEnum.Unchecked);
+                            DataGrid.SetCellCheck(row, GridConst.colV, file.Visible ? CheckEnum.Checked : CheckEnum.Unchecked);
+                            DataGrid.Rows[row].IsNode = true;
+                            DataGrid.Rows[row].Node.Level = group.ParentCount + 1;
                         }
                     }
                     for (int i = 0; i < SourceGroups.Groups.Count; i++)
@@ -253,7 +253,7 @@ namespace Jaltazo.Common.GUI.WinForms
                             DataGrid.Rows[SourceGroups.Groups[i].Row].Node.Expanded = SourceGroups.Groups[i].Expanded;
                         }
                     }
-                    if (flag)
+                    if (bumpGroupId)
                     {
                         SourceGroups.CurrentGroupID++;
                     }
