@@ -172,7 +172,7 @@ namespace Jaltazo.Common.GUI.WinForms
         /// </summary>
         protected override void Populate(bool isUndoing, DataGroupsCollection selectedGroups = null, List<FileEntry> selectedFiles = null)
         {
-            this.PerformSafely((System.Action)delegate
+            this.PerformSafely(delegate
             {
                 try
                 {
