@@ -354,11 +354,11 @@ namespace Jaltazo.Common.GUI.WinForms
         /// <summary>
         /// dest, when given, skips the selection dialog and the context-menu lookup.
         /// </summary>
-        public void DoClassify(bool formContext, int? dest = null)
+        public void DoClassify(bool fromContext, int? dest = null)
         {
             if (!dest.HasValue)
             {
-                dest = GetGroupIdToMove(formContext);
+                dest = GetGroupIdToMove(fromContext);
             }
             if (dest.HasValue)
             {
