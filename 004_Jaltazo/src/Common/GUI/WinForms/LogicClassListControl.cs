@@ -311,7 +311,7 @@ namespace Jaltazo.Common.GUI.WinForms
                     ValueTuple<short, List<short>> mapEntry = default(ValueTuple<short, List<short>>);
                     mapEntry.Item1 = (short)fileEntries[i].ID;
                     // ID -1 is reported as 0.
-                    if (mapEntry.Item1 == -1)
+                    if (mapEntry.Item1 == DataGroupsCollection.idFixedUngrouped)
                     {
                         mapEntry.Item1 = 0;
                     }
@@ -663,7 +663,7 @@ namespace Jaltazo.Common.GUI.WinForms
                                 SourceGroups.SetRowColor(file, DataGrid, row, GridConst.colColor, GridConst.colV, Colors);
                                 DataGrid.SetCellCheck(row, GridConst.colBBOX, file.BBoxVisible ? CheckEnum.Checked : CheckEnum.Unchecked);
                                 DataGrid.SetCellCheck(row, GridConst.colV, file.Visible ? CheckEnum.Checked : CheckEnum.Unchecked);
-                                if (file.ID == -1)
+                                if (file.ID == DataGroupsCollection.idFixedUngrouped)
                                 {
                                     DataGrid.SetCellStyle(row, GridConst.colFileName, "FixedGroup");
                                 }
