@@ -415,9 +415,9 @@ namespace Jaltazo.Common.GUI.WinForms
         /// Commas become points so either decimal separator is accepted, e.g. "1,25" reads as 1.25.
         /// Empty text is rejected before parsing.
         /// </summary>
-        private bool ValidateInput(string text, ref double val)
+        private bool ValidateInput(string text, ref double number)
         {
-            if (text.Length == 0 || !double.TryParse(text.Replace(",", "."), NumberStyles.Any, NumericHelper.NumberFormatInfoDecimalSeparatorPoint, out val))
+            if (text.Length == 0 || !double.TryParse(text.Replace(",", "."), NumberStyles.Any, NumericHelper.NumberFormatInfoDecimalSeparatorPoint, out number))
                 return false;
 
             return true;
@@ -429,14 +429,14 @@ namespace Jaltazo.Common.GUI.WinForms
         /// </summary>
         private void textBox_Validating(object sender, CancelEventArgs e)
         {
-            double val = 0;
-            if (!ValidateInput(textBoxOffset.Text, ref val))
+            double height = 0;
+            if (!ValidateInput(textBoxOffset.Text, ref height))
             {
                 e.Cancel = true;
                 return;
             }
             if (OnClippingZ != null)
-                OnClippingZ(val, true);
+                OnClippingZ(height, true);
         }
 
         /// <summary>
@@ -522,7 +522,7 @@ namespace Jaltazo.Common.GUI.WinForms
             boldStyle.Font = new Font(DataGrid.Font, FontStyle.Bold);
 
             // This style has no overrides, so non-active rows look like the Normal style.
-            CellStyle italicStyle = DataGrid.Styles.Add("NormalText");
+            CellStyle normalTextStyle = DataGrid.Styles.Add("NormalText");
 
             DataGrid.Redraw = true;
         }
@@ -1018,10 +1018,10 @@ namespace Jaltazo.Common.GUI.WinForms
         /// </summary>
         private void numericUpDownOffset_ValueChanged(object sender, EventArgs e)
         {
-            double val = 0;
-            // A missing or unreadable height in the text box leaves val at 0, so the step is
+            double height = 0;
+            // A missing or unreadable height in the text box leaves height at 0, so the step is
             // applied from zero.
-            double.TryParse(textBoxOffset.Text.Replace(",", "."), NumberStyles.Any, NumericHelper.NumberFormatInfoDecimalSeparatorPoint, out val);
+            double.TryParse(textBoxOffset.Text.Replace(",", "."), NumberStyles.Any, NumericHelper.NumberFormatInfoDecimalSeparatorPoint, out height);
 
             decimal newStep = Convert.ToDecimal(numericUpDownOffset.Text);
             // Setting Value below raises this handler again while Text still shows the old step,
@@ -1029,17 +1029,17 @@ namespace Jaltazo.Common.GUI.WinForms
             if (newStep == numericUpDownOffset.Value) return;
             if (newStep < numericUpDownOffset.Value)
             {
-                val += (double)newStep;
+                height += (double)newStep;
                 numericUpDownOffset.Value = newStep;
             }
             else
             {
-                val -= (double)newStep;
+                height -= (double)newStep;
                 numericUpDownOffset.Value = newStep;
             }
 
             if (OnClippingZ != null)
-                OnClippingZ(val, true);
+                OnClippingZ(height, true);
         }
 
         private void numericUpDownOffset_KeyUp(object sender, KeyEventArgs e)
