@@ -317,7 +317,6 @@ namespace Jaltazo.Common.GUI.WinForms
         private void DataGrid_MouseDoubleClick(object sender, MouseEventArgs e)
         {
             var row = DataGrid.MouseRow;
-            var column = DataGrid.MouseCol;
             // Row 0 is the header and cannot be activated.
             if (row > 0 && OnActivate != null)
             {
