@@ -558,7 +558,7 @@ namespace Jaltazo.Common.GUI.WPF
 
         public ClassesUserControl()
         {
-            this.PropertyChanged += this.DataClassesUserControl_PropertyChanged;
+            this.PropertyChanged += this.ClassesUserControl_PropertyChanged;
             // The field is already false, so this returns early and sets no status; the
             // SetPreviewStatus call below sets the initial icon.
             IsViewSectionActive = false;
@@ -645,7 +645,7 @@ namespace Jaltazo.Common.GUI.WPF
             ExpandCollapseEnabled = tab.SelectedIndex == 0;
         }
 
-        private void DataClassesUserControl_PropertyChanged(object sender, PropertyChangedEventArgs e)
+        private void ClassesUserControl_PropertyChanged(object sender, PropertyChangedEventArgs e)
         {
         }
 
