@@ -37,8 +37,7 @@ namespace Jaltazo.Common.GUI.DataClasses
                     SelectedGroup = null;
                     break;
                 default:
-                    DataGroup saveGroup = groups.GetGroup(e);
-                    SelectedGroup = saveGroup;
+                    SelectedGroup = groups.GetGroup(e);
                     // An unknown name creates the group and serializes the whole collection
                     // immediately, so it persists even if the caller ignores SelectedGroup.
                     if (SelectedGroup == null)
