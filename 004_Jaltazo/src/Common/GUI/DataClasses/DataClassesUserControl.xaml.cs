@@ -18,8 +18,6 @@ using IORegistry = Microsoft.Win32.Registry;
 using Color = System.Windows.Media.Color;
 using MessageBox = System.Windows.MessageBox;
 
-using Jaltazo.Common.Enumerations;
-
 namespace Jaltazo.Common.GUI.DataClasses
 {
     /// <summary>
