@@ -966,16 +966,16 @@ namespace Jaltazo.Common.GUI.WinForms
 
 			// For a preview header "Column 3 (X)" dragged from column 3 this leaves "X", the
 			// attribute name.
-			String cleanedvalue = dragValue;
-			cleanedvalue = cleanedvalue.Replace("Column "+DragInfo.col.ToString(),"");
-			cleanedvalue = cleanedvalue.Trim();
-			cleanedvalue = cleanedvalue.Replace("(","");
-			cleanedvalue = cleanedvalue.Replace(")","");
+			String draggedAttribute = dragValue;
+			draggedAttribute = draggedAttribute.Replace("Column "+DragInfo.col.ToString(),"");
+			draggedAttribute = draggedAttribute.Trim();
+			draggedAttribute = draggedAttribute.Replace("(","");
+			draggedAttribute = draggedAttribute.Replace(")","");
 
 			// A drag from flexColumns carries "Column 4" or an empty value, so this leaves the
 			// preview column number "4", or empty when the attribute was unmapped.
-			String cleanedvalue2 = dragValue.Replace(previewCol,"");
-			cleanedvalue2 = cleanedvalue2.Trim();
+			String mappedPreviewCol = dragValue.Replace(previewCol,"");
+			mappedPreviewCol = mappedPreviewCol.Trim();
 
 			// An attribute dropped on a preview header. Its old preview column goes back to Unused
 			// and the target column takes the attribute. Any other attribute already pointing at
@@ -983,16 +983,16 @@ namespace Jaltazo.Common.GUI.WinForms
 			if (flexPreview.MouseRow==0 && flexPreview.MouseCol>0 && draggingColumn)
 			{
 				// Preview -> Columns
-				if (cleanedvalue2.Length>0)
+				if (mappedPreviewCol.Length>0)
 				{
-					flexPreview[0,Convert.ToInt32(cleanedvalue2)] = ("Column "+cleanedvalue2);
+					flexPreview[0,Convert.ToInt32(mappedPreviewCol)] = ("Column "+mappedPreviewCol);
 					// Clear the cells in column below.
 					for (int k2=1; k2<flexPreview.Rows.Count; k2++)
 					{
-						flexPreview.SetCellStyle(k2,Convert.ToInt32(cleanedvalue2),"Unused");
+						flexPreview.SetCellStyle(k2,Convert.ToInt32(mappedPreviewCol),"Unused");
 						if (noFile)
 						{
-							flexPreview[k2,Convert.ToInt32(cleanedvalue2)] = "";
+							flexPreview[k2,Convert.ToInt32(mappedPreviewCol)] = "";
 						}
 					}
 				}
@@ -1065,10 +1065,10 @@ namespace Jaltazo.Common.GUI.WinForms
 			{
 				// Column not moved
 				flexColumns[1,DragInfo.col] = (dragValue);
-				if (cleanedvalue2.Length>0)
+				if (mappedPreviewCol.Length>0)
 				{
-					flexPreview[0,Convert.ToInt32(cleanedvalue2)] = ("Column "+cleanedvalue2+" ("+flexColumns[0,DragInfo.col]+")");
-					SetUsed(flexColumns[0,DragInfo.col].ToString(),Convert.ToInt32(cleanedvalue2));
+					flexPreview[0,Convert.ToInt32(mappedPreviewCol)] = ("Column "+mappedPreviewCol+" ("+flexColumns[0,DragInfo.col]+")");
+					SetUsed(flexColumns[0,DragInfo.col].ToString(),Convert.ToInt32(mappedPreviewCol));
 				}
 								
 				return false;
@@ -1077,14 +1077,14 @@ namespace Jaltazo.Common.GUI.WinForms
 			{
 				// Column not moved
 				flexPreview[0,DragInfo.col] = (dragValue);	
-				SetUsed(cleanedvalue,DragInfo.col);
-				if (cleanedvalue=="X") flexColumns[1,1]="Column "+DragInfo.col;
-				else if (cleanedvalue=="Y") flexColumns[1,2]="Column "+DragInfo.col;
-				else if (cleanedvalue=="Z") flexColumns[1,3]="Column "+DragInfo.col;
-				else if (cleanedvalue=="R") flexColumns[1,4]="Column "+DragInfo.col;
-				else if (cleanedvalue=="G") flexColumns[1,5]="Column "+DragInfo.col;
-				else if (cleanedvalue=="B") flexColumns[1,6]="Column "+DragInfo.col;
-				else if (cleanedvalue=="Intensity") flexColumns[1,7]="Column "+DragInfo.col;
+				SetUsed(draggedAttribute,DragInfo.col);
+				if (draggedAttribute=="X") flexColumns[1,1]="Column "+DragInfo.col;
+				else if (draggedAttribute=="Y") flexColumns[1,2]="Column "+DragInfo.col;
+				else if (draggedAttribute=="Z") flexColumns[1,3]="Column "+DragInfo.col;
+				else if (draggedAttribute=="R") flexColumns[1,4]="Column "+DragInfo.col;
+				else if (draggedAttribute=="G") flexColumns[1,5]="Column "+DragInfo.col;
+				else if (draggedAttribute=="B") flexColumns[1,6]="Column "+DragInfo.col;
+				else if (draggedAttribute=="Intensity") flexColumns[1,7]="Column "+DragInfo.col;
 				return false;
 			}
 			else
@@ -1096,16 +1096,16 @@ namespace Jaltazo.Common.GUI.WinForms
 					//value is lost
 					flexColumns[1,DragInfo.col] = "";
 
-					if (cleanedvalue2.Length>0)
+					if (mappedPreviewCol.Length>0)
 					{
-						flexPreview[0,Convert.ToInt32(cleanedvalue2)] = ("Column "+cleanedvalue2);
+						flexPreview[0,Convert.ToInt32(mappedPreviewCol)] = ("Column "+mappedPreviewCol);
 						// Clear the cells in column below.
 						for (int k2=1; k2<flexPreview.Rows.Count; k2++)
 						{
-							flexPreview.SetCellStyle(k2,Convert.ToInt32(cleanedvalue2),"Unused");
+							flexPreview.SetCellStyle(k2,Convert.ToInt32(mappedPreviewCol),"Unused");
 							if (noFile)
 							{
-								flexPreview[k2,Convert.ToInt32(cleanedvalue2)] = "";
+								flexPreview[k2,Convert.ToInt32(mappedPreviewCol)] = "";
 							}
 						}
 					}
@@ -1124,13 +1124,13 @@ namespace Jaltazo.Common.GUI.WinForms
 						}
 					}
 
-					if (cleanedvalue=="X") flexColumns[1,1]="";
-					else if (cleanedvalue=="Y") flexColumns[1,2]="";
-					else if (cleanedvalue=="Z") flexColumns[1,3]="";
-					else if (cleanedvalue=="R") flexColumns[1,4]="";
-					else if (cleanedvalue=="G") flexColumns[1,5]="";
-					else if (cleanedvalue=="B") flexColumns[1,6]="";
-					else if (cleanedvalue=="Intensity") flexColumns[1,7]="";
+					if (draggedAttribute=="X") flexColumns[1,1]="";
+					else if (draggedAttribute=="Y") flexColumns[1,2]="";
+					else if (draggedAttribute=="Z") flexColumns[1,3]="";
+					else if (draggedAttribute=="R") flexColumns[1,4]="";
+					else if (draggedAttribute=="G") flexColumns[1,5]="";
+					else if (draggedAttribute=="B") flexColumns[1,6]="";
+					else if (draggedAttribute=="Intensity") flexColumns[1,7]="";
 				}
 
 				return true;
