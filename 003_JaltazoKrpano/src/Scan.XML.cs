@@ -124,7 +124,7 @@ namespace Jaltazo.Krpano
                                     // Candidates whose heading differs by more than 1.35 are
                                     // skipped, so only scans of about the same level or
                                     // orientation are linked.
-                                    if (Math.Abs(heading - curheading) > 1.35) { continue; }
+                                    if (Math.Abs(heading - curheading) > Const.TRANSITION_HEIGHT) { continue; }
                                     var vec2 = new Vector3(curlng, curlat, curheading);
                                     // Distance is measured in (lng, lat, heading) space, so the
                                     // heading difference adds to the ground distance.
@@ -153,7 +153,7 @@ namespace Jaltazo.Krpano
                             // The difference is taken round the circle, so bearings either side of
                             // due south (f near 180 and near 540) are neighbours too.
                             var diff = Math.Abs(180 + Mathematics.RadianToDegree(dist.AngleTo(start, file)) - f) % 360;
-                            if (Math.Min(diff, 360 - diff) < 22.5) { un = true; break; }
+                            if (Math.Min(diff, 360 - diff) < Const.TRANSITION_H_ANGLE) { un = true; break; }
                         }
                         if (!un)
                         {

@@ -31,8 +31,8 @@ namespace Jaltazo.Krpano
 			int cubeFace = 0;
 			Cube.XYZ2UV((float)EyeDir.X, (float)EyeDir.Y, (float)EyeDir.Z, ref cubeFace, ref cubeU, ref cubeV);
 			// The face UV is scaled to a 1024-pixel grid, so a UV of 0.5 gives pixel 512.
-			var pxx = (int)Math.Round(cubeU * 1024f, 0);
-			var pxy = (int)Math.Round(cubeV * 1024f, 0);
+			var pxx = (int)Math.Round(cubeU * Const.Size, 0);
+			var pxy = (int)Math.Round(cubeV * Const.Size, 0);
 
 			Cube fact = null;
 				fact = new Cube(distDir, cubeFace, false);
@@ -48,7 +48,7 @@ namespace Jaltazo.Krpano
 							for (int j = pxy - 2; j <= pxy + 2; j++)
 							{
 								// Pixels off the 1024-pixel grid are skipped, as in the ring search.
-								if (i < 0 || j < 0 || i >= 1024 || j >= 1024) continue;
+								if (i < 0 || j < 0 || i >= Const.Size || j >= Const.Size) continue;
 								if (j == pxy && i == pxx) continue;
 
 								TakePoint(out x, out y, out z, out dist, EyeDir, i, j, fact, posX, posY, posZ, false);
@@ -74,7 +74,7 @@ namespace Jaltazo.Krpano
 									// Only the ring at distance r is visited, so r=1 checks 8
 									// pixels and r=2 checks 16. The first hit returns early.
 									if (Math.Abs(i) != r && Math.Abs(j) != r) continue;
-									if (pxx + i < 0 || pxy + j < 0 || pxx + i >= 1024 || pxy + j >= 1024) continue;
+									if (pxx + i < 0 || pxy + j < 0 || pxx + i >= Const.Size || pxy + j >= Const.Size) continue;
 									TakePoint(out x, out y, out z, out dist, EyeDir, pxx + i, pxy + j, fact, posX, posY, posZ, false);
 									if (dist > 0) return;
 								}
