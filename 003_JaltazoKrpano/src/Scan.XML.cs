@@ -92,16 +92,16 @@ namespace Jaltazo.Krpano
             }
             if (groups != null)
             {
-                var lng = 0.0;
-                var lat = 0.0;
-                var heading = 0.0;
+                var posX = 0.0;
+                var posY = 0.0;
+                var posZ = 0.0;
                 // Links are only built when this scan's position can be read. If it can't, the
                 // scene has no navigation hotspots.
-                if (Engine.ReadPos(Path.Combine(Path.GetDirectoryName(mainURL), "panos", id.ToString()), ref lng, ref lat, ref heading))
+                if (Engine.ReadPos(Path.Combine(Path.GetDirectoryName(mainURL), "panos", id.ToString()), ref posX, ref posY, ref posZ))
                 {
-                    var start = new Vector3d(0, 1, 0);
-                    var x = new Vector3d(1, 0, 0);
-                    var file = new Vector3d(0, 0, 1);
+                    var axisY = new Vector3d(0, 1, 0);
+                    var axisX = new Vector3d(1, 0, 0);
+                    var axisZ = new Vector3d(0, 0, 1);
                     var distances = new List<Tuple<double, FileEntry, Vector3>>();
                     DataGroup group = null;
                     foreach (var grp in groups.Groups)
@@ -116,19 +116,18 @@ namespace Jaltazo.Krpano
                         {
                             if (fl.ID != id)
                             {
-                                var curlng = 0.0;
-                                var curlat = 0.0;
-                                var curheading = 0.0;
-                                if (Engine.ReadPos(Path.Combine(Path.GetDirectoryName(mainURL), "panos", fl.ID.ToString()), ref curlng, ref curlat, ref curheading))
+                                var curX = 0.0;
+                                var curY = 0.0;
+                                var curZ = 0.0;
+                                if (Engine.ReadPos(Path.Combine(Path.GetDirectoryName(mainURL), "panos", fl.ID.ToString()), ref curX, ref curY, ref curZ))
                                 {
-                                    // Candidates whose heading differs by more than 1.35 are
-                                    // skipped, so only scans of about the same level or
-                                    // orientation are linked.
-                                    if (Math.Abs(heading - curheading) > Const.TRANSITION_HEIGHT) { continue; }
-                                    var vec2 = new Vector3(curlng, curlat, curheading);
-                                    // Distance is measured in (lng, lat, heading) space, so the
-                                    // heading difference adds to the ground distance.
-                                    distances.Add(new Tuple<double, FileEntry, Vector3>(Vector3.Distance(vec2, new Vector3(lng, lat, heading)), fl, vec2));
+                                    // Candidates whose height differs by more than 1.35 are
+                                    // skipped, so only scans of about the same level are linked.
+                                    if (Math.Abs(posZ - curZ) > Const.TRANSITION_HEIGHT) { continue; }
+                                    var curPos = new Vector3(curX, curY, curZ);
+                                    // Distance is measured in (x, y, z) space, so the height
+                                    // difference adds to the ground distance.
+                                    distances.Add(new Tuple<double, FileEntry, Vector3>(Vector3.Distance(curPos, new Vector3(posX, posY, posZ)), fl, curPos));
                                 }
                             }
                         }
@@ -139,31 +138,31 @@ namespace Jaltazo.Krpano
                     var done = new List<Tuple<double, FileEntry, Vector3>>();
                     foreach (var d in distances)
                     {
-                        var dist = new Vector3d(lng - d.Item3.X, lat - d.Item3.Y, 0);
-                        // f is the horizontal bearing to the candidate in degrees, shifted by 180
+                        var dist = new Vector3d(posX - d.Item3.X, posY - d.Item3.Y, 0);
+                        // The horizontal bearing to the candidate in degrees, shifted by 180
                         // so the hotspot points towards the other scan and not away from it.
-                        var f = 180 + Mathematics.RadianToDegree(dist.AngleTo(start, file));
-                        var un = false;
+                        var bearing = 180 + Mathematics.RadianToDegree(dist.AngleTo(axisY, axisZ));
+                        var sectorTaken = false;
                         foreach (var t in done)
                         {
-                            dist = new Vector3d(lng - t.Item3.X, lat - t.Item3.Y, 0);
+                            dist = new Vector3d(posX - t.Item3.X, posY - t.Item3.Y, 0);
                             // A candidate within 22.5 degrees of a link already placed is dropped.
                             // This gives at most about 16 links, one per sector, each to the
                             // nearest scan.
                             // The difference is taken round the circle, so bearings either side of
-                            // due south (f near 180 and near 540) are neighbours too.
-                            var diff = Math.Abs(180 + Mathematics.RadianToDegree(dist.AngleTo(start, file)) - f) % 360;
-                            if (Math.Min(diff, 360 - diff) < Const.TRANSITION_H_ANGLE) { un = true; break; }
+                            // due south (bearing near 180 and near 540) are neighbours too.
+                            var diff = Math.Abs(180 + Mathematics.RadianToDegree(dist.AngleTo(axisY, axisZ)) - bearing) % 360;
+                            if (Math.Min(diff, 360 - diff) < Const.TRANSITION_H_ANGLE) { sectorTaken = true; break; }
                         }
-                        if (!un)
+                        if (!sectorTaken)
                         {
                             done.Add(d);
-                            dist = new Vector3d(lng - d.Item3.X, lat - d.Item3.Y, heading - d.Item3.Z);
+                            dist = new Vector3d(posX - d.Item3.X, posY - d.Item3.Y, posZ - d.Item3.Z);
                             // The vertical angle comes from the ground distance against the
-                            // heading difference, so nearer or higher scans give steeper hotspots.
-                            var angle = new Vector3d(dist.Norm, 0, heading - d.Item3.Z);
+                            // height difference, so nearer or higher scans give steeper hotspots.
+                            var angle = new Vector3d(dist.Norm, 0, posZ - d.Item3.Z);
                             // n numbers only the accepted links, so hotspot names stay contiguous.
-                            node.AppendChild(AddNavigationHotspot(String.Format("scenenav_{0}_{1}", id, n), d.Item2.ID, f, Mathematics.RadianToDegree(angle.AngleTo(x, start)), d.Item2.FileName));
+                            node.AppendChild(AddNavigationHotspot(String.Format("scenenav_{0}_{1}", id, n), d.Item2.ID, bearing, Mathematics.RadianToDegree(angle.AngleTo(axisX, axisY)), d.Item2.FileName));
                             n++;
                         }
                     }
