@@ -22,10 +22,10 @@ namespace Jaltazo.Krpano
 			ref double x, ref double y, ref double z, ref double dist,
 			SortedDictionary<double, (double X, double Y, double Z)> snapPoints, string distDir)
 		{
-			Vector3d Axe = new Vector3d(0, 0, 1), AxeX = new Vector3d(1, 0, 0);
+			Vector3d AxeZ = new Vector3d(0, 0, 1), AxeX = new Vector3d(1, 0, 0);
 			// The direction starts along +Y, is tilted by -y degrees about X, then turned by -x
 			// degrees about Z. Swapping the two rotations changes the result.
-			Vector3d EyeDir = new Vector3d(0, 1, 0).Rotate(Matrix3d.RotationMatrix(AxeX, -y * Math.PI / 180)).Rotate(Matrix3d.RotationMatrix(Axe, -x * Math.PI / 180));
+			Vector3d EyeDir = new Vector3d(0, 1, 0).Rotate(Matrix3d.RotationMatrix(AxeX, -y * Math.PI / 180)).Rotate(Matrix3d.RotationMatrix(AxeZ, -x * Math.PI / 180));
 
 			float cubeU = 0, cubeV = 0;
 			int cubeFace = 0;
@@ -34,8 +34,8 @@ namespace Jaltazo.Krpano
 			var pxx = (int)Math.Round(cubeU * Const.Size, 0);
 			var pxy = (int)Math.Round(cubeV * Const.Size, 0);
 
-			Cube fact = null;
-				fact = new Cube(distDir, cubeFace, false);
+			Cube cube = null;
+				cube = new Cube(distDir, cubeFace, false);
 				try
 				{
 					double posX = 0, posY = 0, posZ = 0;
@@ -51,7 +51,7 @@ namespace Jaltazo.Krpano
 								if (i < 0 || j < 0 || i >= Const.Size || j >= Const.Size) continue;
 								if (j == pxy && i == pxx) continue;
 
-								TakePoint(out x, out y, out z, out dist, EyeDir, i, j, fact, posX, posY, posZ, false);
+								TakePoint(out x, out y, out z, out dist, EyeDir, i, j, cube, posX, posY, posZ, false);
 								if (dist <= 0) continue;
 								// Distance is the dictionary key, so a later neighbour at the same
 								// distance is dropped.
@@ -61,7 +61,7 @@ namespace Jaltazo.Krpano
 						}
 						// This runs last so that x, y, z and dist hold the centre pixel's result
 						// on return, even when it is NaN with dist not above zero.
-						TakePoint(out x, out y, out z, out dist, EyeDir, pxx, pxy, fact, posX, posY, posZ, false);
+						TakePoint(out x, out y, out z, out dist, EyeDir, pxx, pxy, cube, posX, posY, posZ, false);
 					}
 					else
 					{
@@ -75,7 +75,7 @@ namespace Jaltazo.Krpano
 									// pixels and r=2 checks 16. The first hit returns early.
 									if (Math.Abs(i) != r && Math.Abs(j) != r) continue;
 									if (pxx + i < 0 || pxy + j < 0 || pxx + i >= Const.Size || pxy + j >= Const.Size) continue;
-									TakePoint(out x, out y, out z, out dist, EyeDir, pxx + i, pxy + j, fact, posX, posY, posZ, false);
+									TakePoint(out x, out y, out z, out dist, EyeDir, pxx + i, pxy + j, cube, posX, posY, posZ, false);
 									if (dist > 0) return;
 								}
 							}
@@ -84,7 +84,7 @@ namespace Jaltazo.Krpano
 				}
 				finally
 				{
-					fact?.Dispose();
+					cube?.Dispose();
 				}
 		}
 
