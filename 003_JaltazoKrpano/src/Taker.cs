@@ -34,8 +34,7 @@ namespace Jaltazo.Krpano
 			var pxx = (int)Math.Round(cubeU * Const.Size, 0);
 			var pxy = (int)Math.Round(cubeV * Const.Size, 0);
 
-			Cube cube = null;
-				cube = new Cube(distDir, cubeFace, false);
+			Cube cube = new Cube(distDir, cubeFace, false);
 				try
 				{
 					double posX = 0, posY = 0, posZ = 0;
