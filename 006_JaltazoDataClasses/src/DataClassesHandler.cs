@@ -133,7 +133,6 @@ namespace Jaltazo.DataClasses
         /// </summary>
         private void Create(string file, int locale, [MarshalAs(UnmanagedType.U1)] Boolean createWiondw)
         {
-            Exception exception = null;
             bool building = false;
             try 
             {
@@ -194,11 +193,10 @@ namespace Jaltazo.DataClasses
                 dataClassesUserControl.ClippingList.OnCommand += ClippingsList_OnCommand;
 
             }
-            catch (Exception exge)
+            catch (Exception exception)
             {
                 // Failures are only logged and not rethrown, so the host gets no error; a control
                 // that was being built is dropped so the next call builds it again.
-                exception = exge;
                 if (building)
                 {
                     if (createWiondw)
