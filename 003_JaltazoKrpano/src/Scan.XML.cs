@@ -262,7 +262,7 @@ namespace Jaltazo.Krpano
         /// Adds a link hotspot that builds the name scene_id_&lt;navto&gt; at click time, reads the
         /// variable of that name and loads scene_&lt;value&gt;. The current look direction is kept.
         /// </summary>
-        private XmlNode AddNavigationHotspot(string id, int navto, double ath, double atv, string tooltip)
+        private XmlNode AddNavigationHotspot(string name, int navto, double ath, double atv, string tooltip)
         {
             var spot = doc.CreateNode(XmlNodeType.Element, "hotspot", "");
             var s_name = doc.CreateAttribute("name");
@@ -272,7 +272,7 @@ namespace Jaltazo.Krpano
             var s_style = doc.CreateAttribute("style");
             var s_onclick = doc.CreateAttribute("onclick");
             var s_tooltip = doc.CreateAttribute("tooltip");
-            s_name.InnerText = id;
+            s_name.InnerText = name;
             s_ath.InnerText = ath.ToString(NumericHelper.NumberFormatInfoDecimalSeparatorPoint);
             s_atv.InnerText = atv.ToString(NumericHelper.NumberFormatInfoDecimalSeparatorPoint);
             s_url.InnerText = @"..\svg\hotspot.svg";
