@@ -78,9 +78,10 @@ Cmb_ExcelFontSize_Err:
 117:    Me.Hide()
 		Exit Sub
 		
-' Any failure hides the dialog without a message. The Excel size may already be set when a
+' Any failure shows its message and then hides the dialog. The Excel size may already be set when a
 ' registry write fails.
 Cmd_OK_Err: 
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation, "AutoXlsTable")
 118:    Me.Hide()
 		Exit Sub
 		
