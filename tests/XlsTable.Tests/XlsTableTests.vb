@@ -118,6 +118,41 @@ Public Class ConnectTests
                End Sub)
     End Sub
 
+    <Theory>
+    <InlineData("Block", "The layer can't be empty.")>
+    <InlineData("Area", "The entity and layer can't be empty.")>
+    <InlineData("Length", "The entity and layer can't be empty.")>
+    Public Sub InsertFunctionRefusesAnEmptyLayer(ByVal Kind As String, ByVal Message As String)
+        Ui.Run(Sub()
+                   Using s As New Session()
+                       s.Sheet.Range("B2").Select()
+                       Dim shown As String = Nothing
+                       s.Click("Insert function",
+                               Sub(f)
+                                   Dim d As Frm_InsertFunc = f
+                                   Select Case Kind
+                                       Case "Block"
+                                           d.Cmb_Block.SelectedItem = "DOOR"
+                                       Case "Area"
+                                           d.Opt_Area.Checked = True
+                                           d.Cmb_AEntity.SelectedItem = "Polyline"
+                                       Case "Length"
+                                           d.Opt_Length.Checked = True
+                                           d.Cmb_LEntity.SelectedItem = "Line"
+                                   End Select
+                                   d.Cmd_Ok.PerformClick()
+                                   d.Cmd_Cancel.PerformClick()
+                               End Sub,
+                               Sub(box)
+                                   shown = MessageText(box)
+                                   box.DialogResult = DialogResult.OK
+                               End Sub)
+                       Assert.Equal(Message, shown)
+                       Assert.Null(s.Sheet.Range("B2").Comment)
+                   End Using
+               End Sub)
+    End Sub
+
     <Fact>
     Public Sub InsertFunctionKeepsTheOldFormulaWhenNotToReplace()
         Ui.Run(Sub()

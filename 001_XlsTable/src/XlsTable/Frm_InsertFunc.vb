@@ -78,7 +78,7 @@ ErrHandler:
 		bQueryRet = QueryResult(1224, 0)
 		If bQueryRet = True Then
 			Dim strQueryData As String
-			For lLoop = 0 To m_Frm_Msg.List_Result.Items.Count
+			For lLoop = 0 To m_Frm_Msg.List_Result.Items.Count - 1
 				strQueryData = VB6.GetItemString(m_Frm_Msg.List_Result, lLoop)
 				' Blank result entries are skipped.
 				If strQueryData <> "" Then
@@ -256,6 +256,9 @@ ErrHandler:
 			ElseIf Trim(Cmb_Block.List(Cmb_Block.ListIndex, 0)) = "" Then 
 				MsgBox("Please select function.",MsgBoxStyle.Information,"AutoXlsTable")
 				GoTo ErrHandler
+			ElseIf Cmb_Func.SelectedIndex = -1 Then 
+				MsgBox("The layer can't be empty.",MsgBoxStyle.Information,"AutoXlsTable")
+				GoTo ErrHandler
 			End If
 
 			' If current function is attribute calculate, verify the tag.
@@ -301,7 +304,7 @@ ErrHandler:
 		On Error GoTo ErrHandler
 		' With the area option off, the result stays Nothing.
 		If Not Opt_Area.Checked Then GoTo ErrHandler
-		If Cmb_AEntity.SelectedIndex = -1 Then
+		If Cmb_AEntity.SelectedIndex = -1 Or Cmb_ALayer.SelectedIndex = -1 Then
 			MsgBox("The entity and layer can't be empty.",MsgBoxStyle.Information,"AutoXlsTable")
 			GoTo ErrHandler
 		End If
@@ -330,7 +333,7 @@ ErrHandler:
 		On Error GoTo ErrHandler
 		' With the length option off, the result stays Nothing.
 		If Not Opt_Length.Checked Then GoTo ErrHandler
-		If Cmb_LEntity.SelectedIndex = -1 Then
+		If Cmb_LEntity.SelectedIndex = -1 Or Cmb_LLayer.SelectedIndex = -1 Then
 			MsgBox("The entity and layer can't be empty.",MsgBoxStyle.Information,"AutoXlsTable")
 			GoTo ErrHandler
 		End If
@@ -414,10 +417,12 @@ ErrHandler:
 	End Sub
 	Private Sub Frm_InsertFunc_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles MyBase.FormClosing
 
-		' Closing only hides the form, so the same instance and its selections survive until it is
-		' shown again.
-		e.Cancel = True
-		Me.Hide()
+		' Closing by the user only hides the form, so the same instance and its selections survive
+		' until it is shown again.
+		If e.CloseReason = CloseReason.UserClosing Then
+			e.Cancel = True
+			Me.Hide()
+		End If
 
 	End Sub
 End Class

@@ -281,6 +281,11 @@ Err_Handle:
 				Exit Function
 			End If
 			
+			If Cmb_Func.SelectedIndex = -1 Then
+				MsgBox("The layer can't be empty.", MsgBoxStyle.Information, "AutoXlsTable")
+				Exit Function
+			End If
+			
 			
 			If Chk_AttrCal.CheckState = CheckState.Checked Then
 				If Cmb_Tag.SelectedIndex = -1 Then
@@ -325,7 +330,7 @@ Err_Handle:
 		On Error GoTo Err_Handle
 		
 		If Opt_Area.Checked Then
-			If Cmb_AEntity.SelectedIndex = -1 Then
+			If Cmb_AEntity.SelectedIndex = -1 Or Cmb_ALayer.SelectedIndex = -1 Then
 				MsgBox("The entity and layer can't be empty.", MsgBoxStyle.Information, "AutoXlsTable")
 				Exit Function
 			End If
@@ -355,7 +360,7 @@ Err_Handle:
 		On Error GoTo Err_Handle
 		
 		If Opt_Length.Checked Then
-			If Cmb_LEntity.SelectedIndex = -1 Then
+			If Cmb_LEntity.SelectedIndex = -1 Or Cmb_LLayer.SelectedIndex = -1 Then
 				MsgBox("The entity and layer can't be empty.", MsgBoxStyle.Information, "AutoXlsTable")
 				Exit Function
 			End If
@@ -492,11 +497,13 @@ Err_Handle:
 	
 	Private Sub Frm_InsertFunc_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
 		
-		' Closing is always cancelled and the form only hidden, so the same instance is shown
+		' Closing by the user is cancelled and the form only hidden, so the same instance is shown
 		' again with its last selections. Load does not run again for a hidden form, so the lists
 		' and the pre-fill from the cell comment are not refreshed.
-		e.Cancel = True
-		Me.Hide()
+		If e.CloseReason = CloseReason.UserClosing Then
+			e.Cancel = True
+			Me.Hide()
+		End If
 		
 	End Sub
 End Class
