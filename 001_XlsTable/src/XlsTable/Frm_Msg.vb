@@ -10,7 +10,7 @@ Friend Class Frm_Msg
 		If myHwnd = 0 Then
 			Exit Sub
 		End If
-        Txt_Function.Text = "Hello,World!"
+        If Txt_Function.Text = "" Then Txt_Function.Text = "Hello,World!"
         ' WM_QUERYVALUE passes the two text-box handles, not their text, so the receiving window
         ' must know this id.
         SendMessage(myHwnd, WM_QUERYVALUE, Txt_Function.Handle.ToInt32, Txt_Result.Handle.ToInt32)
