@@ -20,6 +20,7 @@ Friend Class Frm_Setup
 
         Me.Txt_LineClrIndex.Text = Frm_Color_Temp.Txt_ColorIndex.Text
         Frm_Color_Temp.Close()
+        Frm_Color_Temp.Dispose()
         Exit Sub
 
 ' Any error leaves the index box as it was, with no message.
@@ -207,6 +208,7 @@ Cmd_OK_Click_Error:
         Frm_Color_Temp.ShowDialog()
         Me.Txt_TxtClrIndex.Text = Frm_Color_Temp.Txt_ColorIndex.Text
         Frm_Color_Temp.Close()
+        Frm_Color_Temp.Dispose()
         Exit Sub
 
 Cmd_TxtClr_Click_Error:

@@ -118,6 +118,7 @@ SetColor_Error:
         LineClrFrm.ShowDialog()
         Txt_LineClrIndex.Text = LineClrFrm.Txt_ColorIndex.Text
         LineClrFrm.Close()
+        LineClrFrm.Dispose()
         Exit Sub
 Cmd_LineClr_Click_Error:
     End Sub
@@ -261,6 +262,7 @@ Cmd_Ok_Click_Error:
         TxtClrFrm.ShowDialog()
         Txt_TxtClrIndex.Text = TxtClrFrm.Txt_ColorIndex.Text
         TxtClrFrm.Close()
+        TxtClrFrm.Dispose()
         Exit Sub
 Cmd_TxtClr_Click_Error:
     End Sub

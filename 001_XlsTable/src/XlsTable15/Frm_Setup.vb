@@ -23,6 +23,7 @@ Friend Class Frm_Setup
 		FrmColor.ShowDialog()
 		Txt_LineClrIndex.Text = FrmColor.Txt_ColorIndex.Text
 		FrmColor.Close()
+		FrmColor.Dispose()
 		Exit Sub
 
 ErrHandler:
@@ -204,6 +205,7 @@ ErrHandler:
 		FrmColor.ShowDialog()
 		Txt_TxtClrIndex.Text = FrmColor.Txt_ColorIndex.Text
 		FrmColor.Close()
+		FrmColor.Dispose()
 		Exit Sub
 
 ErrHandler:

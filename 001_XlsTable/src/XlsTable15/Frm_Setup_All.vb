@@ -116,6 +116,7 @@ Err_Handle:
         FrmColor.ShowDialog()
         Txt_LineClrIndex.Text = FrmColor.Txt_ColorIndex.Text
         FrmColor.Close()
+        FrmColor.Dispose()
 Err_Handle:
     End Sub
     Private Sub Cmd_OK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Cmd_Ok.Click
@@ -271,6 +272,7 @@ Err_Handle:
         FrmColor.ShowDialog()
         Txt_TxtClrIndex.Text = FrmColor.Txt_ColorIndex.Text
         FrmColor.Close()
+        FrmColor.Dispose()
 
 Err_Handle:
     End Sub
