@@ -221,6 +221,29 @@ Public Class ConnectTests
     End Sub
 
     <Fact>
+    Public Sub SetupRefusesAColourIndexOutOfRangeAndSavesNothing()
+        Ui.Run(Sub()
+                   Using s As New Session()
+                       Dim shown As String = Nothing
+                       s.Click("Setup",
+                               Sub(f)
+                                   Dim d As Frm_Setup_All = f
+                                   d.Opt_TxtClrByAcad.Checked = True
+                                   d.Txt_TxtClrIndex.Text = "300"
+                                   d.Cmd_Ok.PerformClick()
+                                   d.Cmd_Cancel.PerformClick()
+                               End Sub,
+                               Sub(box)
+                                   shown = MessageText(box)
+                                   box.DialogResult = DialogResult.OK
+                               End Sub)
+                       Assert.Equal("The color index of text is invalid.", shown)
+                       Assert.Null(s.Setting("TextClrIndex"))
+                   End Using
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub ToolsSetsTheSelectionsSizeFromCadUnits()
         Ui.Run(Sub()
                    Using s As New Session()

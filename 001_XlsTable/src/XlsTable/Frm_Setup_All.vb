@@ -20,7 +20,7 @@ Friend Class Frm_Setup_All
     ''' </summary>
     Function SetColor(ByRef ColorTxt As String, ByRef lpData As String) As Object
         On Error GoTo SetColor_Error
-        Select Case Trim(lpData)
+        Select Case Trim(Replace(lpData, Chr(0), ""))
             Case "1"
                 ColorTxt = "red"
             Case "2"
@@ -151,7 +151,9 @@ Cmd_LineClr_Click_Error:
         ' reaches it and raises the invalid-index message. An index is stored only for option 2;
         ' otherwise the single-space default is written.
         If TextColorOpt = 2 Then TxtClrIndex = GetColor(Txt_TxtClrIndex.Text, True)
+        If TextColorOpt = 2 And (TxtClrIndex = "" Or TxtClrIndex = "256") Then Exit Sub
         If LineColorOpt = 2 Then LineClrIndex = GetColor(Txt_LineClrIndex.Text, False)
+        If LineColorOpt = 2 And (LineClrIndex = "" Or LineClrIndex = "256") Then Exit Sub
         ' A blank field is written as a single space, so no stored value is zero-length; Load
         ' trims the space back off.
         If Trim(Txt_LayerLine.Text) = "" Then Txt_LayerLine.Text = " "
@@ -660,10 +662,12 @@ Frm_Setup_All_Load_Error:
     End Sub
 
     Private Sub Frm_Setup_All_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
-        ' Closing is always cancelled and the form only hidden, so this instance and its control
-        ' values survive to be shown again.
-        e.Cancel = True
-        Me.Hide()
+        ' Closing by the user is cancelled and the form only hidden, so this instance and its
+        ' control values survive to be shown again.
+        If e.CloseReason = CloseReason.UserClosing Then
+            e.Cancel = True
+            Me.Hide()
+        End If
     End Sub
 End Class
 End Namespace

@@ -153,8 +153,10 @@ Err_Handle:
         ' The parentheses pass a copy of the text, so GetColor's rewrite of a name into a number
         ' never reaches the textbox. When the option is not 2, the saved index stays " ".
         If TextColorOpt = 2 Then TextClrIndex = GetColor((Txt_TxtClrIndex.Text), True)
+        If TextColorOpt = 2 And (TextClrIndex = "" Or TextClrIndex = "256") Then Exit Sub
 
         If LineColorOpt = 2 Then LineClrIndex = GetColor((Txt_LineClrIndex.Text), False)
+        If LineColorOpt = 2 And (LineClrIndex = "" Or LineClrIndex = "256") Then Exit Sub
 
         ' Blank fields are stored as one space; Load's Trim restores them as empty.
         If Trim(Txt_LayerLine.Text) = "" Then Txt_LayerLine.Text = " "
@@ -701,8 +703,10 @@ Err_Handle:
     Private Sub Frm_Setup_All_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         ' This is to make sure that when the user clicks on the top X (close) 
         ' that the form does not get destroyed.
-        e.Cancel = True
-        Me.Hide()
+        If e.CloseReason = CloseReason.UserClosing Then
+            e.Cancel = True
+            Me.Hide()
+        End If
     End Sub
 End Class
 End Namespace
