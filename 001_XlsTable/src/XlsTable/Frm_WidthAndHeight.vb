@@ -186,9 +186,11 @@ ErrHandle:
     End Sub
 
     Private Sub Frm_WidthAndHeight_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
-        ' Cancelling the close keeps this instance and its values so it can be shown again.
-        e.Cancel = True
-        Me.Hide()
+        ' Cancelling a close by the user keeps this instance and its values so it can be shown again.
+        If e.CloseReason = CloseReason.UserClosing Then
+            e.Cancel = True
+            Me.Hide()
+        End If
     End Sub
 End Class
 End Namespace

@@ -162,9 +162,11 @@ End Sub
 
 
 Private Sub Frm_WidthAndHeight_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
-   ' Cancelling the close keeps this instance and its entered values for the next show.
+   ' Cancelling a close by the user keeps this instance and its entered values for the next show.
+   If e.CloseReason = CloseReason.UserClosing Then
    e.Cancel = True
  Me.Hide
+   End If
 End Sub
 
 End Class
