@@ -151,9 +151,9 @@ Cmd_LineClr_Click_Error:
         ' reaches it and raises the invalid-index message. An index is stored only for option 2;
         ' otherwise the single-space default is written.
         If TextColorOpt = 2 Then TxtClrIndex = GetColor(Txt_TxtClrIndex.Text, True)
-        If TextColorOpt = 2 And (TxtClrIndex = "" Or TxtClrIndex = "256") Then Exit Sub
+        If TxtClrIndex = "" Or TxtClrIndex = "256" Then Exit Sub
         If LineColorOpt = 2 Then LineClrIndex = GetColor(Txt_LineClrIndex.Text, False)
-        If LineColorOpt = 2 And (LineClrIndex = "" Or LineClrIndex = "256") Then Exit Sub
+        If LineClrIndex = "" Or LineClrIndex = "256" Then Exit Sub
         ' A blank field is written as a single space, so no stored value is zero-length; Load
         ' trims the space back off.
         If Trim(Txt_LayerLine.Text) = "" Then Txt_LayerLine.Text = " "

@@ -153,10 +153,10 @@ Err_Handle:
         ' The parentheses pass a copy of the text, so GetColor's rewrite of a name into a number
         ' never reaches the textbox. When the option is not 2, the saved index stays " ".
         If TextColorOpt = 2 Then TextClrIndex = GetColor((Txt_TxtClrIndex.Text), True)
-        If TextColorOpt = 2 And (TextClrIndex = "" Or TextClrIndex = "256") Then Exit Sub
+        If TextClrIndex = "" Or TextClrIndex = "256" Then Exit Sub
 
         If LineColorOpt = 2 Then LineClrIndex = GetColor((Txt_LineClrIndex.Text), False)
-        If LineColorOpt = 2 And (LineClrIndex = "" Or LineClrIndex = "256") Then Exit Sub
+        If LineClrIndex = "" Or LineClrIndex = "256" Then Exit Sub
 
         ' Blank fields are stored as one space; Load's Trim restores them as empty.
         If Trim(Txt_LayerLine.Text) = "" Then Txt_LayerLine.Text = " "
