@@ -27,6 +27,22 @@ Public Class FormsTests
                End Sub)
     End Sub
 
+    <Fact>
+    Public Sub ColourPickerOpenedOnTextThatIsNoColourKeepsIt()
+        Ui.Run(Sub()
+                   Dim f As New Frm_Color
+                   f.Txt_ColorIndex.Text = "abc"
+                   f.Show()
+                   Dim preview As Drawing.Color = f.Pict_Color.BackColor
+                   ' Mono raises no Activated for a shown form, so the test raises it.
+                   GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {EventArgs.Empty})
+                   Assert.Equal(preview, f.Pict_Color.BackColor)
+                   f.Cmd_Cancel.PerformClick()
+                   Assert.Equal("abc", f.Txt_ColorIndex.Text)
+                   f.Dispose()
+               End Sub)
+    End Sub
+
 End Class
 
 Public Class ConnectTests

@@ -320,12 +320,14 @@ ErrorHandler:
 	''' Previews the entry already in the text box and records the text so Cancel can restore it.
 	''' </summary>
 	Private Sub Frm_Color_Activated(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Me.Activated
+		' Text that is no colour name and no Short number leaves idx at 0, so the preview stays
+		' as it was and the text is still recorded below.
+		On Error Resume Next
 		Dim idx As Short
 		Dim strFmt As String
 		If Txt_ColorIndex.Text <> "" Then
 			' The "<" format lowercases the text, so "Red" and "RED" both match "red". Any other
-			' text is taken as a number, so the box must hold one of the seven names or an entry
-			' number.
+			' text is taken as a number.
 			strFmt = VB6.Format(Txt_ColorIndex.Text, "<")
 			Select Case strFmt
 				Case "red"
@@ -344,7 +346,7 @@ ErrorHandler:
 					idx = 7
 				Case Else
 					' Numeric text goes through CShort, so the result is a whole number within the
-					' Short range.
+					' Short range; other text fails here.
 					idx = CShort(strFmt)
 			End Select
 
